@@ -309,7 +309,7 @@ FunctionError:
         strCurrentPath = My.Application.Info.DirectoryPath & My.Resources.Resources.ResourceManager.GetString("str" & 11005)
 
         If Dir(strCurrentPath, FileAttribute.Hidden) <> "" Then
-            Bmp_Front = New Bitmap(strCurrentPath)
+            Bmp_Front = New Bitmap(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(strCurrentPath)))
             If Bmp_Front Is Nothing Then
                 Err.Raise(GDIPlusError.GetGraphics, , My.Resources.Resources.ResourceManager.GetString("str" & 31010))
             End If

@@ -11,6 +11,8 @@ Module basDataMove
     
     Private Const LT_ManagementDatatbl As Integer = 4
     Private Const LT_DateTimetbl As Integer = 6
+    Private m_MiddleFilePass1 As String
+    Private m_MiddleFilePass2 As String
     Private Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal Destination As IntPtr, ByVal Source As IntPtr, ByVal Length As Integer)
     '**************************************************************************
     '機能      : 最新データ用移行

@@ -613,7 +613,7 @@ ErrorHandler:
         
 
         With BarGrGrp
-            .DrawLine(PenBlack1, 0, y2 / 2, x2 - 1, y2 / 2)
+            .DrawLine(PenBlack1, 0, CSng(y2 / 2), x2 - 1, CSng(y2 / 2))
         End With
 
         Exit Sub
@@ -727,7 +727,7 @@ ErrorHandler:
 			
 			'実線
             With ExplanatoryGrGrp
-                .FillRectangle(m_SolidColor(i), Left, lngHeight + top, VB6.TwipsToPixelsX(80), lngTextHeight)
+                .FillRectangle(m_SolidColor(i), Left, lngHeight + top, CSng(VB6.TwipsToPixelsX(80)), lngTextHeight)
                 lngTotalBounds = (CInt(Left * 2 + VB6.TwipsToPixelsX(80)))
                 .DrawString(lngStrYear3, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, CInt(lngHeight + top))
                 
@@ -736,7 +736,7 @@ ErrorHandler:
                 ' Consumption rows start below all N generation rows and keep the same gap
                 ' pattern.
                 top = lngHeight + ((lngHeight2 + lngHeight) * i) + ((lngHeight + lngTextHeight) * TheNumberOfData)
-                .FillRectangle(m_SolidColor(i + 3), Left, top, VB6.TwipsToPixelsX(80), lngTextHeight)
+                .FillRectangle(m_SolidColor(i + 3), Left, top, CSng(VB6.TwipsToPixelsX(80)), lngTextHeight)
                 .DrawString(lngStrYear, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, CInt(top))
                     
             End With

@@ -71,11 +71,13 @@ Module basTrance
     ''' returns.
     ''' </summary>
     Public Const NO_ERROR As Short = 0
+    Public Const NomalEnd As Short = NO_ERROR
     Public Const ERR_GENERAL As Short = -1 'ERR
     Public Const ERR_CRITICAL As Short = -2 '致命的エラー
     Public Const ERR_RECVNAK As Short = -3 '受取者がNAKを送信した
 
     '基本通信条件
+    Public Const CBR_38400 As Integer = 38400
     Public Const DATA_BITS As Short = 8 'データビット
     Public Const PARITY As Short = 0 'パリティーはなし
     Public Const STOP_BITS As Short = 1 'ストップビット

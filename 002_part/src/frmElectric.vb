@@ -102,6 +102,7 @@ Partial Friend Class frmElectric
 	Public m_CSVoutput As Short
 	Private m_AppStart As Boolean
 	Public m_AppDataPath As String
+	Public m_rsMiddleFilePass As System.Resources.ResourceManager = My.Resources.ResourceManager
 
 	'************************************************************************************************
 	'　定数定義 for electric graph

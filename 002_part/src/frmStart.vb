@@ -260,7 +260,7 @@ MainExit:
             strDir = basFolder.GetFolderName("探索するフォルダを選択してください。", _
                                               0, _
                                               0, _
-                                              basFolder.ENUM_FLAGS_FOLDER.ENUM_BIF_Returnonlyfsdir, _
+                                              basFolder.ENUM_FLAGS_FOLDER.BIF_RETURNONLYFSDIRS, _
                                               Nothing)
             btnNew.Enabled = True
             btnEnd.Enabled = True

@@ -8,5 +8,9 @@ Namespace My
         
         Public Sub New()
         End Sub
+
+        Protected Overrides Sub OnCreateMainForm()
+            Me.MainForm = Global.壁紙書き換えソフト.frmPicture
+        End Sub
     End Class
 End Namespace

@@ -1,0 +1,70 @@
+Imports System.Text
+
+Public Class CsvTests
+
+    Private Shared Function T(ByVal lngID As Integer) As String
+        Return 電力管理ソフト.My.Resources.Resources.ResourceManager.GetString("str" & lngID)
+    End Function
+
+    ' A transfer dump unpacked by RecvDataMove is written as labelled Shift_JIS rows.
+    <Fact>
+    Public Sub DataSaveCSVFile_WritesLastTransferAsLabelledRows()
+        Dim bytDump(32191) As Byte
+        bytDump(0) = &H1 : bytDump(1) = &H2A                         ' EEPROM version
+        bytDump(12) = 29 : bytDump(13) = 6 : bytDump(14) = 15        ' last operation 2024/6/15
+        bytDump(15) = 13 : bytDump(16) = 5 : bytDump(17) = 9         ' 13:05:09
+        bytDump(19) = 1                                              ' demo on
+        bytDump(20) = 1                                              ' child navi
+        bytDump(513) = 7                                             ' water scale: no word for 7
+        bytDump(521) = 3                                             ' volume: mute
+        bytDump(20824) = &H1E : bytDump(20825) = &HCC                ' day record 2010/6/12
+        ' Latest30minDate stays 0/0, so RecvDataMove skips the half-hour walk (no form needed).
+        basConvert.RecvDataMove(bytDump)
+
+        Dim strPath As String = Path.Combine(Path.GetTempPath(), "csvtest_" & Guid.NewGuid().ToString("N") & ".csv")
+        Try
+            Assert.Equal(0S, basCSV.DataSaveCSVFile(strPath, 0))
+
+            Dim lines As String() = File.ReadAllLines(strPath, Encoding.GetEncoding(932))
+            Assert.False(String.IsNullOrEmpty(T(50000)))
+            Assert.Equal(T(50000) & ",01,2A", lines(0))
+            Assert.Contains(T(50002) & ",2024/6/15 13:05:09", lines)
+            Assert.Contains(T(50003) & "," & T(50005), lines)
+            Assert.Contains(T(50006) & "," & T(50008), lines)
+            Assert.Contains(T(50088) & ",7", lines)
+            Assert.Contains(T(50105) & "," & T(50104), lines)
+
+            Dim iDay As Integer = Array.FindIndex(lines, Function(s) s.StartsWith(T(50166) & ","))
+            Dim iBefore As Integer = Array.IndexOf(lines, T(50167))
+            Assert.Equal(1680, iBefore - iDay - 1)
+            Dim iMonth As Integer = Array.FindIndex(lines, Function(s) s.StartsWith(T(50168) & ","))
+            Assert.StartsWith("2010/6/12,", lines(iMonth + 1))
+        Finally
+            File.Delete(strPath)
+        End Try
+    End Sub
+
+    ' A file that cannot be written gives a non-zero return. The message box it shows is closed
+    ' by a timer on this thread, so the test needs a display (DISPLAY set).
+    <Fact>
+    Public Sub DataSaveCSVFile_ReturnsNonZeroWhenFileCannotBeWritten()
+        basConvert.InitMiddleFile1()
+        Dim strPath As String = Path.Combine(Path.GetTempPath(), "csvtest_missing_" & Guid.NewGuid().ToString("N"), "out.csv")
+        Dim tmrClose As New System.Windows.Forms.Timer With {.Interval = 500}
+        AddHandler tmrClose.Tick, Sub()
+                                      Dim frms(Application.OpenForms.Count - 1) As Form
+                                      CType(Application.OpenForms, System.Collections.ICollection).CopyTo(frms, 0)
+                                      For Each frm As Form In frms
+                                          frm.Close()
+                                      Next
+                                  End Sub
+        tmrClose.Start()
+        Try
+            Assert.NotEqual(0S, basCSV.DataSaveCSVFile(strPath, 0))
+        Finally
+            tmrClose.Dispose()
+        End Try
+        Assert.False(File.Exists(strPath))
+    End Sub
+
+End Class
