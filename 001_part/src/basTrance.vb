@@ -353,7 +353,7 @@ LABEL_SET_SEND:
         ' complement of the sum's low byte, so the frame bytes plus the checksum add up to a
         ' multiple of 256. Example: bytes 53 01 00 sum to &H54; &H54 Xor &HFF = &HAB, plus 1 gives
         ' &HAC, and &H54 + &HAC = &H100. A zero sum gives &H100, kept as "00".
-        lngCal = CShort(lngSum Xor lngCal) + 1
+        lngCal = (lngSum Xor lngCal) + 1
         ' Hex drops leading zeros, so a result below &H10 comes back as one digit. Callers prefix
         ' "&H" and convert with CByte, which accepts either length.
         SetSum = Right(Hex(lngCal), SUM_SIZE * 2)

@@ -230,8 +230,7 @@
 		Me.picPreview.Size = New System.Drawing.Size(322, 242)
 		Me.picPreview.TabIndex = 18
 		Me.picPreview.TabStop = False
-		Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
-		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
 		Me.BackColor = System.Drawing.SystemColors.Control
 		Me.ClientSize = New System.Drawing.Size(568, 342)
 		Me.Controls.Add(lblFile)

@@ -217,7 +217,6 @@ L0:
 		Dim i As Integer
 
 		Do
-			System.Windows.Forms.Application.DoEvents()
 			If RecvReplyStop() = True Then
 				RecvReplyCmd = ERR_CRITICAL
 				Exit Function
@@ -247,7 +246,6 @@ L0:
 		Dim i As Integer
 
 		Do
-			System.Windows.Forms.Application.DoEvents()
 			If RecvReplyStop() = True Then
 				RecvReplyCmdRetry = ERR_CRITICAL
 				Exit Function

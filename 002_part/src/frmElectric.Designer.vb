@@ -166,7 +166,7 @@ Partial Friend Class frmElectric
         Me.MainMenu1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.mnuCopyright})
         Me.MainMenu1.Location = New System.Drawing.Point(0, 0)
         Me.MainMenu1.Name = "MainMenu1"
-        Me.MainMenu1.Size = New System.Drawing.Size(720, 24)
+        Me.MainMenu1.Size = New System.Drawing.Size(784, 24)
         Me.MainMenu1.TabIndex = 1
         '
         'mnuCopyright
@@ -185,7 +185,7 @@ Partial Friend Class frmElectric
         Me.SSTab.Location = New System.Drawing.Point(4, 28)
         Me.SSTab.Name = "SSTab"
         Me.SSTab.SelectedIndex = 0
-        Me.SSTab.Size = New System.Drawing.Size(712, 488)
+        Me.SSTab.Size = New System.Drawing.Size(776, 488)
         Me.SSTab.TabIndex = 0
         '
         '_SSTab_TabPage0
@@ -204,7 +204,7 @@ Partial Friend Class frmElectric
         Me._SSTab_TabPage0.BackColor = System.Drawing.SystemColors.Control
         Me._SSTab_TabPage0.Location = New System.Drawing.Point(4, 22)
         Me._SSTab_TabPage0.Name = "_SSTab_TabPage0"
-        Me._SSTab_TabPage0.Size = New System.Drawing.Size(704, 462)
+        Me._SSTab_TabPage0.Size = New System.Drawing.Size(768, 462)
         Me._SSTab_TabPage0.TabIndex = 0
         Me._SSTab_TabPage0.Text = "データ読み出し"
         Me._SSTab_TabPage0.UseVisualStyleBackColor = False
@@ -355,7 +355,7 @@ Partial Friend Class frmElectric
         Me._lblWarning_0.Location = New System.Drawing.Point(24, 264)
         Me._lblWarning_0.Name = "_lblWarning_0"
         Me._lblWarning_0.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me._lblWarning_0.Size = New System.Drawing.Size(657, 41)
+        Me._lblWarning_0.Size = New System.Drawing.Size(729, 41)
         Me._lblWarning_0.TabIndex = 8
         Me.lblWarning.SetIndex(Me._lblWarning_0, CType(0, Short))
         '
@@ -364,7 +364,7 @@ Partial Friend Class frmElectric
         Me._cmdEnd_0.BackColor = System.Drawing.SystemColors.Control
         Me._cmdEnd_0.Cursor = System.Windows.Forms.Cursors.Default
         Me._cmdEnd_0.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._cmdEnd_0.Location = New System.Drawing.Point(584, 408)
+        Me._cmdEnd_0.Location = New System.Drawing.Point(656, 408)
         Me._cmdEnd_0.Name = "_cmdEnd_0"
         Me._cmdEnd_0.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._cmdEnd_0.Size = New System.Drawing.Size(97, 33)
@@ -399,7 +399,7 @@ Partial Friend Class frmElectric
         Me._SSTab_TabPage1.BackColor = System.Drawing.SystemColors.Control
         Me._SSTab_TabPage1.Location = New System.Drawing.Point(4, 22)
         Me._SSTab_TabPage1.Name = "_SSTab_TabPage1"
-        Me._SSTab_TabPage1.Size = New System.Drawing.Size(704, 462)
+        Me._SSTab_TabPage1.Size = New System.Drawing.Size(768, 462)
         Me._SSTab_TabPage1.TabIndex = 1
         Me._SSTab_TabPage1.Text = "電力比較"
         Me._SSTab_TabPage1.UseVisualStyleBackColor = False
@@ -623,7 +623,7 @@ Partial Friend Class frmElectric
         Me.picExplanatory.Location = New System.Drawing.Point(577, 152)
         Me.picExplanatory.Name = "picExplanatory"
         Me.picExplanatory.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.picExplanatory.Size = New System.Drawing.Size(121, 221)
+        Me.picExplanatory.Size = New System.Drawing.Size(181, 221)
         Me.picExplanatory.TabIndex = 16
         Me.picExplanatory.TabStop = False
         '
@@ -661,7 +661,7 @@ Partial Friend Class frmElectric
         Me.picBackExplanatory.Location = New System.Drawing.Point(577, 152)
         Me.picBackExplanatory.Name = "picBackExplanatory"
         Me.picBackExplanatory.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.picBackExplanatory.Size = New System.Drawing.Size(121, 221)
+        Me.picBackExplanatory.Size = New System.Drawing.Size(181, 221)
         Me.picBackExplanatory.TabIndex = 19
         Me.picBackExplanatory.TabStop = False
         Me.picBackExplanatory.Visible = False
@@ -671,7 +671,7 @@ Partial Friend Class frmElectric
         Me.cmdPrint.BackColor = System.Drawing.SystemColors.Control
         Me.cmdPrint.Cursor = System.Windows.Forms.Cursors.Default
         Me.cmdPrint.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.cmdPrint.Location = New System.Drawing.Point(480, 408)
+        Me.cmdPrint.Location = New System.Drawing.Point(552, 408)
         Me.cmdPrint.Name = "cmdPrint"
         Me.cmdPrint.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.cmdPrint.Size = New System.Drawing.Size(97, 33)
@@ -683,7 +683,7 @@ Partial Friend Class frmElectric
         Me._cmdEnd_1.BackColor = System.Drawing.SystemColors.Control
         Me._cmdEnd_1.Cursor = System.Windows.Forms.Cursors.Default
         Me._cmdEnd_1.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._cmdEnd_1.Location = New System.Drawing.Point(584, 408)
+        Me._cmdEnd_1.Location = New System.Drawing.Point(656, 408)
         Me._cmdEnd_1.Name = "_cmdEnd_1"
         Me._cmdEnd_1.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._cmdEnd_1.Size = New System.Drawing.Size(97, 33)
@@ -705,7 +705,7 @@ Partial Friend Class frmElectric
         Me._SSTab_TabPage2.BackColor = System.Drawing.SystemColors.Control
         Me._SSTab_TabPage2.Location = New System.Drawing.Point(4, 22)
         Me._SSTab_TabPage2.Name = "_SSTab_TabPage2"
-        Me._SSTab_TabPage2.Size = New System.Drawing.Size(704, 462)
+        Me._SSTab_TabPage2.Size = New System.Drawing.Size(768, 462)
         Me._SSTab_TabPage2.TabIndex = 2
         Me._SSTab_TabPage2.Text = "データ書き込み"
         Me._SSTab_TabPage2.UseVisualStyleBackColor = False
@@ -783,7 +783,7 @@ Partial Friend Class frmElectric
         Me._lblFileName_1.Location = New System.Drawing.Point(152, 80)
         Me._lblFileName_1.Name = "_lblFileName_1"
         Me._lblFileName_1.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me._lblFileName_1.Size = New System.Drawing.Size(529, 18)
+        Me._lblFileName_1.Size = New System.Drawing.Size(601, 18)
         Me._lblFileName_1.TabIndex = 5
         Me.lblFileName.SetIndex(Me._lblFileName_1, CType(1, Short))
         '
@@ -808,7 +808,7 @@ Partial Friend Class frmElectric
         Me._lblWarning_1.Location = New System.Drawing.Point(24, 264)
         Me._lblWarning_1.Name = "_lblWarning_1"
         Me._lblWarning_1.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me._lblWarning_1.Size = New System.Drawing.Size(657, 41)
+        Me._lblWarning_1.Size = New System.Drawing.Size(729, 41)
         Me._lblWarning_1.TabIndex = 7
         Me.lblWarning.SetIndex(Me._lblWarning_1, CType(1, Short))
         '
@@ -817,7 +817,7 @@ Partial Friend Class frmElectric
         Me._cmdEnd_2.BackColor = System.Drawing.SystemColors.Control
         Me._cmdEnd_2.Cursor = System.Windows.Forms.Cursors.Default
         Me._cmdEnd_2.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._cmdEnd_2.Location = New System.Drawing.Point(584, 408)
+        Me._cmdEnd_2.Location = New System.Drawing.Point(656, 408)
         Me._cmdEnd_2.Name = "_cmdEnd_2"
         Me._cmdEnd_2.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._cmdEnd_2.Size = New System.Drawing.Size(97, 33)
@@ -842,7 +842,7 @@ Partial Friend Class frmElectric
         Me._SSTab_TabPage3.BackColor = System.Drawing.SystemColors.Control
         Me._SSTab_TabPage3.Location = New System.Drawing.Point(4, 22)
         Me._SSTab_TabPage3.Name = "_SSTab_TabPage3"
-        Me._SSTab_TabPage3.Size = New System.Drawing.Size(704, 462)
+        Me._SSTab_TabPage3.Size = New System.Drawing.Size(768, 462)
         Me._SSTab_TabPage3.TabIndex = 3
         Me._SSTab_TabPage3.Text = "ソフト書き込み"
         Me._SSTab_TabPage3.UseVisualStyleBackColor = False
@@ -920,7 +920,7 @@ Partial Friend Class frmElectric
         Me._lblFileName_0.Location = New System.Drawing.Point(152, 80)
         Me._lblFileName_0.Name = "_lblFileName_0"
         Me._lblFileName_0.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me._lblFileName_0.Size = New System.Drawing.Size(529, 18)
+        Me._lblFileName_0.Size = New System.Drawing.Size(601, 18)
         Me._lblFileName_0.TabIndex = 5
         Me.lblFileName.SetIndex(Me._lblFileName_0, CType(0, Short))
         '
@@ -932,7 +932,7 @@ Partial Friend Class frmElectric
         Me.Label2.Location = New System.Drawing.Point(152, 112)
         Me.Label2.Name = "Label2"
         Me.Label2.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label2.Size = New System.Drawing.Size(529, 16)
+        Me.Label2.Size = New System.Drawing.Size(601, 16)
         Me.Label2.TabIndex = 6
         '
         'Label3
@@ -943,7 +943,7 @@ Partial Friend Class frmElectric
         Me.Label3.Location = New System.Drawing.Point(152, 132)
         Me.Label3.Name = "Label3"
         Me.Label3.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label3.Size = New System.Drawing.Size(529, 16)
+        Me.Label3.Size = New System.Drawing.Size(601, 16)
         Me.Label3.TabIndex = 7
         '
         'Label4
@@ -954,7 +954,7 @@ Partial Friend Class frmElectric
         Me.Label4.Location = New System.Drawing.Point(152, 152)
         Me.Label4.Name = "Label4"
         Me.Label4.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me.Label4.Size = New System.Drawing.Size(529, 16)
+        Me.Label4.Size = New System.Drawing.Size(601, 16)
         Me.Label4.TabIndex = 8
         '
         'cmdSoftWrite
@@ -978,7 +978,7 @@ Partial Friend Class frmElectric
         Me._lblWarning_2.Location = New System.Drawing.Point(24, 264)
         Me._lblWarning_2.Name = "_lblWarning_2"
         Me._lblWarning_2.RightToLeft = System.Windows.Forms.RightToLeft.No
-        Me._lblWarning_2.Size = New System.Drawing.Size(657, 41)
+        Me._lblWarning_2.Size = New System.Drawing.Size(729, 41)
         Me._lblWarning_2.TabIndex = 10
         Me.lblWarning.SetIndex(Me._lblWarning_2, CType(2, Short))
         '
@@ -987,7 +987,7 @@ Partial Friend Class frmElectric
         Me._cmdEnd_3.BackColor = System.Drawing.SystemColors.Control
         Me._cmdEnd_3.Cursor = System.Windows.Forms.Cursors.Default
         Me._cmdEnd_3.ForeColor = System.Drawing.SystemColors.ControlText
-        Me._cmdEnd_3.Location = New System.Drawing.Point(584, 408)
+        Me._cmdEnd_3.Location = New System.Drawing.Point(656, 408)
         Me._cmdEnd_3.Name = "_cmdEnd_3"
         Me._cmdEnd_3.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me._cmdEnd_3.Size = New System.Drawing.Size(97, 33)
@@ -1015,7 +1015,7 @@ Partial Friend Class frmElectric
         '
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.Control
-        Me.ClientSize = New System.Drawing.Size(720, 520)
+        Me.ClientSize = New System.Drawing.Size(784, 520)
         Me.Controls.Add(Me.SSTab)
         Me.Controls.Add(Me.MainMenu1)
         Me.Cursor = System.Windows.Forms.Cursors.Default

@@ -79,6 +79,7 @@ Module Device
         m_WallDir = Path.GetFullPath(If(m_WallDir, workDir))
         m_Memory = BuildMemory(records, DateTime.Now)
 
+        Dim signals() As Mono.Unix.UnixSignal = {New Mono.Unix.UnixSignal(Mono.Unix.Native.Signum.SIGTERM), New Mono.Unix.UnixSignal(Mono.Unix.Native.Signum.SIGINT)}
         ' The cable: socat links one end of a pseudo-terminal pair where the program opens its
         ' port, and the other end for this device.
         Dim comLink As String = Path.Combine(workDir, port)
@@ -121,7 +122,6 @@ Module Device
             server.IsBackground = True
             server.Start()
 
-            Dim signals() As Mono.Unix.UnixSignal = {New Mono.Unix.UnixSignal(Mono.Unix.Native.Signum.SIGTERM), New Mono.Unix.UnixSignal(Mono.Unix.Native.Signum.SIGINT)}
             Do Until signals(0).IsSet OrElse signals(1).IsSet OrElse socat.HasExited
                 Mono.Unix.UnixSignal.WaitAny(signals, 200)
             Loop
