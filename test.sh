@@ -5,7 +5,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 
-pkgs="mono-devel xvfb socat zenity cups printer-driver-cups-pdf gcc imagemagick xdotool poppler-utils"
+pkgs="mono-devel xvfb socat zenity cups printer-driver-cups-pdf gcc libx11-dev imagemagick xdotool poppler-utils"
 missing=""
 for p in $pkgs; do dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"; done
 if [ -n "$missing" ]; then

@@ -69,7 +69,7 @@ Module basFolder
     ''' </summary>
     Delegate Function DelegateBrowseCallbackProc(ByVal lngHWnd As Integer, ByVal lngUMsg As Integer, ByVal lngLParam As Integer, ByVal lngLpData As String) As Integer
     '// SHGetPathFromIDList()関数：PIDLで表されるアイテムのパスを返します。'
-    Private Declare Function SHGetPathFromIDList Lib "shell32" (ByVal pidl As Integer, ByRef pszPath As String) As Integer
+    Private Declare Function SHGetPathFromIDList Lib "shell32" (ByVal pidl As Integer, ByVal pszPath As String) As Integer
     '// SendMessageStr()関数:文字列を第４引数にとるSendMessage'
     '// （[IN]/[OUT]パラメータを文字列へのアドレスとする場合に使うメソッド）'
     Private Declare Function SendMessageStr Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As String) As Integer

@@ -70,7 +70,7 @@ Partial Friend Class frmElectric
 
         ' The warning is cleared only while the signal label still has the colour the error path
         ' resets it to. Any other colour shows string 20006.
-        If lblTranceSignal(0).BackColor = ColorTranslator.FromOle(&H8000000F) Then
+        If lblTranceSignal(0).BackColor = System.Drawing.SystemColors.Control Then
             lblWarning(0).Text = ""
         Else
             lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & 20006)
@@ -81,7 +81,7 @@ Partial Friend Class frmElectric
 ' monitoring does not stay off.
 L0: 
         For i = 0 To 2
-            lblTranceSignal(i).BackColor = ColorTranslator.FromOle(&H8000000F)
+            lblTranceSignal(i).BackColor = System.Drawing.SystemColors.Control
             lblWarning(0).Text = ""
         Next
         If lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & 20006) Then

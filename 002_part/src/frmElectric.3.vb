@@ -106,9 +106,9 @@ Partial Friend Class frmElectric
                 SignalSwitch.Enabled = False
                 'データの転送を行えないため、ボタンの状態を初期状態に戻す
                 ButtonOnOff_ChangeMain(2, Me)
-                lblTranceSignal(0).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
-                lblTranceSignal(1).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
-                lblTranceSignal(2).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+                lblTranceSignal(0).BackColor = System.Drawing.SystemColors.Control
+                lblTranceSignal(1).BackColor = System.Drawing.SystemColors.Control
+                lblTranceSignal(2).BackColor = System.Drawing.SystemColors.Control
                 lblWarning(0).Text = ""
                 CommInit()
                 PortMonitor.Enabled = True
@@ -325,7 +325,8 @@ Partial Friend Class frmElectric
         PortMonitor.Enabled = False
         SignalSwitch.Enabled = False
         'フォーム
-        frmStart.Close()
+        ' Closed once this modal window is gone: Mono refuses to close a form while a modal one is active.
+        frmStart.BeginInvoke(New MethodInvoker(AddressOf frmStart.Close))
     End Sub
 
     Private Sub frmElectric_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load

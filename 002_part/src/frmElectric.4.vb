@@ -245,7 +245,7 @@ RecvCommand_Err:
 		
 		'色を変える
 		If ColorTranslator.ToOle(lblTranceSignal(ACount).BackColor) = &HFF00 Then
-			lblTranceSignal(ACount).BackColor = ColorTranslator.FromOle(&H8000000F)
+			lblTranceSignal(ACount).BackColor = System.Drawing.SystemColors.Control
 		Else
 			lblTranceSignal(ACount).BackColor = ColorTranslator.FromOle(&HFF00)
 		End If
@@ -273,7 +273,7 @@ RecvCommand_Err:
 			PortClose()
 			g_serialPort.ReadTimeout = 500
 			If PortOpen() = False Then
-				lblTranceSignal(ACount).BackColor = ColorTranslator.FromOle(&H8000000F)
+				lblTranceSignal(ACount).BackColor = System.Drawing.SystemColors.Control
 			Else
 				lblTranceSignal(ACount).BackColor = ColorTranslator.FromOle(&HFF00)
 			End If
@@ -284,9 +284,9 @@ RecvCommand_Err:
 			intRet = RecvMonitorVersion(12, Me)
 			
 			If intRet <> NomalEnd Then
-				lblTranceSignal(0).BackColor = ColorTranslator.FromOle(&H8000000F)
-				lblTranceSignal(1).BackColor = ColorTranslator.FromOle(&H8000000F)
-				lblTranceSignal(2).BackColor = ColorTranslator.FromOle(&H8000000F)
+				lblTranceSignal(0).BackColor = System.Drawing.SystemColors.Control
+				lblTranceSignal(1).BackColor = System.Drawing.SystemColors.Control
+				lblTranceSignal(2).BackColor = System.Drawing.SystemColors.Control
 			Else
 				lblTranceSignal(0).BackColor = ColorTranslator.FromOle(&HFF00)
 				lblTranceSignal(1).BackColor = ColorTranslator.FromOle(&HFF00)
