@@ -4,6 +4,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
+# The tests plug stand-in devices in: keep their registry apart from other Mono programs.
+export MONO_REGISTRY_PATH=$(mktemp -d)
 
 pkgs="mono-devel xvfb socat zenity cups printer-driver-cups-pdf gcc libx11-dev imagemagick xdotool poppler-utils"
 missing=""
@@ -34,7 +36,7 @@ runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.e
 status=0
 for t in Electric Picture; do
   dir=tests/$t.Tests/bin/Debug/net48
-  (cd "$dir" && mono "$runner" "$t.Tests.dll" -parallel none -xml "/tmp/$t.Tests.xml") || status=1
+  (cd "$dir" && mono "$runner" "$t.Tests.dll" -parallel none -noshadow -xml "/tmp/$t.Tests.xml") || status=1
 done
 python3 - /tmp/Electric.Tests.xml /tmp/Picture.Tests.xml <<'PY'
 import sys, xml.etree.ElementTree as ET

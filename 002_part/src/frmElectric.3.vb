@@ -513,6 +513,8 @@ Partial Friend Class frmElectric
     ''' Resets all transfer counters and the receive buffer before and after each transfer.
     ''' </summary>
     Sub CommInit()
+        ' A port whose device has gone (the cable pulled mid-transfer) fails to discard its buffers.
+        On Error Resume Next
 
         m_lngNakNum = 0
         m_lngSendMaxRecord = 0

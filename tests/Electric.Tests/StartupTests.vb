@@ -1,0 +1,71 @@
+Public Class StartupTests
+
+    ' Closes every open window but the given one (the message boxes the start shows) from a
+    ' timer on the UI thread, so a test does not block on them.
+    Friend Shared Function CloseOthersLater(ByVal frmKeep As Form) As Timer
+        Dim tmrClose As New Timer With {.Interval = 300}
+        AddHandler tmrClose.Tick, Sub()
+                                      For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
+                                          If frm IsNot frmKeep Then frm.Close()
+                                      Next
+                                  End Sub
+        tmrClose.Start()
+        Return tmrClose
+    End Function
+
+    ' The main window's first start makes the data folder and the 11,255,356-byte data file
+    ' in the app-data folder that SHGetFolderPath names.
+    <Fact>
+    Public Sub FirstStart_CreatesDataFileInAppDataFolder()
+        Dim strHome As String = Path.Combine(Path.GetTempPath(), "start_" & Guid.NewGuid().ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", strHome)
+        Dim frm As New frmElectric
+        Dim tmrClose As Timer = CloseOthersLater(frm)
+        Try
+            frm.Show()
+            Dim strFile As String = Path.Combine(strHome, "ECONONAVIT2", "ECONAVI_DATA2.bin")
+            Assert.Equal(strHome & "\ECONONAVIT2", frm.m_AppDataPath)
+            Assert.Equal(CLng(basResource.DATA2_FILE_SIZE), New FileInfo(strFile).Length)
+        Finally
+            tmrClose.Dispose()
+            frm.Dispose()
+            Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+        End Try
+    End Sub
+
+    ' What SaveMiddleFile2 writes, Data_ReadMidlle3 reads back into the same place.
+    <Fact>
+    Public Sub SaveMiddleFile2_IsReadBackByDataReadMidlle3()
+        Dim strDir As String = Path.Combine(Path.GetTempPath(), "mid_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(strDir)
+        Dim frm As New frmElectric
+        frm.m_AppDataPath = strDir
+        ReDim basConvert.m_bfMiddleFile2.YearData1day(50)
+        ReDim basConvert.m_bfMiddleFile2.Data30min(50)
+        For i As Integer = 0 To 50
+            ReDim basConvert.m_bfMiddleFile2.Data30min(i).YearData30min(365)
+        Next
+        basConvert.InitMiddleFile2()
+        basConvert.m_bfMiddleFile2.YearData1day(28).YearData1day(130).AdditionGenerate = 1234
+        basConvert.m_bfMiddleFile2.YearData1day(28).YearData1day(130).AdditionBuyEle = 500
+
+        Assert.True(basDataMove.SaveMiddleFile2(frm))
+        Assert.Equal(CLng(basResource.DATA2_FILE_SIZE), New FileInfo(Path.Combine(strDir, "ECONAVI_DATA2.bin")).Length)
+        basConvert.InitMiddleFile2()
+        Assert.Equal(0S, basConvert.m_bfMiddleFile2.YearData1day(28).YearData1day(130).AdditionGenerate)
+
+        Assert.True(basCommon.Data_ReadMidlle3(strDir))
+        Assert.Equal(1234S, basConvert.m_bfMiddleFile2.YearData1day(28).YearData1day(130).AdditionGenerate)
+        Assert.Equal(500S, basConvert.m_bfMiddleFile2.YearData1day(28).YearData1day(130).AdditionBuyEle)
+        frm.Dispose()
+        Directory.Delete(strDir, True)
+    End Sub
+
+    ' A folder that SHGetFolderPath does not serve falls back to the program's own folder.
+    <Fact>
+    Public Sub GetWindowsFolder_FallsBackToProgramFolder()
+        Assert.NotEqual(basUtil.getWindowsFolder(5), basUtil.getWindowsFolder(35))
+        Assert.Equal(GetType(frmElectric).Assembly.Location.Substring(0, GetType(frmElectric).Assembly.Location.LastIndexOf(Path.DirectorySeparatorChar)), basUtil.getWindowsFolder(5))
+    End Sub
+
+End Class
