@@ -36,7 +36,7 @@ runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.e
 status=0
 for t in Electric Picture; do
   dir=tests/$t.Tests/bin/Debug/net48
-  (cd "$dir" && mono "$runner" "$t.Tests.dll" -parallel none -noshadow -xml "/tmp/$t.Tests.xml") || status=1
+  (cd "$dir" && LD_PRELOAD="$PWD/libttyshim.so" mono "$runner" "$t.Tests.dll" -parallel none -noshadow -xml "/tmp/$t.Tests.xml") || status=1
 done
 python3 - /tmp/Electric.Tests.xml /tmp/Picture.Tests.xml <<'PY'
 import sys, xml.etree.ElementTree as ET

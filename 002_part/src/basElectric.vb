@@ -181,7 +181,7 @@ ErrorHandler:
             My.Computer.Clipboard.Clear()
             '各報告をペイント
             My.Computer.Clipboard.SetImage(frmElectric.picBackValue.Image)
-            bmpDataValue = My.Computer.Clipboard.GetImage
+            bmpDataValue = frmElectric.picBackValue.Image
             My.Computer.Clipboard.Clear()
             .CurrentX = 0
             ' The value table goes two title text heights below the title, and the graph four
@@ -191,7 +191,7 @@ ErrorHandler:
             .CurrentX = frmElectric.picBackValue.ClientRectangle.Width / 4 * 3
             .CurrentY = (.ScaleHeight / 5) + (.TextHeight(msg) * 4)
             My.Computer.Clipboard.SetImage(frmElectric.picBackGraph.Image)
-            bmpGraphData = My.Computer.Clipboard.GetImage
+            bmpGraphData = frmElectric.picBackGraph.Image
             My.Computer.Clipboard.Clear()
             .PaintPicture(bmpGraphData, .CurrentX, .CurrentY, , frmElectric.picBackGraph.ClientRectangle.Height * 1.1)
             If frmElectric.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Unchecked Then
@@ -202,7 +202,7 @@ ErrorHandler:
                 .CurrentX = .ScaleWidth - frmElectric.picBackExplanatory.ClientRectangle.Width - (frmElectric.picBackValue.ClientRectangle.Width / 4)
             End If
             My.Computer.Clipboard.SetImage(frmElectric.picBackExplanatory.Image)
-            bmpExplanatory = My.Computer.Clipboard.GetImage
+            bmpExplanatory = frmElectric.picBackExplanatory.Image
             My.Computer.Clipboard.Clear()
             .PaintPicture(bmpExplanatory, .CurrentX, .CurrentY)
             

@@ -129,7 +129,7 @@
 		Image1.Name = "Image1"
 		lblVersion.Text = "エコノナビットⅱ"
 		lblVersion.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 12!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
-		lblVersion.Size = New System.Drawing.Size(275, 31)
+		lblVersion.Size = New System.Drawing.Size(275, 48)
 		lblVersion.Location = New System.Drawing.Point(128, 24)
 		lblVersion.TabIndex = 2
 		lblVersion.TextAlign = System.Drawing.ContentAlignment.TopLeft

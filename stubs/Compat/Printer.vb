@@ -24,7 +24,8 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
         Private m_X As Single ' the current position, in points
         Private m_Y As Single
 
-        Public Property Font As Font = New Font(FontFamily.GenericSansSerif, 12)
+        ' The default font is the system's (as for the real Printer).
+        Public Property Font As Font = SystemFonts.DefaultFont
 
         Public Property Orientation As PrinterObjectConstants
             Get
@@ -74,16 +75,21 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
             End Set
         End Property
 
-        ' The printable page, in the scale mode (page bounds are in 1/100 inch).
+        ' The page, in the scale mode (the paper size is in 1/100 inch, turned for landscape;
+        ' Mono's PageSettings.Bounds leaves the margins out).
         Public ReadOnly Property ScaleWidth As Single
             Get
-                Return m_Document.DefaultPageSettings.Bounds.Width * 0.72F / UnitPoints
+                With m_Document.DefaultPageSettings
+                    Return If(.Landscape, .PaperSize.Height, .PaperSize.Width) * 0.72F / UnitPoints
+                End With
             End Get
         End Property
 
         Public ReadOnly Property ScaleHeight As Single
             Get
-                Return m_Document.DefaultPageSettings.Bounds.Height * 0.72F / UnitPoints
+                With m_Document.DefaultPageSettings
+                    Return If(.Landscape, .PaperSize.Width, .PaperSize.Height) * 0.72F / UnitPoints
+                End With
             End Get
         End Property
 
@@ -98,8 +104,9 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
             Return Measure(Text).Width / UnitPoints
         End Function
 
+        ' One line of the font (its line spacing), as VB6 gives it.
         Public Function TextHeight(ByVal Text As String) As Single
-            Return Measure(Text).Height / UnitPoints
+            Return Font.GetHeight(72) / UnitPoints
         End Function
 
         ' Prints the text at the current position and moves to the start of the next line.
@@ -107,7 +114,7 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
             Dim x As Single = m_X, y As Single = m_Y, f As Font = Font
             m_Items.Add(Sub(g) g.DrawString(Text, f, Brushes.Black, x, y))
             m_X = 0
-            m_Y += Measure(Text).Height
+            m_Y += f.GetHeight(72)
         End Sub
 
         ' Draws the picture at (X1, Y1); an omitted width or height is the picture's own (1/96 inch a pixel).
