@@ -29,7 +29,7 @@ done
 
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:97
-  pgrep -f "Xvfb $DISPLAY" >/dev/null || { Xvfb $DISPLAY -screen 0 1280x1024x24 >/dev/null 2>&1 & sleep 2; }
+  pgrep -f "Xvfb $DISPLAY" >/dev/null || { Xvfb $DISPLAY -screen 0 1280x1024x24 -noreset >/dev/null 2>&1 & sleep 2; }
 fi
 
 runner=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe

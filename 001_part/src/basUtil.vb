@@ -246,7 +246,7 @@ Module basUtil
                 .lblTranceSignal.BackColor = System.Drawing.ColorTranslator.FromOle(&HFF00)
             Else
                 If NewPortOpen(frmPic) = False Then
-                    .lblTranceSignal.BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+                    .lblTranceSignal.BackColor = System.Drawing.SystemColors.Control
                 Else
                     .lblTranceSignal.BackColor = System.Drawing.ColorTranslator.FromOle(&HFF00)
                 End If

@@ -120,7 +120,7 @@
 		Me.lblProgress.ForeColor = System.Drawing.SystemColors.ControlText
 		Me.lblProgress.Location = New System.Drawing.Point(8, 124)
 		Me.lblProgress.Name = "lblProgress"
-		Me.lblProgress.Size = New System.Drawing.Size(209, 17)
+		Me.lblProgress.Size = New System.Drawing.Size(113, 17)
 		Me.lblProgress.TabIndex = 5
 		Me.lblProgress.Text = "送信状況"
 		Me.pbProgress.Location = New System.Drawing.Point(8, 144)
@@ -132,7 +132,7 @@
 		Me.lblPercentage.BackColor = System.Drawing.SystemColors.Control
 		Me.lblPercentage.Cursor = System.Windows.Forms.Cursors.Default
 		Me.lblPercentage.ForeColor = System.Drawing.SystemColors.ControlText
-		Me.lblPercentage.Location = New System.Drawing.Point(172, 146)
+		Me.lblPercentage.Location = New System.Drawing.Point(124, 124)
 		Me.lblPercentage.Name = "lblPercentage"
 		Me.lblPercentage.Size = New System.Drawing.Size(45, 17)
 		Me.lblPercentage.TabIndex = 7

@@ -198,7 +198,7 @@ L0:
 	Private Sub SignalSwitch_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SignalSwitch.Tick
 		'色を変える
 		If ColorTranslator.ToOle(lblTranceSignal.BackColor) = &HFF00 Then
-			lblTranceSignal.BackColor = ColorTranslator.FromOle(&H8000000F)
+			lblTranceSignal.BackColor = SystemColors.Control
 		Else
 			lblTranceSignal.BackColor = ColorTranslator.FromOle(&HFF00)
 		End If

@@ -7,9 +7,8 @@ Public Class DeviceFixture
 
     Public Const PORT As String = "COM17"
     Public ReadOnly Folder As String
-    Public ReadOnly Output As New List(Of String)
     Private ReadOnly m_Device As Process
-    Private ReadOnly m_Plugged As New Threading.ManualResetEventSlim
+    Private ReadOnly m_UserFiles As New List(Of String)
 
     Public Sub New()
         Folder = Path.Combine(Path.GetTempPath(), "picture-tests-" & Process.GetCurrentProcess().Id)
@@ -18,24 +17,28 @@ Public Class DeviceFixture
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", Folder)
         Environment.CurrentDirectory = Folder
         Dim script As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/device.sh"))
-        m_Device = New Process With {.StartInfo = New ProcessStartInfo("sh", String.Format("""{0}"" --port {1} --workdir ""{2}""", script, PORT, Folder)) With {.UseShellExecute = False, .RedirectStandardOutput = True}}
-        AddHandler m_Device.OutputDataReceived,
-            Sub(sender, e)
-                If e.Data Is Nothing Then Return
-                SyncLock Output
-                    Output.Add(e.Data)
-                End SyncLock
-                If e.Data.StartsWith("plugged in") Then m_Plugged.Set()
-            End Sub
-        m_Device.Start()
-        m_Device.BeginOutputReadLine()
-        If Not m_Plugged.Wait(60000) Then Throw New Exception("the device stand-in did not plug in")
+        ' Its output goes to a file the tests read (device.log).
+        Dim command As String = String.Format("exec sh ""{0}"" --port {1} --workdir ""{2}"" > ""{2}/device.log""", script, PORT, Folder)
+        m_Device = Process.Start(New ProcessStartInfo("sh", "-c '" & command & "'") With {.UseShellExecute = False})
+        For wait As Integer = 1 To 600
+            If Said("plugged in: " & PORT & " at " & Path.Combine(Folder, PORT)) Then Exit Sub
+            If m_Device.HasExited Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Throw New Exception("the device stand-in did not plug in")
     End Sub
 
+    ' A file for the dialogs: in the temp folder itself, which Mono's dialogs then remember as their
+    ' last folder (in ~/.mono/mwf_config) and which stays when the tests' folder goes.
+    Public Function UserFile(ByVal name As String) As String
+        Dim file As String = Path.Combine(Path.GetTempPath(), Path.GetFileName(Folder) & "-" & name)
+        m_UserFiles.Add(file)
+        Return file
+    End Function
+
     Public Function Said(ByVal line As String) As Boolean
-        SyncLock Output
-            Return Output.Contains(line)
-        End SyncLock
+        Dim log As String = Path.Combine(Folder, "device.log")
+        Return IO.File.Exists(log) AndAlso IO.File.ReadAllLines(log).Contains(line)
     End Function
 
     ' Stops (STOP) or resumes (CONT) the stand-in, as a device that stops answering.
@@ -48,6 +51,9 @@ Public Class DeviceFixture
         m_Device.WaitForExit(10000)
         Environment.CurrentDirectory = Path.GetTempPath()
         Directory.Delete(Folder, True)
+        For Each file As String In m_UserFiles
+            IO.File.Delete(file)
+        Next
     End Sub
 End Class
 

@@ -19,7 +19,8 @@ Friend Module Ui
     End Sub
 
     ' Runs action on this (STA) thread; each modal dialog it opens meanwhile is answered in turn
-    ' by the next of answers: a file dialog gets the text typed and Enter, a message box Enter.
+    ' by the next of answers: a file dialog gets it as the file name and its Open or Save button,
+    ' a message box or the version dialog its OK.
     ' Returns the dialogs seen, as "title: message".
     Function Answering(ByVal action As Action, ParamArray answers() As String) As List(Of String)
         Return Answering(action, Nothing, answers)
@@ -42,7 +43,8 @@ Friend Module Ui
                 Dim text As Object = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(dialog)
                 seen.Add(dialog.Text & ": " & CStr(text) & If(note Is Nothing, "", " " & note()))
                 Dim typed As String = If(pending.Count > 0, pending.Dequeue(), "")
-                SendKeys.SendWait(typed & "{ENTER}")
+                If typed <> "" Then FileNameBox(dialog).Text = typed
+                If dialog.AcceptButton IsNot Nothing Then dialog.AcceptButton.PerformClick() Else dialog.Close()
             End Sub
         timer.Start()
         Try
@@ -52,6 +54,16 @@ Friend Module Ui
             timer.Dispose()
         End Try
         Return seen
+    End Function
+
+    ' The file name box of a file dialog: its one editable combo box.
+    Private Function FileNameBox(ByVal parent As Control) As Control
+        For Each c As Control In parent.Controls
+            If TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then Return c
+            Dim found As Control = FileNameBox(c)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
     End Function
 
     Function Res(ByVal id As Integer) As String
