@@ -70,7 +70,7 @@
 		Me.lblVersion.Location = New System.Drawing.Point(128, 24)
 		Me.lblVersion.Name = "lblVersion"
 		Me.lblVersion.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.lblVersion.Size = New System.Drawing.Size(275, 31)
+		Me.lblVersion.Size = New System.Drawing.Size(275, 48)
 		Me.lblVersion.TabIndex = 1
 		Me.lblVersion.Text = "エコノナビットii"
 		Me.AcceptButton = Me.cmdOK
