@@ -9,7 +9,7 @@ case "${1:-}" in
   picture)  proj=001_part/src; exe=壁紙書き換えソフト.exe ;;
   *) echo "usage: $0 electric|picture [records file]" >&2; exit 2 ;;
 esac
-export MONO_IOMAP=all
+export MONO_IOMAP=all GSETTINGS_BACKEND=memory
 dir=$root/$proj/bin/Debug/net48
 [ -f "$dir/$exe" ] || dotnet build "$root/$proj" -nologo -v q
 [ -f "$root/stubs/Device/bin/Debug/net48/Device.exe" ] || dotnet build "$root/stubs/Device" -nologo -v q

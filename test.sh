@@ -3,7 +3,7 @@
 # Exits non-zero when anything fails.
 set -euo pipefail
 cd "$(dirname "$0")"
-export MONO_IOMAP=all
+export MONO_IOMAP=all GSETTINGS_BACKEND=memory
 # The tests plug stand-in devices in: keep their registry apart from other Mono programs.
 export MONO_REGISTRY_PATH=$(mktemp -d)
 
