@@ -108,19 +108,19 @@ End Class
 
 Friend Module Ui
 
-    ' Runs action; each message box it shows meanwhile is read as "title: text", handed to look
-    ' while it is still up, and closed. Returns what was read.
-    Function Answering(ByVal action As Action, Optional ByVal look As Action = Nothing) As List(Of String)
+    ' Runs action; each modal window shown meanwhile is noted as "title: text", handed to look,
+    ' and answered with the button captioned press (closed when there is none). Returns what was
+    ' noted.
+    Function Answering(ByVal action As Action, Optional ByVal look As Action(Of Form) = Nothing, Optional ByVal press As String = Nothing) As List(Of String)
         Dim seen As New List(Of String)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick,
             Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
-                    If f.Modal AndAlso f.Visible Then
-                        seen.Add(f.Text & ": " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
-                        If look IsNot Nothing Then look()
-                        f.Close()
-                    End If
+                For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToArray()
+                    seen.Add(f.Text & ": " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                    If look IsNot Nothing Then look(f)
+                    Dim btn As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = press)
+                    If btn IsNot Nothing Then btn.PerformClick() Else f.Close()
                 Next
             End Sub
         timer.Start()

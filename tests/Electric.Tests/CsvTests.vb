@@ -44,26 +44,14 @@ Public Class CsvTests
         End Try
     End Sub
 
-    ' A file that cannot be written gives a non-zero return. The message box it shows is closed
-    ' by a timer on this thread, so the test needs a display (DISPLAY set).
+    ' A file that cannot be written gives a non-zero return (after its message box).
     <Fact>
     Public Sub DataSaveCSVFile_ReturnsNonZeroWhenFileCannotBeWritten()
         basConvert.InitMiddleFile1()
         Dim strPath As String = Path.Combine(Path.GetTempPath(), "csvtest_missing_" & Guid.NewGuid().ToString("N"), "out.csv")
-        Dim tmrClose As New System.Windows.Forms.Timer With {.Interval = 500}
-        AddHandler tmrClose.Tick, Sub()
-                                      Dim frms(Application.OpenForms.Count - 1) As Form
-                                      CType(Application.OpenForms, System.Collections.ICollection).CopyTo(frms, 0)
-                                      For Each frm As Form In frms
-                                          frm.Close()
-                                      Next
-                                  End Sub
-        tmrClose.Start()
-        Try
-            Assert.NotEqual(0S, basCSV.DataSaveCSVFile(strPath, 0))
-        Finally
-            tmrClose.Dispose()
-        End Try
+        Dim iRet As Short
+        Answering(Sub() iRet = basCSV.DataSaveCSVFile(strPath, 0))
+        Assert.NotEqual(0S, iRet)
         Assert.False(File.Exists(strPath))
     End Sub
 

@@ -129,7 +129,7 @@ Public Class GraphTests
         Dim frm As frmElectric = OpenOnData(strHome)
         Try
             Choose(frm, False, 202300, 202400)
-            Dim seen As List(Of String) = StartTests.Pressing(Sub() frm.cmdPrint.PerformClick(), "OK")
+            Dim seen As List(Of String) = Answering(Sub() frm.cmdPrint.PerformClick(), press:="OK")
             Assert.Equal(1, seen.Count)
             Dim strPdf As String = Nothing
             Assert.True(Ui.Await(Function()
@@ -161,7 +161,7 @@ Public Class GraphTests
     Public Sub Version_ShowsNameVersionAndCopyright_OKCloses()
         Dim frm As New frmElectric
         Dim strVersion As String = Nothing, strCopyright As String = Nothing, fits As Boolean
-        Dim seen As List(Of String) = StartTests.Pressing(Sub() frm.mnuCopyright_Click(frm.mnuCopyright, EventArgs.Empty), "OK",
+        Dim seen As List(Of String) = Answering(Sub() frm.mnuCopyright_Click(frm.mnuCopyright, EventArgs.Empty), press:="OK", look:=
             Sub(f)
                 Dim dlg As frmCopyright = CType(f, frmCopyright)
                 strVersion = dlg.lblVersion.Text
@@ -183,7 +183,7 @@ Public Class GraphTests
     Public Sub CmbCheck_RefusesMissingFirstGapAndMonthWithoutYear_AsksOnDuplicates()
         Dim frm As frmElectric = Lists()
         Dim result As Boolean
-        Dim check As Func(Of String, List(Of String)) = Function(press) StartTests.Pressing(Sub() result = CmbCheck(frm), press)
+        Dim check As Func(Of String, List(Of String)) = Function(press) Answering(Sub() result = CmbCheck(frm), press:=press)
         Dim refused As String = "グラフ表示: " & Ui.Res(30008) & vbCrLf & Ui.Res(30007)
         Dim question As String = "グラフ表示: " & Ui.Res(40016) & vbCrLf & Ui.Res(40017)
 

@@ -5,29 +5,6 @@ Public Class StartTests
     Private Const DATA As String = "ECONAVI_DATA2.bin"
     Private Const DATA_SIZE As Integer = basResource.DATA2_FILE_SIZE
 
-    ' Runs action; each modal window shown meanwhile is noted as "title: text", handed to look,
-    ' and answered with the button captioned press (closed when it has none).
-    Friend Shared Function Pressing(ByVal action As Action, ByVal press As String, Optional ByVal look As Action(Of Form) = Nothing) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToArray()
-                    seen.Add(f.Text & ": " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
-                    If look IsNot Nothing Then look(f)
-                    Dim btn As Button = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text = press)
-                    If btn IsNot Nothing Then btn.PerformClick() Else f.Close()
-                Next
-            End Sub
-        timer.Start()
-        Try
-            action()
-        Finally
-            timer.Dispose()
-        End Try
-        Return seen
-    End Function
-
     Private Shared Function NewFolder() As String
         Dim strDir As String = Path.Combine(Path.GetTempPath(), "start-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(strDir)
@@ -57,12 +34,12 @@ Public Class StartTests
         Dim frm As New frmStart
         Try
             frm.Show()
-            Dim seen As List(Of String) = Pressing(Sub() frm.btnNew.PerformClick(), "No")
+            Dim seen As List(Of String) = Answering(Sub() frm.btnNew.PerformClick(), press:="No")
             Assert.Equal({"確認: 電力データの保存用ファイルを新規作成します。" & vbCrLf & "よろしいですか？"}, seen.ToArray())
             Assert.True(frm.Visible)
             Assert.False(File.Exists(Path.Combine(strHome, "ECONONAVIT2", DATA)))
 
-            seen = Pressing(Sub() frm.btnNew.PerformClick(), "Yes")
+            seen = Answering(Sub() frm.btnNew.PerformClick(), press:="Yes")
             Assert.Contains(Ui.Res(10001) & ": ", seen)
             Assert.False(frm.Visible)
             Assert.Equal(DATA_SIZE, New FileInfo(Path.Combine(strHome, "ECONONAVIT2", DATA)).Length)
@@ -126,10 +103,10 @@ Public Class StartTests
             Dim driver As Process = Process.Start(New ProcessStartInfo("sh", "-c ""for i in $(seq 100); do W=$(xdotool search --onlyvisible --class zenity | head -1); [ -n \""$W\"" ] && break; sleep 0.2; done; sleep 1; " &
                 "xdotool mousemove --window $W 57 59 click 1; sleep 0.8; xdotool key ctrl+l; sleep 0.3; xdotool type --delay 20 Old; sleep 1.5; " &
                 "eval $(xdotool getwindowgeometry --shell $W); xdotool mousemove --window $W $((WIDTH-50)) $((HEIGHT-24)) click 1""") With {.UseShellExecute = False})
-            seen = Pressing(Sub()
+            seen = Answering(Sub()
                                 frm.btnSearch.PerformClick()
                                 Ui.Await(Function() Not frm.Visible, 10000)
-                            End Sub, "OK", Sub(f) If TypeOf f Is frmElectric Then strDots = frm.lblDisp.Text)
+                            End Sub, Sub(f) If TypeOf f Is frmElectric Then strDots = frm.lblDisp.Text, "OK")
             driver.WaitForExit()
             Assert.StartsWith("1 Files found in 3 Directories" & vbCrLf & strOld & "/" & DATA, strDots)
             Assert.EndsWith("．．．", strDots)
@@ -158,7 +135,7 @@ Public Class StartTests
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", strHome)
         Dim frm As New frmStart
         Try
-            Dim seen As List(Of String) = Pressing(Sub() frm.Show(), "OK")
+            Dim seen As List(Of String) = Answering(Sub() frm.Show(), press:="OK")
             Assert.Contains(Ui.Res(10001) & ": ", seen)
             Assert.Equal(DATA_SIZE, New FileInfo(Path.Combine(strHome, "ECONONAVIT2", DATA)).Length)
             Assert.True(File.Exists(Path.Combine(strHome, "ECONONAVIT2", "Setup.ini")))

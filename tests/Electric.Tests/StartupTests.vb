@@ -1,35 +1,22 @@
 Public Class StartupTests
 
-    ' Closes every open window but the given one (the message boxes the start shows) from a
-    ' timer on the UI thread, so a test does not block on them.
-    Friend Shared Function CloseOthersLater(ByVal frmKeep As Form) As Timer
-        Dim tmrClose As New Timer With {.Interval = 300}
-        AddHandler tmrClose.Tick, Sub()
-                                      For Each frm As Form In Application.OpenForms.Cast(Of Form).ToArray()
-                                          If frm IsNot frmKeep Then frm.Close()
-                                      Next
-                                  End Sub
-        tmrClose.Start()
-        Return tmrClose
-    End Function
-
-    ' The main window's first start makes the data folder and the 11,255,356-byte data file
-    ' in the app-data folder that SHGetFolderPath names.
+    ' A start that finds the data file in the app-data folder skips the start screen and opens
+    ' the main window on it.
     <Fact>
-    Public Sub FirstStart_CreatesDataFileInAppDataFolder()
+    Public Sub SecondStart_SkipsStartScreenAndOpensMainWindow()
         Dim strHome As String = Path.Combine(Path.GetTempPath(), "start_" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(Path.Combine(strHome, "ECONONAVIT2"))
+        File.WriteAllBytes(Path.Combine(strHome, "ECONONAVIT2", "ECONAVI_DATA2.bin"), New Byte(basResource.DATA2_FILE_SIZE - 1) {})
         Environment.SetEnvironmentVariable("XDG_DATA_HOME", strHome)
-        Dim frm As New frmElectric
-        Dim tmrClose As Timer = CloseOthersLater(frm)
+        Dim frm As New frmStart
+        Dim strDataPath As String = Nothing
         Try
-            frm.Show()
-            Dim strFile As String = Path.Combine(strHome, "ECONONAVIT2", "ECONAVI_DATA2.bin")
-            Assert.Equal(strHome & "\ECONONAVIT2", frm.m_AppDataPath)
-            Assert.Equal(CLng(basResource.DATA2_FILE_SIZE), New FileInfo(strFile).Length)
+            Answering(Sub() frm.Show(), look:=Sub(f) If TypeOf f Is frmElectric Then strDataPath = CType(f, frmElectric).m_AppDataPath)
+            Assert.Equal(strHome & "\ECONONAVIT2", strDataPath)
         Finally
-            tmrClose.Dispose()
             frm.Dispose()
             Environment.SetEnvironmentVariable("XDG_DATA_HOME", Nothing)
+            Directory.Delete(strHome, True)
         End Try
     End Sub
 
