@@ -210,35 +210,15 @@ L0:
 	'''' </summary>
 	'''' <returns>0 : ACK、ERR_GENERAL : NAK・SUM異常、ERR_CRITICAL : ポート断・タイムアウト・停止</returns>
 	Public Function RecvReplyCmd(ByRef lngSelCommand As Integer) As Integer
-		Dim bytBuffer() As Byte
-		Dim bytRecv(3) As Byte
-		Dim intRet As Integer
-		Dim intCount As Integer
-		Dim i As Integer
-
-		Do
-			If RecvReplyStop() = True Then
-				RecvReplyCmd = ERR_CRITICAL
-				Exit Function
-			End If
-			intRet = ReadBClose(bytBuffer, 4 - intCount)
-			If intRet < 0 Then
-				RecvReplyCmd = RecvReplyTimeOut()
-				Exit Function
-			End If
-			For i = 0 To intRet - 1
-				bytRecv(intCount + i) = bytBuffer(i)
-			Next
-			intCount = intCount + intRet
-		Loop While intCount < 4
-
-		RecvReplyCmd = RecvAckCheck(bytRecv)
-		If RecvReplyCmd = NO_ERROR Then
-			RecvReplyCmd = CheckSum(CStr(bytRecv(3)), bytRecv)
-		End If
+		RecvReplyCmd = RecvReply(False)
 	End Function
 
 	Public Function RecvReplyCmdRetry(ByRef lngSelCommand As Integer) As Integer
+		RecvReplyCmdRetry = RecvReply(True)
+	End Function
+
+	'応答の4バイトがそろうまで ReadBRetry (blnRetry) または ReadBClose で読む
+	Private Function RecvReply(ByVal blnRetry As Boolean) As Integer
 		Dim bytBuffer() As Byte
 		Dim bytRecv(3) As Byte
 		Dim intRet As Integer
@@ -247,12 +227,16 @@ L0:
 
 		Do
 			If RecvReplyStop() = True Then
-				RecvReplyCmdRetry = ERR_CRITICAL
+				RecvReply = ERR_CRITICAL
 				Exit Function
 			End If
-			intRet = ReadBRetry(bytBuffer, 4 - intCount)
+			If blnRetry Then
+				intRet = ReadBRetry(bytBuffer, 4 - intCount)
+			Else
+				intRet = ReadBClose(bytBuffer, 4 - intCount)
+			End If
 			If intRet <= 0 Then
-				RecvReplyCmdRetry = RecvReplyTimeOut()
+				RecvReply = RecvReplyTimeOut()
 				Exit Function
 			End If
 			For i = 0 To intRet - 1
@@ -261,9 +245,9 @@ L0:
 			intCount = intCount + intRet
 		Loop While intCount < 4
 
-		RecvReplyCmdRetry = RecvAckCheck(bytRecv)
-		If RecvReplyCmdRetry = NO_ERROR Then
-			RecvReplyCmdRetry = CheckSum(CStr(bytRecv(3)), bytRecv)
+		RecvReply = RecvAckCheck(bytRecv)
+		If RecvReply = NO_ERROR Then
+			RecvReply = CheckSum(CStr(bytRecv(3)), bytRecv)
 		End If
 	End Function
 

@@ -46,9 +46,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
         Public Event SelectedIndexChanged As EventHandler
         Public Event CheckedChanged As EventHandler
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal Container As IContainer)
             Container.Add(Me)
         End Sub
@@ -97,8 +94,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Class ButtonArray
         Inherits BaseControlArray(Of Button)
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
@@ -106,8 +101,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Class ComboBoxArray
         Inherits BaseControlArray(Of ComboBox)
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
@@ -115,8 +108,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Class LabelArray
         Inherits BaseControlArray(Of Label)
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
@@ -124,8 +115,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Class RadioButtonArray
         Inherits BaseControlArray(Of RadioButton)
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
@@ -133,8 +122,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
     Public Class OpenFileDialogArray
         Inherits BaseControlArray(Of OpenFileDialog)
-        Public Sub New()
-        End Sub
         Public Sub New(ByVal Container As IContainer)
             MyBase.New(Container)
         End Sub
