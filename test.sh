@@ -17,7 +17,7 @@ fi
 
 # The machine's printer: CUPS with cups-pdf, pages land in ~/PDF.
 if ! lpstat -d 2>/dev/null | grep -q PDF; then
-  for _ in $(seq 40); do lpstat -r >/dev/null 2>&1 && break; pgrep -x cupsd >/dev/null || cupsd; sleep 0.5; done
+  for _ in $(seq 40); do lpstat -r 2>/dev/null | grep -q "is running" && break; pgrep -x cupsd >/dev/null || cupsd; sleep 0.5; done
   lpadmin -p PDF -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd -E
   lpadmin -d PDF
 fi
