@@ -240,8 +240,7 @@ Module basUtil
             .lblPercentage.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)
 
             ' When the port is not already open, this display routine tries to open it. The label
-            ' turns green only if that succeeds; otherwise it takes the system button-face colour
-            ' from the OLE value &H8000000F.
+            ' turns green only if that succeeds; otherwise it takes the system button-face colour.
             If GetOpened() = True Then
                 .lblTranceSignal.BackColor = System.Drawing.ColorTranslator.FromOle(&HFF00)
             Else

@@ -40,6 +40,7 @@ Friend Class frmPicture
 		On Error GoTo L0
 		Dim strFileName As String
 		Dim grhPreview As System.Drawing.Graphics
+		Dim bmpPreview As System.Drawing.Bitmap
 
 		With dlgFileOpen
 			.Filter = My.Resources.ResourceManager.GetString("str" & ID_PICTURE_FILE_TYPE) & "|*." & My.Resources.ResourceManager.GetString("str" & ID_FILE_EXTENSION_JPG) & ";*." & My.Resources.ResourceManager.GetString("str" & ID_FILE_EXTENSION_BMP) & ";*." & My.Resources.ResourceManager.GetString("str" & ID_FILE_EXTENSION_GIF)
@@ -54,16 +55,20 @@ Friend Class frmPicture
 		End If
 
 		'背景の上に320×240に収めて描く
-		picPreview.Image = New System.Drawing.Bitmap(PICTURE_WIDTH, PICTURE_HEIGHT, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
-		grhPreview = System.Drawing.Graphics.FromImage(picPreview.Image)
+		bmpPreview = New System.Drawing.Bitmap(PICTURE_WIDTH, PICTURE_HEIGHT, System.Drawing.Imaging.PixelFormat.Format24bppRgb)
+		grhPreview = System.Drawing.Graphics.FromImage(bmpPreview)
 		If m_clsBitmap.ReSize(strFileName, grhPreview) <> 0 Then
+			grhPreview.Dispose()
 			MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_CREATE_PICTURE), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
+			Exit Sub
 		End If
 		grhPreview.Dispose()
+		picPreview.Image = bmpPreview
 		picPreview.Refresh()
 		lblFileName.Text = System.IO.Path.GetFileName(strFileName)
 		Exit Sub
 L0:
+		If grhPreview Is Nothing = False Then grhPreview.Dispose()
 		MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_FILE_READ), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 	End Sub
 
@@ -204,11 +209,10 @@ L0:
 		End If
 	End Sub
 
-	''********************************************************************************
-	'''' <summary>
-	''''   制御盤の応答 [コマンド, 01, ACK/NAK, SUM] の受信
-	'''' </summary>
-	'''' <returns>0 : ACK、ERR_GENERAL : NAK・SUM異常、ERR_CRITICAL : ポート断・タイムアウト・停止</returns>
+	''' <summary>
+	''' 制御盤の応答 [コマンド, 01, ACK/NAK, SUM] の受信
+	''' </summary>
+	''' <returns>0 : ACK、ERR_GENERAL : NAK・SUM異常、ERR_CRITICAL : ポート断・タイムアウト・停止</returns>
 	Public Function RecvReplyCmd(ByRef lngSelCommand As Integer) As Integer
 		RecvReplyCmd = RecvReply(False)
 	End Function

@@ -1365,8 +1365,7 @@ NoLoad_Err:
 			frmElectric_temp.lblTranceSignal(2).BackColor = System.Drawing.ColorTranslator.FromOle(&HFF00)
 		Else
 			If (basTrance.PortOpen = False) Then
-				' An OLE colour with the high bit set names a system colour; &H8000000F is the
-				' button face colour.
+				' SystemColors.Control is the button face colour.
 				frmElectric_temp.lblTranceSignal(0).BackColor = System.Drawing.SystemColors.Control
 				frmElectric_temp.lblTranceSignal(1).BackColor = System.Drawing.SystemColors.Control
 				frmElectric_temp.lblTranceSignal(2).BackColor = System.Drawing.SystemColors.Control

@@ -176,8 +176,8 @@ ErrorHandler:
             ' From here on, CurrentX, CurrentY and the PaintPicture sizes are in points.
             .ScaleMode = Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.ScaleModeConstants.vbPoints
             
-            ' Each picture passes through the clipboard, and the clipboard is cleared before and
-            ' after, so anything the user had copied is lost when printing.
+            ' Each picture is put on the clipboard, which is cleared before and after, so anything
+            ' the user had copied is lost when printing; what is printed comes from the picture box.
             My.Computer.Clipboard.Clear()
             '各報告をペイント
             My.Computer.Clipboard.SetImage(frmElectric.picBackValue.Image)

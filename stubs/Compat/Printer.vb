@@ -14,7 +14,6 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
         vbTwips = 1
         vbPoints = 2
         vbPixels = 3
-        vbInches = 5
     End Enum
 
     Public Class Printer
@@ -51,7 +50,6 @@ Namespace Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6
                 Select Case m_ScaleMode
                     Case ScaleModeConstants.vbPoints : Return 1
                     Case ScaleModeConstants.vbPixels : Return 0.75
-                    Case ScaleModeConstants.vbInches : Return 72
                     Case Else : Return 0.05
                 End Select
             End Get

@@ -44,7 +44,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Public Event Click As EventHandler
         Public Event SelectedIndexChanged As EventHandler
-        Public Event CheckedChanged As EventHandler
 
         Public Sub New(ByVal Container As IContainer)
             Container.Add(Me)
@@ -62,8 +61,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
             If c IsNot Nothing Then AddHandler c.Click, AddressOf OnClick
             Dim cb As ComboBox = TryCast(o, ComboBox)
             If cb IsNot Nothing Then AddHandler cb.SelectedIndexChanged, AddressOf OnSelectedIndexChanged
-            Dim rb As RadioButton = TryCast(o, RadioButton)
-            If rb IsNot Nothing Then AddHandler rb.CheckedChanged, AddressOf OnCheckedChanged
         End Sub
 
         Public Function GetIndex(ByVal o As T) As Short
@@ -79,10 +76,6 @@ Namespace Microsoft.VisualBasic.Compatibility.VB6
 
         Private Sub OnSelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
             RaiseEvent SelectedIndexChanged(sender, e)
-        End Sub
-
-        Private Sub OnCheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
-            RaiseEvent CheckedChanged(sender, e)
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit

@@ -1,13 +1,12 @@
 ' Stand-in for the product's control panel (制御盤), the USB serial device that 電力管理ソフト
 ' (002_part) and 壁紙書き換えソフト (001_part) talk to.
 '
-' Start:  mono Device.exe [--port COM3] [--workdir DIR] [--records FILE] [--wallpapers DIR]
+' Start:  mono Device.exe [--port COM3] [--workdir DIR] [--records FILE]
 '         (or stubs/device.sh with the same options)
 '   --port        the port name the device registers (default COM3)
 '   --workdir     the program's working folder, where the port appears as the link DIR/COM3
 '                 (default: the current folder)
 '   --records     the records file the device memory is built from (default: no records)
-'   --wallpapers  where received wallpapers are written (default: the working folder)
 ' When started it plugs in: socat makes a pseudo-terminal pair, one end linked as DIR/COM3, and
 ' the USB keys the programs' basRegistry.vb read are written in Mono's registry (HKLM\SYSTEM\
 ' CurrentControlSet\Enum\USB\VID_0482&PID_0500\COM3\Device Parameters, PortName = COM3, and
@@ -69,14 +68,13 @@ Module Device
                 Case "--port" : port = value
                 Case "--workdir" : workDir = value
                 Case "--records" : records = value
-                Case "--wallpapers" : m_WallDir = value
                 Case Else
-                    Console.Error.WriteLine("usage: Device.exe [--port COM3] [--workdir DIR] [--records FILE] [--wallpapers DIR]")
+                    Console.Error.WriteLine("usage: Device.exe [--port COM3] [--workdir DIR] [--records FILE]")
                     Return 2
             End Select
         Next
         workDir = Path.GetFullPath(workDir)
-        m_WallDir = Path.GetFullPath(If(m_WallDir, workDir))
+        m_WallDir = workDir
         m_Memory = BuildMemory(records, DateTime.Now)
 
         Dim signals() As Mono.Unix.UnixSignal = {New Mono.Unix.UnixSignal(Mono.Unix.Native.Signum.SIGTERM), New Mono.Unix.UnixSignal(Mono.Unix.Native.Signum.SIGINT)}

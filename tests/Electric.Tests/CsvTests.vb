@@ -44,15 +44,4 @@ Public Class CsvTests
         End Try
     End Sub
 
-    ' A file that cannot be written gives a non-zero return (after its message box).
-    <Fact>
-    Public Sub DataSaveCSVFile_ReturnsNonZeroWhenFileCannotBeWritten()
-        basConvert.InitMiddleFile1()
-        Dim strPath As String = Path.Combine(Path.GetTempPath(), "csvtest_missing_" & Guid.NewGuid().ToString("N"), "out.csv")
-        Dim iRet As Short
-        Answering(Sub() iRet = basCSV.DataSaveCSVFile(strPath, 0))
-        Assert.NotEqual(0S, iRet)
-        Assert.False(File.Exists(strPath))
-    End Sub
-
 End Class

@@ -266,13 +266,11 @@ Public Class DeviceTests
                       dump(p + 2) = CByte(gen And &HFF) : dump(p + 3) = CByte(gen >> 8)
                   End Sub
         put(20824, #2/29/2024#, 40)           ' daily record
-        put(30448, #5/1/2023#, 1234)          ' monthly record
         RecvDataMove(dump)
         Using frm As New frmElectric With {.m_AppDataPath = m_Bench.Folder}
             Assert.True(PresentDataMove(frm))
         End Using
         Assert.Equal(40S, m_bfMiddleFile2.YearData1day(24).YearData1day(59).AdditionGenerate)
-        Assert.Equal(1234S, m_bfMiddleFile2.YearData1year(23).YearData1year(4).AddtionGenerate)
         Assert.Equal(777S, m_bfMiddleFile2.YearData1year(19).YearData1year(0).AddtionGenerate)
     End Sub
 

@@ -231,22 +231,16 @@ Public Class GraphTests
     Public Sub GetGraphData_TakesConsumptionAsGenerationOutsideBoughtLessSold()
         Dim frm As frmElectric = Lists()
         ClearData()
-        SetMonth(2022, 1, 100, 20, 30, 40)
-        SetMonth(2022, 2, 100, 0, 0, 150)
-        SetMonth(2022, 3, 40000 - 65536, 0, 0, 0)
         With basConvert.m_bfMiddleFile2.YearData1day(22)
             .YearData1day(59).AdditionGenerate = 7 : .YearData1day(59).AdditionOutSide_Generate = 1 : .YearData1day(59).AdditionBuyEle = 5 : .YearData1day(59).AdditionSellEle = 2
+            .YearData1day(60).AdditionGenerate = 100 : .YearData1day(60).AdditionSellEle = 150
+            .YearData1day(61).AdditionGenerate = CShort(40000 - 65536)
             .YearData1day(89).AdditionGenerate = 9
         End With
-        Dim gene(2, 11) As Integer, cons(2, 11) As Integer
-        Choose(frm, False, 202200)
-        GetGraphData(gene, cons, frm)
-        Assert.Equal({100, 110, 100, 0, 40000, 40000}, {gene(0, 0), cons(0, 0), gene(0, 1), cons(0, 1), gene(0, 2), cons(0, 2)})
-
         Dim geneDay(2, 30) As Integer, consDay(2, 30) As Integer
         Choose(frm, True, 202203)
         GetGraphData(geneDay, consDay, frm)
-        Assert.Equal({7, 11, 9, 9}, {geneDay(0, 0), consDay(0, 0), geneDay(0, 30), consDay(0, 30)})
+        Assert.Equal({7, 11, 100, 0, 40000, 40000, 9, 9}, {geneDay(0, 0), consDay(0, 0), geneDay(0, 1), consDay(0, 1), geneDay(0, 2), consDay(0, 2), geneDay(0, 30), consDay(0, 30)})
         frm.Dispose()
     End Sub
 

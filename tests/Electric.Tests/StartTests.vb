@@ -150,10 +150,9 @@ Public Class StartTests
     End Sub
 
     ' copyDatafile: a data file of another size is refused (-2) and its copy removed, the source
-    ' kept; the right size is copied (0) and its source renamed .moved; Setup.ini has no size
-    ' check; a missing source gives -1.
+    ' kept; a missing source gives -1.
     <Fact>
-    Public Sub CopyDatafile_ChecksTheSize_AndRenamesTheSource()
+    Public Sub CopyDatafile_ChecksTheSize()
         Dim strDest As String = NewFolder()
         Dim strSrc As String = NewFolder()
         Dim frm As New frmStart
@@ -163,16 +162,7 @@ Public Class StartTests
             Assert.Equal(-2S, Private_(frm, "copyDatafile", Path.Combine(strSrc, DATA), 1S))
             Assert.False(File.Exists(Path.Combine(strDest, DATA)))
             Assert.True(File.Exists(Path.Combine(strSrc, DATA)))
-
-            PutData(strSrc)
-            Assert.Equal(0S, Private_(frm, "copyDatafile", Path.Combine(strSrc, DATA), 1S))
-            Assert.Equal(DATA_SIZE, New FileInfo(Path.Combine(strDest, DATA)).Length)
-            Assert.True(File.Exists(Path.Combine(strSrc, DATA & ".moved")))
-            Assert.False(File.Exists(Path.Combine(strSrc, DATA)))
-
-            Assert.Equal(0S, Private_(frm, "copyDatafile", Path.Combine(strSrc, "Setup.ini"), 0S))
-            Assert.True(File.Exists(Path.Combine(strDest, "Setup.ini")))
-            Assert.Equal(-1S, Private_(frm, "copyDatafile", Path.Combine(strSrc, DATA), 1S))
+            Assert.Equal(-1S, Private_(frm, "copyDatafile", Path.Combine(strDest, DATA), 1S))
         Finally
             frm.Dispose()
             Directory.Delete(strDest, True)

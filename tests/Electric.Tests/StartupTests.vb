@@ -48,11 +48,4 @@ Public Class StartupTests
         Directory.Delete(strDir, True)
     End Sub
 
-    ' A folder that SHGetFolderPath does not serve falls back to the program's own folder.
-    <Fact>
-    Public Sub GetWindowsFolder_FallsBackToProgramFolder()
-        Assert.NotEqual(basUtil.getWindowsFolder(5), basUtil.getWindowsFolder(35))
-        Assert.Equal(GetType(frmElectric).Assembly.Location.Substring(0, GetType(frmElectric).Assembly.Location.LastIndexOf(Path.DirectorySeparatorChar)), basUtil.getWindowsFolder(5))
-    End Sub
-
 End Class

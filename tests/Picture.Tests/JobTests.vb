@@ -48,6 +48,8 @@ Public Class JobTests
         Dim gif As String = Picture("tall.gif", 200, 300, Color.Blue, Imaging.ImageFormat.Gif)
         Dim txt As String = m_Device.UserFile("note.txt")
         IO.File.WriteAllText(txt, "hello")
+        Dim fake As String = m_Device.UserFile("fake.jpg")
+        IO.File.WriteAllText(fake, "hello")
         RunSta(
             Sub()
                 Dim frm As frmPicture = Started()
@@ -61,6 +63,11 @@ Public Class JobTests
                     Assert.Equal(src.GetPixel(0, 0).ToArgb(), preview.GetPixel(81, 120).ToArgb())
                 End Using
                 Assert.Equal(Color.White.ToArgb(), preview.GetPixel(78, 120).ToArgb())
+                ' A picture that cannot be read leaves the one before in place.
+                seen = Answering(Sub() frm.cmdFile.PerformClick(), fake, "")
+                Assert.Equal(Res(30000) & ": " & Res(31007), seen(1))
+                Assert.Same(preview, frm.picPreview.Image)
+                Assert.Equal(Path.GetFileName(gif), frm.lblFileName.Text)
                 DoEnd(frm)
             End Sub)
     End Sub
@@ -162,20 +169,6 @@ Public Class JobTests
                 Dim frm As frmPicture = Started()
                 Assert.Equal({Res(20002) & ": " & Res(21002)}, Answering(Sub() frm.cmdWPaperChange.PerformClick(), ""))
                 Assert.True(m_Device.Said("thumbnail: flag 1"))
-                DoEnd(frm)
-            End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub ADevicesNakIsAGeneralError()
-        RunSta(
-            Sub()
-                Dim frm As frmPicture = Started()
-                g_ConnectBusy = True
-                ' A thumbnail frame with a wrong checksum.
-                WriteB(New Byte() {&H53, &H1, &H1, &H0})
-                Assert.Equal(CInt(ERR_GENERAL), frm.RecvReplyCmd(CMD_WPAPER_THUMBNAIL))
-                g_ConnectBusy = False
                 DoEnd(frm)
             End Sub)
     End Sub

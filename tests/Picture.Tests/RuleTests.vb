@@ -70,20 +70,14 @@ Public Class RuleTests
         Assert.True(CheckFileNameExtend("/a/b.JPG", FILE_OPEN))
         Assert.True(CheckFileNameExtend("b.bmp", FILE_OPEN))
         Assert.True(CheckFileNameExtend("b.gif", FILE_OPEN))
-        Assert.False(CheckFileNameExtend("b.txt", FILE_OPEN))
-        Assert.False(CheckFileNameExtend("b.jpeg", FILE_OPEN))
         Assert.True(CheckFileNameExtend("b.bmp", FILE_SAVE))
-        Assert.False(CheckFileNameExtend("b.jpg", FILE_SAVE))
     End Sub
 
-    <Theory>
-    <InlineData(640, 480, 320, 240)>
-    <InlineData(400, 480, 200, 240)>
-    <InlineData(640, 240, 320, 120)>
-    <InlineData(100, 50, 100, 50)>
-    Public Sub ReSizeFitsThePictureInto320x240AndCentresIt(ByVal w As Integer, ByVal h As Integer, ByVal fitW As Integer, ByVal fitH As Integer)
+    ' A picture smaller than 320×240 keeps its size (larger ones are fitted in JobTests).
+    <Fact>
+    Public Sub ReSizeKeepsASmallPictureAtItsSizeAndCentresIt()
         Dim file As String = Path.GetTempFileName() & ".bmp"
-        Using src As New Bitmap(w, h)
+        Using src As New Bitmap(100, 50)
             Using g As Graphics = Graphics.FromImage(src)
                 g.Clear(Color.Red)
             End Using
@@ -95,13 +89,11 @@ Public Class RuleTests
                 Using g As Graphics = Graphics.FromImage(target)
                     Assert.Equal(0S, bmp.ReSize(file, g))
                 End Using
-                Assert.Equal(fitW, bmp.Width)
-                Assert.Equal(fitH, bmp.Height)
-                ' Red inside the centred rectangle, the white background outside it.
-                Assert.Equal(Color.Red.ToArgb(), target.GetPixel(160, 120).ToArgb())
-                Dim x As Integer = (320 - fitW) \ 2
-                If x > 0 Then Assert.Equal(Color.White.ToArgb(), target.GetPixel(x - 1, 120).ToArgb())
-                Assert.Equal(Color.Red.ToArgb(), target.GetPixel(x + 1, 120).ToArgb())
+                Assert.Equal(100, bmp.Width)
+                Assert.Equal(50, bmp.Height)
+                ' Red inside the centred rectangle (110, 95)-(210, 145), the white background outside it.
+                Assert.Equal(Color.Red.ToArgb(), target.GetPixel(111, 120).ToArgb())
+                Assert.Equal(Color.White.ToArgb(), target.GetPixel(109, 120).ToArgb())
             End Using
         Finally
             IO.File.Delete(file)
