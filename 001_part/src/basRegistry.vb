@@ -307,6 +307,7 @@ Module basRegistry
         Dim cnt As Integer
 
         Dim _key As RegistryKey = Registry.LocalMachine.OpenSubKey("HARDWARE\DEVICEMAP\SERIALCOMM")
+        If _key Is Nothing Then Return 0
         If _key.ValueCount = 0 Then
         Else
             Dim strValueNames() As String = _key.GetValueNames()

@@ -328,7 +328,7 @@ LABEL_SET_SEND:
         Dim lngCal As Integer   '全データの合計値
 
         lngCal = &HFFFF%
-        lngCal = CShort(lngSum Xor lngCal) + 1
+        lngCal = (lngSum Xor lngCal) + 1
         SetSumSendCmd = Right(Hex(lngCal), SUM_SIZE * 2)
     End Function
 
@@ -408,8 +408,8 @@ LABEL_SET_SEND:
         lngCal = CShort(lngSum Xor lngCal) + 1
 
         ' strSum goes through CInt, so it must be numeric text. The match is made on upper-case
-        ' hex text, not on numbers.
-        If Right(Hex(lngCal), SUM_SIZE * 2) = Hex(CInt(strSum)) Then
+        ' hex text, not on numbers, both sides two digits: a sum byte of 10 is "0A".
+        If Right(Hex(lngCal), SUM_SIZE * 2) = Right("0" & Hex(CInt(strSum)), SUM_SIZE * 2) Then
             'データ正常
             CheckSum = NO_ERROR
         Else
@@ -452,6 +452,8 @@ LABEL_SET_SEND:
             'コマンド送信
             If lngSelCommand = CMD_WPAPER_THUMBNAIL Then
                 ReDim byteCmd(3)
+            ElseIf lngSelCommand = MCMD_MONITOR Then
+                ReDim byteCmd(2)
             End If
             .m_lngSendMaxRecord = SetSendCmd(lngSelCommand, .m_lngSendRecordNum, byteCmd, frmPic)
             'シリアルポート0への出力
@@ -523,6 +525,8 @@ LABEL_SEND:
             'コマンド送信
             If lngSelCommand = CMD_WPAPER_THUMBNAIL Then
                 ReDim byteCmd(3)
+            ElseIf lngSelCommand = MCMD_MONITOR Then
+                ReDim byteCmd(2)
             End If
             .m_lngSendMaxRecord = SetSendCmd(lngSelCommand, .m_lngSendRecordNum, byteCmd, frmPic)
             'シリアルポート0への出力

@@ -362,6 +362,8 @@ FunctionError:
 FunctionError:
         lngErr = Err.Number
         strErr = Err.Description
+        If Bmp_Front Is Nothing = False Then Bmp_Front.Dispose()
+        If Bmp_End Is Nothing = False Then Bmp_End.Dispose()
         Err.Raise(lngErr, "ReSize", strErr)
     End Function
 

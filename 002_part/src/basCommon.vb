@@ -60,7 +60,7 @@ Module basCommon
 		Dim lpfnPrintHook As IntPtr
 		Dim lpfnSetupHook As IntPtr
 		<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> Public lpPrintTemplateName As String
-		<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPTStr)> Public lpSetupTemplateName As String
+		<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> Public lpSetupTemplateName As String
 		Dim hPrintTemplate As IntPtr
 		Dim hSetupTemplate As IntPtr
 	End Structure

@@ -32,7 +32,7 @@ Partial Module basConvert
 		Dim strBin As String
 		Dim nData As Short
 		Dim bytTempData1 As Byte
-		Dim nTempData01 As Short
+		Dim nTempData01 As Integer
 		Dim bytBit_4 As Byte
 		Dim bytDayCountof100 As Byte
 		Dim nTempData02 As Integer
@@ -406,7 +406,7 @@ Partial Module basConvert
 						If Len(strTemp1) <> 2 Then
 							strTemp1 = "0" & strTemp1
 						End If
-						nTempData01 = CType("&H" & Hex(bytInput(nForCount)) & strTemp1, Short)
+						nTempData01 = CType("&H" & Hex(bytInput(nForCount)) & strTemp1, Integer)
 						nTempData03 = &HFFFF
 						
 						
@@ -677,7 +677,7 @@ Partial Module basConvert
 						If Len(strTemp) <> 2 Then
 							strTemp = "0" & strTemp
 						End If
-						nTempData01 = CType("&H" & Hex(bytInput(nYear + (2 * sinc))) & strTemp, Short)
+						nTempData01 = CType("&H" & Hex(bytInput(nYear + (2 * sinc))) & strTemp, Integer)
 						nTempData03 = &HFFFF
 						
 						
@@ -847,7 +847,7 @@ Partial Module basConvert
 		nDayCountOf100 = 0
 		bytTemp6 = 0
 		For sinc = 0 To nMonth - 1
-			If (CType(Hex(bytInput(nYear + (3 * nDayCountOf100))), Byte) + 5 > CType(Hex(bytInput(nYear + (3 * sinc))), Byte) + 5) And (CType(Hex(bytInput(nYear + (3 * nDayCountOf100) + 1)), Byte) > CType(Hex(bytInput(nYear + (3 * nDayCountOf100) + 1)), Byte)) Then
+			If (CType(Hex(bytInput(nYear + (3 * nDayCountOf100))), Byte) + 5 > CType(Hex(bytInput(nYear + (3 * sinc))), Byte) + 5) And (CType(Hex(bytInput(nYear + (3 * nDayCountOf100) + 1)), Byte) > CType(Hex(bytInput(nYear + (3 * sinc) + 1)), Byte)) Then
 				nDayCountOf100 = CByte(sinc)
 			End If
 		Next sinc
@@ -973,7 +973,7 @@ Partial Module basConvert
 						If Len(strTemp) <> 2 Then
 							strTemp = "0" & strTemp
 						End If
-						nTempData01 = CType("&H" & Hex(bytInput(nYear + (2 * sinc))) & strTemp, Short)
+						nTempData01 = CType("&H" & Hex(bytInput(nYear + (2 * sinc))) & strTemp, Integer)
 						nTempData03 = &HFFFF
 						
 						

@@ -332,8 +332,8 @@ Partial Module basConvert
         'ＤＨＣＰサーバー利用フラグ　250406 追加
         m_bfMiddleFile1.LatestSetting.InternetSetting.DHCPServer_Flag = CStr("&H" & Hex(bytInput(532)))
 
-        ' The IP address, subnet mask, gateway and DNS server each take four consecutive bytes:
-        ' 533-536, 537-540, 541-544 and 545-548.
+        ' The IP address, subnet mask, gateway, DNS server and proxy server each take four
+        ' consecutive bytes: 533-536, 537-540, 541-544, 545-548 and 549-552.
         For intCount = 0 To 3
             'ＩＰアドレス
             m_bfMiddleFile1.LatestSetting.InternetSetting.IPAddress(intCount) = CStr("&H" & Hex(bytInput(533 + intCount)))
@@ -344,7 +344,7 @@ Partial Module basConvert
             'DNSサーバーアドレス
             m_bfMiddleFile1.LatestSetting.InternetSetting.DNSServer(intCount) = CStr("&H" & Hex(bytInput(545 + intCount)))
             'プロキシーサーバー　250406 追加
-            m_bfMiddleFile1.LatestSetting.InternetSetting.ProxyServer(intCount) = CStr("&H" & Hex(bytInput(550)))
+            m_bfMiddleFile1.LatestSetting.InternetSetting.ProxyServer(intCount) = CStr("&H" & Hex(bytInput(549 + intCount)))
         Next
         ''予備項目
         For intCount = 0 To 2
@@ -1398,8 +1398,8 @@ Partial Module basConvert
         m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(1) = CStr("&H" & Hex(bytInput(30444)))
         m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(2) = CStr("&H" & Hex(bytInput(30445)))
 
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.Reserve(0) = bytInput(30447)
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.Reserve(1) = bytInput(30446)
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.Reserve(0) = bytInput(30446)
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.Reserve(1) = bytInput(30447)
         ' 5年分
         ' 古いデータと新しいデータの仕分け
 

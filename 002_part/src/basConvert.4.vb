@@ -139,7 +139,7 @@ ErrorHandler:
         End If
         'データをすべてを16にする
         strConv = "&H" & strHex4 & strHex3 & strHex2 & strHex1
-        intReturn = CInt(strConv)
+        intReturn = CInt(Val(strConv))
 
         calcDword2Long = intReturn
     End Function

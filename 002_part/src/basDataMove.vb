@@ -93,7 +93,7 @@ Module basDataMove
         basConvert.m_bfMiddleFile2.LatestSetting.OperateState.GenerateAnniversary_Record = basConvert.m_bfMiddleFile1.LatestSetting.OperateState.GenerateAnniversary_Record
         basConvert.m_bfMiddleFile2.LatestSetting.OperateState.AdditionGenerateArrive_Record = basConvert.m_bfMiddleFile1.LatestSetting.OperateState.AdditionGenerateArrive_Record
         basConvert.m_bfMiddleFile2.LatestSetting.OperateState.ChildInitEndFlag = basConvert.m_bfMiddleFile1.LatestSetting.OperateState.ChildInitEndFlag
-        basConvert.m_bfMiddleFile2.LatestSetting.OperateState.Reserve = basConvert.m_bfMiddleFile2.LatestSetting.OperateState.Reserve
+        basConvert.m_bfMiddleFile2.LatestSetting.OperateState.Reserve = basConvert.m_bfMiddleFile1.LatestSetting.OperateState.Reserve
 
         '*** 校正値 ***
         basConvert.m_bfMiddleFile2.LatestSetting.CalibrationValue.TPanelAdjustment_1 = basConvert.m_bfMiddleFile1.LatestSetting.CalibrationValue.TPanelAdjustment_1
@@ -793,6 +793,7 @@ ErrorHandler:
         ' The terminal copy is made from the file written here, so this write must come before
         ' FileCopy.
         blErrFlag = FileSaveMiddle3(frmElectric, m_MiddleFilePass1)
+        If blErrFlag = False Then Return False
 
         '端末ファイル用中間ファイルにコピー
         m_MiddleFilePass2 = frmElectric.m_AppDataPath & frmElectric.m_rsMiddleFilePass.GetString("str" & 13003)
@@ -1908,6 +1909,7 @@ ErrorHandler:
 
             ' Index errors from a size mismatch between the arrays and the fixed offsets also end
             ' here, with the result still False.
+            If InStream IsNot Nothing Then InStream.Close()
             MsgBox("Write Error")
         End Try
 

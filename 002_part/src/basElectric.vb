@@ -455,6 +455,9 @@ ErrorHandler:
         ' The brushes live at module level, and ExplanatoryDraw paints its swatches with them, so
         ' this method has to run first. Index i is period i's generation colour and i + 3 is its
         ' consumption colour.
+        For i = 0 To 5
+            If m_SolidColor(i) IsNot Nothing Then m_SolidColor(i).Dispose()
+        Next
         m_SolidColor(0) = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 128, 255, 0))
         m_SolidColor(1) = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 60, 203, 44))
         m_SolidColor(2) = New System.Drawing.SolidBrush(System.Drawing.Color.FromArgb(255, 46, 141, 63))
@@ -524,9 +527,15 @@ ErrorHandler:
     
         PenBorderAdditionGene.Dispose()
         PenBorderTotal.Dispose()
+        FontLabel.Dispose()
+        BarGrGrp.Dispose()
 		
 		Exit Sub
 ErrorHandler: 
+        If PenBorderAdditionGene IsNot Nothing Then PenBorderAdditionGene.Dispose()
+        If PenBorderTotal IsNot Nothing Then PenBorderTotal.Dispose()
+        If FontLabel IsNot Nothing Then FontLabel.Dispose()
+        If BarGrGrp IsNot Nothing Then BarGrGrp.Dispose()
 		Err.Raise(Err.Number, "DrawGraph", Err.Description)
 	End Sub
 	
@@ -615,6 +624,8 @@ ErrorHandler:
         With BarGrGrp
             .DrawLine(PenBlack1, 0, CSng(y2 / 2), x2 - 1, CSng(y2 / 2))
         End With
+        PenBlack1.Dispose()
+        BarGrGrp.Dispose()
 
         Exit Sub
 ErrorHandler:

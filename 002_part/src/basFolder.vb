@@ -72,7 +72,7 @@ Module basFolder
     Private Declare Function SHGetPathFromIDList Lib "shell32" (ByVal pidl As Integer, ByVal pszPath As String) As Integer
     '// SendMessageStr()関数:文字列を第４引数にとるSendMessage'
     '// （[IN]/[OUT]パラメータを文字列へのアドレスとする場合に使うメソッド）'
-    Private Declare Function SendMessageStr Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As String) As Integer
+    Private Declare Function SendMessageStr Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
     '// SHFree()関数：SHGetMallocの戻り値オブジェクトのFreeメソッドのエイリアス'
     Private Declare Function SHFree Lib "shell32" Alias "#195" (ByVal pidl As Integer) As Integer
     '// GetDesktopWindow()関数:デスクトップウィンドウハンドルを返します。'
@@ -133,7 +133,7 @@ Module basFolder
         BROWSEINFO.pszDisplayName = Marshal.StringToCoTaskMemAnsi(strResult)
 
         '// タイトルは、vbNullCharで終端'
-        BROWSEINFO.lpszTitle = "探索するフォルダを選択してください。" & vbNullChar
+        BROWSEINFO.lpszTitle = strTitle & vbNullChar
 
         '// フォルダ選択ダイアログのオプション'
         BROWSEINFO.ulFlags = lngFlags
@@ -195,6 +195,7 @@ Module basFolder
 
         '// メモリーの開放'
         SHFree(lngPID)
+        Marshal.FreeCoTaskMem(BROWSEINFO.pszDisplayName)
         ' lParam stays IntPtr.Zero unless a starting folder was allocated, so this frees only what
         ' was allocated.
         If BROWSEINFO.lParam <> IntPtr.Zero Then

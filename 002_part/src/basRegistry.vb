@@ -363,14 +363,15 @@ Get_Port_Exit:
 
     ''' <summary>
     ''' Fills the array with every value name under SERIALCOMM and returns how many there are.
-    ''' With no values it returns 0 and leaves the array as passed. Exceptions are not caught
-    ''' here and reach the caller.
+    ''' With no key or no values it returns 0 and leaves the array as passed. Exceptions are not
+    ''' caught here and reach the caller.
     ''' </summary>
     Private Function myEnumValueName(ByRef strlpEnumValueName() As String) As Integer
         Dim Counter As Integer
         Dim var As String
 
         Dim reg1 As RegistryKey = Registry.LocalMachine.OpenSubKey("HARDWARE\DEVICEMAP\SERIALCOMM")
+        If reg1 Is Nothing Then Return 0
 
         If reg1.ValueCount = 0 Then
             'reg1が無効

@@ -157,10 +157,9 @@ Module basTrance
             Case MCMD_WRITEDATA_S
                 ReDim bytTmpOut(3)
 
-                ' "/" is floating division, and the Integer assignment rounds to nearest, with .5
-                ' going to even. Example: 1024 bytes give 1023/128 = 7.99, stored as 8; 64 bytes
-                ' give 0.49, stored as 0.
-                m_BlockSize = UBound(m_WriteData) / 128
+                ' One block per 128 bytes, the last one part-filled: 1024 bytes give 1023 \ 128 + 1
+                ' = 8; 150 bytes give 2; 64 bytes give 1.
+                m_BlockSize = UBound(m_WriteData) \ 128 + 1
 
                 bytTmpOut(0) = CMD_NUM_DATAWRITE
                 bytTmpOut(1) = &H2  '2byte for RecordNum
@@ -432,6 +431,8 @@ Err_SetSendCmd:
                             lngTmpCommand = MCMD_DATA_S
                         ElseIf strTmpDataType = DATA_TYPE_1 Then
                             lngTmpCommand = MCMD_DATA_E
+                        Else
+                            lngTmpCommand = ERR_GENERAL
                         End If
 
                     Case CMD_NUM_BIN
@@ -774,7 +775,7 @@ Err_SendReadRequireCmd:
                     ReadDataEco2 = ERR_CRITICAL
                     Exit Function
 
-                ElseIf blnNakResend = ERR_GENERAL And m_RecvCount = m_BlockSize Then
+                ElseIf blnNakResend = ERR_GENERAL Then
                     ret = RecvDataReplySend(NAK)
                     ReadDataEco2 = ERR_CRITICAL
                     If ret <= 0 Then

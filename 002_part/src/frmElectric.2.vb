@@ -98,6 +98,7 @@ L0:
         With dlgFileSaveSave
             .Filter = My.Resources.ResourceManager.GetString("str" & 12002) & "(" & My.Resources.ResourceManager.GetString("str" & 12000) & ") |" & My.Resources.ResourceManager.GetString("str" & 12000)
             ret = dlgFileSaveSave.ShowDialog()
+            If ret = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
 
             If Not Check_ExtendCSV(dlgFileSaveSave.FileName) Then
                 MsgBox(My.Resources.ResourceManager.GetString("str" & 30001) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30002), MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, My.Resources.ResourceManager.GetString("str" & 30000))
@@ -177,7 +178,7 @@ L0:
             End If
             picBackValue.Image = New Bitmap(picBackValue.Width, picBackValue.Height)
             GraphValue = Graphics.FromImage(picBackValue.Image)
-            Gra.Clear(picBackValue.BackColor)
+            Gra.Clear(picBackGraph.BackColor)
             GraphValue.Clear(picBackValue.BackColor)
             ObjCtrl = picBackValue
             ObjSrcCtrl = picBackGraph
@@ -210,6 +211,8 @@ L0:
             End If
         End With
 
+        ' LineDraw replaces the graph picture's bitmap, so Gra is done with here.
+        Gra.Dispose()
         Call LineDraw(objPicture1, Me)
 
         ' The zero line sits at half the height. 124 is 31 × 4 and 48 is 12 × 4, matching the 31
@@ -290,6 +293,7 @@ L0:
         Call DrawGraph(objPicture1, TargetArray, ValueArray, MaxValue, ZeroY, ZeroX, Me)
 
         Call ExplanatoryDraw(objPicture1, Me)
+        GraphValue.Dispose()
     End Sub
 
     Private Sub cmdPrint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPrint.Click

@@ -205,6 +205,7 @@ Partial Friend Class frmElectric
             strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13000))
         Else
             strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13005))
+            If m_hFSO.FileExists(strFileName) Then m_hFSO.GetFile(strFileName).Delete()
         End If
 
         Cursor.Current = Cursors.AppStarting  'マウスカーソルを砂時計にする

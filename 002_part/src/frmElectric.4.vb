@@ -447,6 +447,7 @@ RecvCommand_Err:
 				g.DrawString(DrawString, Me.Font, Brushes.Black, DrawX, DrawY)
 			End If
 		Next 
+		g.Dispose()
 		
 		optMachine(0).Checked = True
 		optMachine(1).Checked = False
