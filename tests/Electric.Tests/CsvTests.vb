@@ -18,8 +18,12 @@ Public Class CsvTests
         bytDump(513) = 7                                             ' water scale: no word for 7
         bytDump(521) = 3                                             ' volume: mute
         bytDump(20824) = &H1E : bytDump(20825) = &HCC                ' day record 2010/6/12
+        bytDump(549) = 10 : bytDump(550) = 20 : bytDump(551) = 30 : bytDump(552) = 40    ' proxy server
+        bytDump(30424) = &HF6 : bytDump(30425) = &HFF : bytDump(30426) = &HFF : bytDump(30427) = &HFF ' -10
         ' Latest30minDate stays 0/0, so RecvDataMove skips the half-hour walk (no form needed).
         basConvert.RecvDataMove(bytDump)
+        Assert.Equal(New Byte() {10, 20, 30, 40}, basConvert.m_bfMiddleFile1.LatestSetting.InternetSetting.ProxyServer)
+        Assert.Equal(-10, basConvert.m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGenerate_Day)
 
         Dim strPath As String = Path.Combine(Path.GetTempPath(), "csvtest_" & Guid.NewGuid().ToString("N") & ".csv")
         Try
@@ -39,6 +43,15 @@ Public Class CsvTests
             Assert.Equal(1680, iBefore - iDay - 1)
             Dim iMonth As Integer = Array.FindIndex(lines, Function(s) s.StartsWith(T(50168) & ","))
             Assert.StartsWith("2010/6/12,", lines(iMonth + 1))
+
+            ' CSV作成 with its save dialog cancelled leaves the file chosen before as it is.
+            File.WriteAllText(strPath, "kept")
+            Using frm As New frmElectric
+                frm.dlgFileSaveSave.FileName = strPath
+                Dim seen = Answering(Sub() GetType(frmElectric).GetMethod("cmdCreateCSV_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm, {frm.cmdCreateCSV, EventArgs.Empty}))
+                Assert.Single(seen)
+            End Using
+            Assert.Equal("kept", File.ReadAllText(strPath))
         Finally
             File.Delete(strPath)
         End Try

@@ -49,6 +49,12 @@ Public Class DeviceTests
             Assert.Equal(PORT, frm.cmbPort(0).Text)
             Assert.True(Green(frm.lblTranceSignal(0)))
             Shut(frm)
+
+            ' A machine with no serial port map at all gets the same message.
+            Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("HARDWARE\DEVICEMAP\SERIALCOMM")
+            frm = Open(seen)
+            Assert.Equal({Res(40000) & ": " & Res(40005)}, seen.ToArray())
+            Shut(frm)
         End Using
     End Sub
 
@@ -106,6 +112,13 @@ Public Class DeviceTests
             Dim gene(2, 11) As Integer, cons(2, 11) As Integer
             GetGraphData(gene, cons, frm)
             Assert.Equal({1234, 1434, 1500, 1550, 800, 1400}, {gene(0, 4), cons(0, 4), gene(0, 5), cons(0, 5), gene(1, 1), cons(1, 1)})
+
+            ' The maintenance machine's transfer replaces a longer file left by an earlier one.
+            IO.File.WriteAllBytes(frm.m_AppDataPath & Res(13005), New Byte(300 * 128 - 1) {})
+            frm.optMachine(1).Checked = True
+            seen = Answering(Sub() frm.cmdStart.PerformClick())
+            Assert.Equal({Res(40000) & ": " & Res(20002)}, seen.ToArray())
+            Assert.Equal(dump, IO.File.ReadAllBytes(frm.m_AppDataPath & Res(13005)))
             Shut(frm)
         End Using
     End Sub
@@ -176,6 +189,11 @@ Public Class DeviceTests
         Dim request() As Byte = Nothing
         SetSendCmd(MCMD_MONITOR, 0, request)
         Assert.Equal(Frame(&H6D), request)
+        ' A write announces every block, the last one part-filled: 150 bytes are two.
+        ReDim m_WriteData(149)
+        Dim announce(4) As Byte
+        SetSendCmd(MCMD_WRITEDATA_S, 0, announce)
+        Assert.Equal(Frame(&H45, 2, 0), announce)
         Using frm As New frmElectric, cable As New Cable(m_Bench.Folder, "COM9")
             g_serialPort = New IO.Ports.SerialPort("COM9") With {.ReadTimeout = 500}
             Dim acks As New List(Of Byte())
@@ -208,8 +226,8 @@ Public Class DeviceTests
         End Using
     End Sub
 
-    ' The reply header check: a reply whose command is not 65, or whose checksum is off, ends
-    ' the read with the failure message.
+    ' The reply checks: a reply whose command is not 65, or whose checksum is off, ends the read
+    ' with the failure message, and so does a block whose checksum is off, after a NAK.
     <Fact>
     Public Sub ReadRequest_RefusesAReplyWithAnotherCommandOrAWrongChecksum()
         Using frm As New frmElectric, cable As New Cable(m_Bench.Folder, "COM9")
@@ -228,6 +246,26 @@ Public Class DeviceTests
                 Assert.Equal(ERR_CRITICAL, result)
                 Assert.Equal({Res(30000) & ": " & Res(30004) & vbCrLf & Res(30009)}, seen.ToArray())
             Next
+
+            ' A block whose checksum is off gets a NAK and ends the read.
+            Dim heard() As Byte = Nothing
+            Dim answers As New Threading.Thread(Sub()
+                                                    cable.Heard(3)
+                                                    cable.Answer(Frame(&H65, &H2, &H0))
+                                                    Dim block() As Byte = Frame(&H65, New Byte(129) {})
+                                                    block(132) = CByte(block(132) + 1)
+                                                    cable.Answer(block)
+                                                    heard = cable.Heard(4)
+                                                End Sub) With {.IsBackground = True}
+            answers.Start()
+            Assert.Equal(0, SendReadRequireCmd(MCMD_READDATA_S, frm))
+            Dim data(255) As Byte
+            Dim read As Integer = 0
+            Dim said = Answering(Sub() read = ReadDataEco2(MCMD_READDATA_S, data, frm))
+            Assert.True(answers.Join(5000))
+            Assert.Equal(Frame(&H65, &H15), heard)  ' NAK
+            Assert.Equal(ERR_CRITICAL, read)
+            Assert.Equal({Res(30000) & ": " & Res(30004) & vbCrLf & Res(30009)}, said.ToArray())
             PortClose()
         End Using
     End Sub

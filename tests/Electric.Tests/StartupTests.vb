@@ -44,6 +44,12 @@ Public Class StartupTests
         Assert.True(basCommon.Data_ReadMidlle3(strDir))
         Assert.Equal(1234S, basConvert.m_bfMiddleFile2.YearData1day(28).YearData1day(130).AdditionGenerate)
         Assert.Equal(500S, basConvert.m_bfMiddleFile2.YearData1day(28).YearData1day(130).AdditionBuyEle)
+
+        ' A write that fails is reported as a failure, though an older file is there to copy.
+        basConvert.m_bfMiddleFile2.Data30min = Nothing
+        Dim saved As Boolean = True
+        Assert.Equal({": Write Error"}, Answering(Sub() saved = basDataMove.SaveMiddleFile2(frm)).Select(Function(s) s.Substring(s.IndexOf(":"))))
+        Assert.False(saved)
         frm.Dispose()
         Directory.Delete(strDir, True)
     End Sub

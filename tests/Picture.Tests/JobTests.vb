@@ -40,6 +40,22 @@ Public Class JobTests
                 Assert.Equal(&HFF00, ColorTranslator.ToOle(frm.lblTranceSignal.BackColor))
                 Assert.Equal(Res(10008), frm.cmdStart.Text)
                 DoEnd(frm)
+
+                ' A machine with no serial port map at all gets the warning and the port list.
+                Dim map As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("HARDWARE\DEVICEMAP\SERIALCOMM")
+                Dim ports As Dictionary(Of String, Object) = map.GetValueNames().ToDictionary(Function(n) n, Function(n) map.GetValue(n))
+                map.Close()
+                Microsoft.Win32.Registry.LocalMachine.DeleteSubKeyTree("HARDWARE\DEVICEMAP\SERIALCOMM")
+                Try
+                    Assert.Equal({Res(40000) & ": " & Res(41005)}, Answering(Sub() frm = Started()))
+                    DoEnd(frm)
+                Finally
+                    map = Microsoft.Win32.Registry.LocalMachine.CreateSubKey("HARDWARE\DEVICEMAP\SERIALCOMM")
+                    For Each port In ports
+                        map.SetValue(port.Key, port.Value)
+                    Next
+                    map.Close()
+                End Try
             End Sub)
     End Sub
 

@@ -22,6 +22,7 @@ Public Class RuleTests
         Next
         Dim sum As Byte = CByte("&H" & basTrance.SetSum(record))
         Assert.Equal(0, (FrameSum(record, 132) + sum) And &HFF)
+        Assert.Equal("AC", basTrance.SetSumSendCmd(&H54))
     End Sub
 
     <Fact>
@@ -110,5 +111,37 @@ Public Class RuleTests
         Assert.Equal(ERR_GENERAL, RecvAckCheck(nak))
         Assert.Equal(NO_ERROR, RecvAckCheck(badSum))
         Assert.Equal(ERR_GENERAL, CheckSum(CStr(badSum(3)), badSum))
+        ' A sum byte below &H10.
+        Dim lowSum() As Byte = {&HF0, &H1, &H6, &H9}
+        Assert.Equal(NO_ERROR, CheckSum(CStr(lowSum(3)), lowSum))
+    End Sub
+
+    ' The monitor poll goes out as its three bytes, with nothing after the checksum.
+    <Fact>
+    Public Sub MonitorPollIsThreeBytes()
+        Dim link As String = Path.Combine(Environment.CurrentDirectory, "COM29")
+        Dim socat As Process = Process.Start(New ProcessStartInfo("socat", "-u pty,raw,echo=0,link=" & link & " -") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        For i As Integer = 1 To 100
+            If IO.File.Exists(link) Then Exit For
+            Threading.Thread.Sleep(50)
+        Next
+        RunSta(
+            Sub()
+                Dim frm As New frmPicture With {.m_PortNumber = 29}
+                If g_serialPort IsNot Nothing Then DisposeSerialPort()
+                Assert.True(NewPortOpen(frm))
+                Answering(Sub() SendCommand(MCMD_MONITOR, 0, frm), "")
+                DisposeSerialPort()
+                frm.Dispose()
+            End Sub)
+        Process.Start("kill", CStr(socat.Id)).WaitForExit()
+        Dim heard(15) As Byte
+        Dim count As Integer = 0
+        Dim got As Integer
+        Do
+            got = socat.StandardOutput.BaseStream.Read(heard, count, heard.Length - count)
+            count += got
+        Loop While got > 0
+        Assert.Equal(New Byte() {&H6D, 0, &H93}, heard.Take(count).ToArray())
     End Sub
 End Class
