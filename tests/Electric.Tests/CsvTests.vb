@@ -57,4 +57,38 @@ Public Class CsvTests
         End Try
     End Sub
 
+    ' A dump for EcoDataConvert that holds one day of the 100-day set, at 1536.
+    Private Shared Function EcoDump() As Byte()
+        Dim bytInput(2047) As Byte
+        bytInput(38) = &H6 : bytInput(43) = 1
+        bytInput(1536) = &H24 : bytInput(1537) = &H6 : bytInput(1538) = &H15
+        Return bytInput
+    End Function
+
+    ' A negative half-hour energy of the 35-day set is stored as its magnitude, low byte first.
+    <Fact>
+    Public Sub EcoDataConvert_StoresANegativeEnergyAsItsMagnitude()
+        Dim bytInput() As Byte = EcoDump()
+        Dim bytExisting(32191) As Byte
+        bytInput(14) = &H2 : bytInput(19) = 1                        ' one day, its date at 512
+        bytInput(512) = &H24 : bytInput(513) = &H6 : bytInput(514) = &H15
+        bytInput(26) = &H3 : bytInput(31) = 48                       ' its 48 energies at 768
+        bytInput(768) = &HFF : bytInput(769) = &HF6                  ' -10
+        Assert.Equal(0, basConvert.EcoDataConvert(bytInput, bytExisting))
+        Assert.Equal(New Byte() {10, 0, 0, 0}, bytExisting.Skip(642).Take(4).ToArray())
+    End Sub
+
+    ' The peak cut of the 60-day set is taken from the entry of the earlier month.
+    <Fact>
+    Public Sub EcoDataConvert_TakesThePeakCutOfTheEarlierMonth()
+        Dim bytInput() As Byte = EcoDump()
+        Dim bytExisting(32191) As Byte
+        bytInput(56) = &H4 : bytInput(61) = 2                        ' two months, at 1024
+        bytInput(1024) = &H24 : bytInput(1025) = &H6 : bytInput(1027) = &H23 : bytInput(1028) = &H5
+        bytInput(62) = &H5 : bytInput(67) = 2                        ' their peak cuts, at 1280
+        bytInput(1281) = &H11 : bytInput(1283) = &H22
+        Assert.Equal(0, basConvert.EcoDataConvert(bytInput, bytExisting))
+        Assert.Equal(&H22, bytExisting(32168))
+    End Sub
+
 End Class
