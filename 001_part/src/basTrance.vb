@@ -302,6 +302,8 @@ Module basTrance
                 bytOutput(i) = CByte("&H" + Tmpstr2)
 
             Case MCMD_MONITOR
+                ' The frame is three bytes, so the caller's buffer is replaced by one that size.
+                ReDim bytOutput(2)
                 ReDim bytSend(1)
                 bytSend(0) = CMD_NUM_MONITOR_PROT
                 bytSend(1) = &H0
@@ -452,8 +454,6 @@ LABEL_SET_SEND:
             'コマンド送信
             If lngSelCommand = CMD_WPAPER_THUMBNAIL Then
                 ReDim byteCmd(3)
-            ElseIf lngSelCommand = MCMD_MONITOR Then
-                ReDim byteCmd(2)
             End If
             .m_lngSendMaxRecord = SetSendCmd(lngSelCommand, .m_lngSendRecordNum, byteCmd, frmPic)
             'シリアルポート0への出力
@@ -525,8 +525,6 @@ LABEL_SEND:
             'コマンド送信
             If lngSelCommand = CMD_WPAPER_THUMBNAIL Then
                 ReDim byteCmd(3)
-            ElseIf lngSelCommand = MCMD_MONITOR Then
-                ReDim byteCmd(2)
             End If
             .m_lngSendMaxRecord = SetSendCmd(lngSelCommand, .m_lngSendRecordNum, byteCmd, frmPic)
             'シリアルポート0への出力
