@@ -25,7 +25,10 @@ Public Class CsvTests
         Assert.Equal(New Byte() {10, 20, 30, 40}, basConvert.m_bfMiddleFile1.LatestSetting.InternetSetting.ProxyServer)
         Assert.Equal(-10, basConvert.m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGenerate_Day)
 
-        Dim strPath As String = Path.Combine(Path.GetTempPath(), "csvtest_" & Guid.NewGuid().ToString("N") & ".csv")
+        ' A folder of its own: the save dialog below lists it, and a long list has crashed Mono's
+        ' file view while the dialog closed.
+        Dim strDir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "csvtest_" & Guid.NewGuid().ToString("N"))).FullName
+        Dim strPath As String = Path.Combine(strDir, "last.csv")
         Try
             Assert.Equal(0S, basCSV.DataSaveCSVFile(strPath, 0))
 
@@ -53,7 +56,7 @@ Public Class CsvTests
             End Using
             Assert.Equal("kept", File.ReadAllText(strPath))
         Finally
-            File.Delete(strPath)
+            Directory.Delete(strDir, True)
         End Try
     End Sub
 
