@@ -160,14 +160,14 @@ Module basUtil
         ' nValue returns False.
         Select Case nValue
             Case FILE_OPEN
-                If (strExtend = My.Resources.Resources.ResourceManager.GetString("str" & 11001) = True) Or _
-                   (strExtend = My.Resources.Resources.ResourceManager.GetString("str" & 11002) = True) Or _
-                   (strExtend = My.Resources.Resources.ResourceManager.GetString("str" & 11003) = True) Then
+                If (strExtend = My.Resources.Resources.ResourceManager.GetString("str" & ID_FILE_EXTENSION_JPG) = True) Or _
+                   (strExtend = My.Resources.Resources.ResourceManager.GetString("str" & ID_FILE_EXTENSION_BMP) = True) Or _
+                   (strExtend = My.Resources.Resources.ResourceManager.GetString("str" & ID_FILE_EXTENSION_GIF) = True) Then
                     CheckFileNameExtend = True
                     Exit Function
                 End If
             Case FILE_SAVE
-                If strExtend = My.Resources.Resources.ResourceManager.GetString("str" & 11002) = True Then
+                If strExtend = My.Resources.Resources.ResourceManager.GetString("str" & ID_FILE_EXTENSION_BMP) = True Then
                     CheckFileNameExtend = True
                     Exit Function
                 End If
@@ -181,12 +181,12 @@ Module basUtil
         With frmPic
             ' The caption toggles between resources 10008 and 10009. The return value is 1 when
             ' the controls were just disabled and 0 when they were re-enabled.
-            If .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10008) Then
-                .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10009)
+            If .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_START) Then
+                .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP)
                 nButtonState = 0
                 bChanged = 1
             Else
-                .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10008)
+                .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_START)
                 nButtonState = 1
                 bChanged = 0
             End If
@@ -231,13 +231,13 @@ Module basUtil
                     .cmdFile.Enabled = True
                     .cmdSave.Enabled = True
                     .cmbPort.Enabled = True
-                    .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10008)
+                    .cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_START)
                     .mnuCopyright.Enabled = True
                     .cboWPaperNo.Enabled = True
             End Select
 
             .pbProgress.Value = 0
-            .lblPercentage.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)
+            .lblPercentage.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_LABEL_PERCENT)
 
             ' When the port is not already open, this display routine tries to open it. The label
             ' turns green only if that succeeds; otherwise it takes the system button-face colour.

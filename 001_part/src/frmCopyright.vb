@@ -10,7 +10,7 @@ Friend Class frmCopyright
 		Me.Text = "バージョン情報"
         ' Keys resolve to "str10014" and "str10016"; a missing key adds nothing. Only Major.Minor
         ' shows, so version 2.3 gives "Version 2.3".
-        lblVersion.Text = "エコノナビットⅱ " + My.Resources.Resources.ResourceManager.GetString("str" + Convert.ToInt16(CInt(10014)).ToString()) + vbCrLf + "Version " + My.Application.Info.Version.Major.ToString + "." + My.Application.Info.Version.Minor.ToString + My.Resources.Resources.ResourceManager.GetString("str" + Convert.ToInt16(CInt(10016)).ToString())
+        lblVersion.Text = "エコノナビットⅱ " + My.Resources.Resources.ResourceManager.GetString("str" & ID_MENU_VERSION) + vbCrLf + "Version " + My.Application.Info.Version.Major.ToString + "." + My.Application.Info.Version.Minor.ToString + My.Resources.Resources.ResourceManager.GetString("str" & ID_MENU_VERSION_64)
         lblCopyright.Text = "Copyright (C) 2010 JALROVIK Corporation" + vbCrLf + "All Rights Reserved."
 	End Sub
 End Class

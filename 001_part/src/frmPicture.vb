@@ -260,13 +260,13 @@ L0:
 		If g_ConnectBusy = False Then
 			SignalSwitch.Enabled = False 'タイマを停止
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-			MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(ID_WARNING_MSG_TRANCE)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(ID_WARNING_MSG_DATAWRITE_MAIN)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(ID_WARNING_MSG_TITLE)))
+			MsgBox(My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TRANCE) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DATAWRITE_MAIN), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))
 			Return True
 		End If
 		If GetOpened() = False Then
 			SignalSwitch.Enabled = False 'タイマを停止
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-			MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(ID_ERROR_MSG_NOT_PORTOPEN)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(ID_WARNING_MSG_USB_CONNECT)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(ID_ERROR_MSG_TITLE)))
+			MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_NOT_PORTOPEN) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_USB_CONNECT), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 			Return True
 		End If
 		Return False
@@ -276,7 +276,7 @@ L0:
 	Private Function RecvReplyTimeOut() As Integer
 		SignalSwitch.Enabled = False 'タイマを停止
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-		MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(ID_ERROR_MSG_TIMEOUT)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(ID_WARNING_MSG_DATAWRITE_MAIN)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(ID_ERROR_MSG_TITLE)))
+		MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DATAWRITE_MAIN), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 		Return ERR_CRITICAL
 	End Function
 End Class
