@@ -94,16 +94,14 @@ Module basRegistry
         Dim strSysDrive As String   'システムドライブ名
         Dim intCOMPortNum As Integer    ' ポート数
         Dim lpstrEnumKeyName As String
-        Dim wrk As frmPicture
 
         ' Every path returns -1 except a match in the port list, which returns 0.
         nRunResult = -1
-        wrk = frmPic
         ' GetDeviceName must run first because it sets m_nOSVersion, which CheckCOMPort tests.
         If (GetDeviceName(frmPic)) Then
             ' A port found here in SERIALCOMM overwrites the name that GetDeviceName read.
             If CheckCOMPort(frmPic) Then
-                With wrk
+                With frmPic
                     ' 取得したＣＯＭ番号をインデックスに変換
                     nMaxPort = CShort(Val(VB.Mid(.m_strPortName, 4)) - 1)
                     ' The cap keeps the list at COM256 or below.
@@ -133,18 +131,15 @@ Module basRegistry
                     End If
                 End With
             Else
-                ' Resource keys are "str" plus the number: 41005 is ID_WARNING_MSG_PORT_NOCONNECT
-                ' and 40000 is ID_WARNING_MSG_TITLE.
-                MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(41005)), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & CStr(40000)))
+                MsgBox(My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_PORT_NOCONNECT), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))
                 SetComboList(frmPic)
                 Return nRunResult
             End If
         Else
-            MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(41005)), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & CStr(40000)))
+            MsgBox(My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_PORT_NOCONNECT), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))
             SetComboList(frmPic)
             Return nRunResult
         End If
-        wrk = Nothing
         Return nRunResult
     End Function
 

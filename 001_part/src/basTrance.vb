@@ -186,10 +186,9 @@ Module basTrance
                 bytSend(0) = CMD_WPAPER_SEND
                 bytSend(1) = &H5
                 bytSend(2) = m_WPaperNo '1〜6
-                ' Str puts a leading space before the size, which CInt accepts. Padding to eight
-                ' hex digits lets the four slices below take bytes from low to high: a 70000-byte
-                ' file is "00011170", sent as &H70, &H11, &H01, &H00.
-                Tmpstr = Hex(CInt(Str(m_FileSize)))
+                ' Padding to eight hex digits lets the four slices below take bytes from low to
+                ' high: a 70000-byte file is "00011170", sent as &H70, &H11, &H01, &H00.
+                Tmpstr = Hex(m_FileSize)
                 '文字列の長さの取得
                 strLen = Len(Tmpstr)
                 If strLen <> 8 Then
@@ -206,7 +205,6 @@ Module basTrance
                 ' buffer of SendCommand.
                 Tmpstr2 = SetSum(bytSend)
                 '1.コマンドの作成
-                m_FileSize = FileLen(m_strSendFilePath)    'ファイルサイズの取得
                 bytOutput(0) = CMD_WPAPER_SEND
                 bytOutput(1) = &H5
                 bytOutput(2) = m_WPaperNo                   'プログラムNo 1-6
@@ -257,7 +255,7 @@ Module basTrance
                     ' Bytes 2 and 3 carry the record number, not a size, low byte first. Padding
                     ' to four hex digits lets each Right/Left slice find two digits: record 300 is
                     ' "012C", sent as &H2C then &H01.
-                    Tmpstr = Hex(CInt(Str(m_SendCount)))
+                    Tmpstr = Hex(m_SendCount)
                     '文字列の長さの取得
                     strLen = Len(Tmpstr)
                     If strLen <> 4 Then
@@ -276,7 +274,7 @@ Module basTrance
                     byteRemember = &H82
                     bytSend(0) = CMD_WPAPER_SEND
                     bytSend(1) = byteRemember
-                    Tmpstr = Hex(CInt(Str(m_SendCount)))
+                    Tmpstr = Hex(m_SendCount)
                     '文字列の長さの取得
                     strLen = Len(Tmpstr)
                     If strLen <> 4 Then
@@ -407,7 +405,7 @@ LABEL_SET_SEND:
         ' Xor with -1 flips all 32 bits, so after adding 1 lngCal is minus the sum. Hex of a
         ' negative Integer has eight digits, and the last two are the low byte SetSum produces: a
         ' sum of &H54 gives "FFFFFFAC", compared as "AC".
-        lngCal = CShort(lngSum Xor lngCal) + 1
+        lngCal = (lngSum Xor lngCal) + 1
 
         ' strSum goes through CInt, so it must be numeric text. The match is made on upper-case
         ' hex text, not on numbers, both sides two digits: a sum byte of 10 is "0A".
@@ -740,8 +738,8 @@ LABEL_SEND:
         Public Function SafeSetSerialPortBase(ByVal strPortName As String) As Boolean
 
             ' Properties are set before the port is opened. Parity and stop bits are written
-            ' directly as None and One, and both timeouts as 500, so the PARITY, STOP_BITS,
-            ' IN_TIME_OUT and OUT_TIME_OUT constants do not reach the port.
+            ' directly as None and One, so the PARITY and STOP_BITS constants do not reach the
+            ' port.
             Try
 
                 '- COM 設定
@@ -761,10 +759,10 @@ LABEL_SEND:
                 StopBits = System.IO.Ports.StopBits.One
 
                 '-- データ受信待ちタイムアウト: 500(ms)
-                ReadTimeout = 500
+                ReadTimeout = IN_TIME_OUT
 
                 '-- データ送信待ちタイムアウト: 500(ms)
-                WriteTimeout = 500
+                WriteTimeout = OUT_TIME_OUT
 
                 Return True
 
@@ -806,12 +804,12 @@ LABEL_SEND:
     '戻値：なし
     '処理の説明：オープンしている場合、クローズする
     Public Function GetOpened() As Boolean
-        Dim lngRet As Boolean = False
+        Dim bRet As Boolean = False
         ' With no port object the result is False, not an exception.
         If Not g_serialPort Is Nothing Then
-            lngRet = g_serialPort.IsOpen
+            bRet = g_serialPort.IsOpen
         End If
-        GetOpened = lngRet
+        GetOpened = bRet
     End Function
 
     '********************************************************

@@ -157,7 +157,7 @@ Class clsBitmap
         ' Passing Nothing for the output is allowed only because SuppressBackgroundThread is 0.
         ' GdiplusVersion must be 1.
         lngResult = GdiplusStartup(mlngToken, udtGdiplusStartupInput, Nothing)
-        If lngResult <> 0 Then Err.Raise(GDIPlusError.FileRead, "Class_Initialize", My.Resources.Resources.ResourceManager.GetString("str" & 31007))
+        If lngResult <> 0 Then Err.Raise(GDIPlusError.FileRead, "Class_Initialize", My.Resources.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_FILE_READ))
     End Sub
 
 	Public Sub New()
@@ -275,7 +275,7 @@ ErrHandler:
         lngResult = GdipCloneBitmapAreaI(plngX, plngY, plngWidth, plngHeight, PixelFormat, mBitmap, ClonedBitmap)
 
         If lngResult Then
-            Err.Raise(GDIPlusError.GetGraphics, , My.Resources.Resources.ResourceManager.GetString("str" & (31010)))
+            Err.Raise(GDIPlusError.GetGraphics, , My.Resources.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GET_GRAPHICS))
         End If
 
         GdipDisposeImage(mBitmap)
@@ -306,12 +306,12 @@ FunctionError:
         ReSize = -1
 
         Dim strCurrentPath As String
-        strCurrentPath = My.Application.Info.DirectoryPath & My.Resources.Resources.ResourceManager.GetString("str" & 11005)
+        strCurrentPath = My.Application.Info.DirectoryPath & My.Resources.Resources.ResourceManager.GetString("str" & ID_FILE_DEFAULT_NAME)
 
         If Dir(strCurrentPath, FileAttribute.Hidden) <> "" Then
             Bmp_Front = New Bitmap(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(strCurrentPath)))
             If Bmp_Front Is Nothing Then
-                Err.Raise(GDIPlusError.GetGraphics, , My.Resources.Resources.ResourceManager.GetString("str" & 31010))
+                Err.Raise(GDIPlusError.GetGraphics, , My.Resources.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GET_GRAPHICS))
             End If
         Else
             Exit Function
@@ -355,7 +355,7 @@ FunctionError:
 
         rectRect = Nothing
 
-        ReSize = CShort(0)
+        ReSize = 0
 
         Exit Function
 
