@@ -260,7 +260,7 @@ Module basCSV
 
 ErrorHandler:
         m_sbCSV = Nothing
-        MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(ID_ERROR_MSG_CREATE_CSV)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(ID_ERROR_MSG_TITLE)))
+        MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_CREATE_CSV), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
         DataSaveCSVFile = -1
     End Function
 

@@ -94,7 +94,7 @@ Module basCommon
 		
 		' FilePath is a prefix. The file name is appended from resource str13001, so both readers
 		' always open the same name.
-		FileNo = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & 13001)
+		FileNo = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)
 		
 		featFileHandle = FreeFile
 		
@@ -138,7 +138,7 @@ ReadPrg_Error:
 		
 		ret = False
 		
-		FileNo = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & 13001)
+		FileNo = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)
 		
 		' Errors inside GetByte_AllData are caught there and arrive only as False. The handler
 		' below is reached only by failures in this function itself, such as the resource lookup.
@@ -152,7 +152,7 @@ ReadPrg_Error:
 		
 		' The title text comes from resource str30000, the same title the other handlers in this
 		' module use.
-		Call MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.Resources.ResourceManager.GetString("str" & 30000))
+		Call MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 		
 		Data_ReadMidlle3 = False
 		
@@ -1136,7 +1136,7 @@ ReadPrg_Error:
 		' GetExtensionName returns the extension without the dot. Lower-casing lets "CSV" and
 		' "csv" both match, so the resource value must be lowercase and have no leading dot.
 		LowerExtension = StrConv(fso.GetExtensionName(strFilename), VbStrConv.Lowercase)
-		If LowerExtension = My.Resources.Resources.ResourceManager.GetString("str" & 12001) Then
+		If LowerExtension = My.Resources.Resources.ResourceManager.GetString("str" & ID_FILE_EXETEND_CSV) Then
 			ret = True
 		End If
 		
@@ -1148,7 +1148,7 @@ ReadPrg_Error:
 		Exit Function
 		
 NoLoad_Err: 
-		Call MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.Resources.ResourceManager.GetString("str" & 30000))
+		Call MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 		Check_ExtendCSV = ret
 		Exit Function
 		
@@ -1168,20 +1168,20 @@ NoLoad_Err:
 		'エラーを無視
 		On Error GoTo NoLoad_Err
 		
-		strFileName = frmElectric.m_AppDataPath & My.Resources.Resources.ResourceManager.GetString("str" & 11000)
+		strFileName = frmElectric.m_AppDataPath & My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH)
 		' Before Vista the date is read from the INI file under m_AppDataPath; otherwise it comes
 		' from the VB registry settings under ECONONAVIT2. Both stores use the same section and
 		' key resources.
 		If m_BeforeVistaFlg Then
-			frmElectric.m_nDLYear = GetPrivateProfileInt(My.Resources.Resources.ResourceManager.GetString("str" & 11001), My.Resources.Resources.ResourceManager.GetString("str" & 11004), 9999, strFileName)
-			frmElectric.m_bDLMonth = GetPrivateProfileInt(My.Resources.Resources.ResourceManager.GetString("str" & 11001), My.Resources.Resources.ResourceManager.GetString("str" & 11005), 99, strFileName)
-			frmElectric.m_bDLDay = GetPrivateProfileInt(My.Resources.Resources.ResourceManager.GetString("str" & 11001), My.Resources.Resources.ResourceManager.GetString("str" & 11006), 99, strFileName)
+			frmElectric.m_nDLYear = GetPrivateProfileInt(My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), 9999, strFileName)
+			frmElectric.m_bDLMonth = GetPrivateProfileInt(My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), 99, strFileName)
+			frmElectric.m_bDLDay = GetPrivateProfileInt(My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_DAY), 99, strFileName)
 		Else
 			' Val returns 0 for text that does not start with a number, so a garbled registry
 			' value ends in the zero check below.
-			frmElectric.m_nDLYear = Val(GetSetting("ECONONAVIT2", My.Resources.Resources.ResourceManager.GetString("str" & 11001), My.Resources.Resources.ResourceManager.GetString("str" & 11004), CStr(9999)))
-			frmElectric.m_bDLMonth = Val(GetSetting("ECONONAVIT2", My.Resources.Resources.ResourceManager.GetString("str" & 11001), My.Resources.Resources.ResourceManager.GetString("str" & 11005), CStr(99)))
-			frmElectric.m_bDLDay = Val(GetSetting("ECONONAVIT2", My.Resources.Resources.ResourceManager.GetString("str" & 11001), My.Resources.Resources.ResourceManager.GetString("str" & 11006), CStr(99)))
+			frmElectric.m_nDLYear = Val(GetSetting("ECONONAVIT2", My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), CStr(9999)))
+			frmElectric.m_bDLMonth = Val(GetSetting("ECONONAVIT2", My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), CStr(99)))
+			frmElectric.m_bDLDay = Val(GetSetting("ECONONAVIT2", My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_DAY), CStr(99)))
 		End If
 		
 		' 9999 and 99 are the defaults returned for a missing key, meaning no download has been
@@ -1216,13 +1216,13 @@ NoLoad_Err:
 		For Cnt = 0 To 2
 			' ToOADate counts in days, so adding 35 gives the download day plus 35. For example, a
 			' download 20 days ago shows a deadline 15 days from today.
-			frmElectric.lblWarning(Cnt).Text = My.Resources.Resources.ResourceManager.GetString("str" & 40006) & frmElectric.m_nDLYear & My.Resources.Resources.ResourceManager.GetString("str" & 40009) & frmElectric.m_bDLMonth & My.Resources.Resources.ResourceManager.GetString("str" & 40010) & frmElectric.m_bDLDay & My.Resources.Resources.ResourceManager.GetString("str" & 40011) & My.Resources.Resources.ResourceManager.GetString("str" & 40007) & Year(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & 40009) & Month(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & 40010) & DateAndTime.Day(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & 40011) & My.Resources.Resources.ResourceManager.GetString("str" & 40008)
+			frmElectric.lblWarning(Cnt).Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_FIRST) & frmElectric.m_nDLYear & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.m_bDLMonth & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH) & frmElectric.m_bDLDay & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DAY) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_MIDDLE) & Year(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & Month(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH) & DateAndTime.Day(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DAY) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_LAST)
 		Next 
 		
 		Exit Sub
 		
 NoLoad_Err: 
-		Call MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.Resources.ResourceManager.GetString("str" & 30000))
+		Call MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 		Exit Sub
 	End Sub
 	'
@@ -1239,18 +1239,18 @@ NoLoad_Err:
 		
 		' The button caption is the state flag. Resources str10013, str10014 and str10015 must
 		' stay distinct, or the toggle can no longer tell the states apart.
-		If (frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)) Then
-			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10015)
-			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10015)
-			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10015)
+		If (frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START)) Then
+			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP)
+			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP)
+			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP)
 			bSwitch = 0
 			
 			FormStateChange = 1
 			
 		Else
-			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)
-			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
-			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
+			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START)
+			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
+			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
 			bSwitch = 1
 			
 			' SignalSwitch is disabled only when returning to idle. Entering busy leaves it
@@ -1282,18 +1282,18 @@ NoLoad_Err:
 		
 		' In the idle state cmdDataWrite shows str10014, so this branch is taken whenever any of
 		' the three buttons still has an idle caption.
-		If (frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014) Or frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014) Or frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)) Then
-			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10015)
-			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10015)
-			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10015)
+		If (frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START) Or frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START) Or frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)) Then
+			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP)
+			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP)
+			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP)
 			bSwitch = 0
 			
 			FormStateChangeMainte = 1
 			
 		Else
-			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)
-			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
-			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
+			frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START)
+			frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
+			frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
 			bSwitch = 1
 			
 			frmElectric_temp.SignalSwitch.Enabled = False
@@ -1350,9 +1350,9 @@ NoLoad_Err:
 				frmElectric_temp.cmdCreateCSV.Enabled = True
 				frmElectric_temp.cmdEnd(0).Enabled = True
 				frmElectric_temp.SSTab.TabPages(1).Enabled = True
-				frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)
-				frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
-				frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
+				frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START)
+				frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
+				frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
 				frmElectric_temp.mnuCopyright.Enabled = True
 				
 		End Select
@@ -1418,9 +1418,9 @@ NoLoad_Err:
 				frmElectric_temp.SSTab.TabPages(2).Enabled = True
 				frmElectric_temp.SSTab.TabPages(3).Enabled = True
 				frmElectric_temp.mnuCopyright.Enabled = True
-				frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)
-				frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
-				frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
+				frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START)
+				frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
+				frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
 				frmElectric_temp.chkEconavi.Enabled = True
 				frmElectric_temp.optMachine(0).Enabled = True
 				frmElectric_temp.optMachine(1).Enabled = True
@@ -1434,9 +1434,9 @@ NoLoad_Err:
 				frmElectric_temp.SSTab.TabPages(2).Enabled = True
 				frmElectric_temp.SSTab.TabPages(3).Enabled = True
 				frmElectric_temp.mnuCopyright.Enabled = True
-				frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10013)
-				frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
-				frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & 10014)
+				frmElectric_temp.cmdStart.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START)
+				frmElectric_temp.cmdDataWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
+				frmElectric_temp.cmdSoftWrite.Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_BUTTON_WRITE_START)
 				frmElectric_temp.chkEconavi.Enabled = True
 				frmElectric_temp.optMachine(0).Enabled = True
 				frmElectric_temp.optMachine(1).Enabled = True

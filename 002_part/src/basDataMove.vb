@@ -789,14 +789,14 @@ ErrorHandler:
         frmElectric.m_hFSO = New Scripting.FileSystemObjectClass
 
         '20年分データファイル設定
-        m_MiddleFilePass1 = frmElectric.m_AppDataPath & frmElectric.m_rsMiddleFilePass.GetString("str" & 13001)
+        m_MiddleFilePass1 = frmElectric.m_AppDataPath & frmElectric.m_rsMiddleFilePass.GetString("str" & ID_FILENAME_INTERM_FILE2)
         ' The terminal copy is made from the file written here, so this write must come before
         ' FileCopy.
         blErrFlag = FileSaveMiddle3(frmElectric, m_MiddleFilePass1)
         If blErrFlag = False Then Return False
 
         '端末ファイル用中間ファイルにコピー
-        m_MiddleFilePass2 = frmElectric.m_AppDataPath & frmElectric.m_rsMiddleFilePass.GetString("str" & 13003)
+        m_MiddleFilePass2 = frmElectric.m_AppDataPath & frmElectric.m_rsMiddleFilePass.GetString("str" & ID_FILENAME_INTERM_FILE2_B)
         'すでにファイルが存在する場合
         If frmElectric.m_hFSO.FileExists(m_MiddleFilePass2) = True Then
             '既にあるファイルを取得
@@ -850,7 +850,7 @@ ErrorHandler:
             Return rtn
 
         Catch ex As Exception
-            MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & 30000))
+            MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
             Return False
         End Try
 

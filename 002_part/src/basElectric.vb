@@ -58,7 +58,7 @@ Module basElectric
 			If .cmbYear(0).SelectedIndex = 0 Then
 				' Slot 0 must always hold a year; the checks below and the drawing code build on
 				' it.
-				MsgBox(My.Resources.ResourceManager.GetString("str" & 30008) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30007), MsgBoxStyle.Exclamation, "グラフ表示")
+				MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GRAPH_DATE) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GRAPH_SET), MsgBoxStyle.Exclamation, "グラフ表示")
 				Exit Function
 			End If
 			' 04. 2002/09/26 END
@@ -76,7 +76,7 @@ Module basElectric
 			' code relies on this rule, because it treats the first lngTotalCount slots as the
 			' filled ones.
 			If m <> 1 And m <> 3 And m <> 6 Then
-				MsgBox(My.Resources.ResourceManager.GetString("str" & 30008) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30007), MsgBoxStyle.Exclamation, "グラフ表示")
+				MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GRAPH_DATE) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GRAPH_SET), MsgBoxStyle.Exclamation, "グラフ表示")
 				Exit Function
 			End If
 			
@@ -87,7 +87,7 @@ Module basElectric
                     ' In month mode a slot counts only when both its year and its month are
                     ' chosen, and either one alone is rejected.
                     If (.cmbMonth(j).SelectedIndex = 0 And (.cmbYear(j).SelectedIndex <> 0)) Or ((.cmbMonth(j).SelectedIndex <> 0) And .cmbYear(j).SelectedIndex = 0) Then
-                        MsgBox(My.Resources.ResourceManager.GetString("str" & 30006) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30007), MsgBoxStyle.Exclamation, "グラフ表示")
+                        MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GRAPH_COMPARE) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_GRAPH_SET), MsgBoxStyle.Exclamation, "グラフ表示")
                         Exit Function
                     End If
 				Next j
@@ -113,7 +113,7 @@ Module basElectric
 			End If
 			
             If blYearCheck = True Then
-                If (MsgBox(My.Resources.ResourceManager.GetString("str" & 40016) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 40017), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "グラフ表示") = MsgBoxResult.No) Then
+                If (MsgBox(My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_GRAPH_FIRST) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_GRAPH_LAST), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, "グラフ表示") = MsgBoxResult.No) Then
                     Exit Function
                 End If
             End If
@@ -158,11 +158,11 @@ ErrorHandler:
             ' The date line and the title are placed in pixels.
             .ScaleMode = Microsoft.VisualBasic.PowerPacks.Printing.Compatibility.VB6.ScaleModeConstants.vbPixels
             Locate_Setting(0, .CurrentY, msg, Printer)
-            msg = My.Resources.ResourceManager.GetString("str" & 10025)
+            msg = My.Resources.ResourceManager.GetString("str" & ID_GRAPH_TITLE)
             If frmElectric.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Checked Then
-                msg = My.Resources.ResourceManager.GetString("str" & 10026) & msg
+                msg = My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MONTH) & msg
             Else
-                msg = My.Resources.ResourceManager.GetString("str" & 10027) & msg
+                msg = My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YEAR) & msg
             End If
             If frmElectric.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Unchecked Then
                 ' The title is centred in month mode and placed at a quarter of the free width in
@@ -714,11 +714,11 @@ ErrorHandler:
 			If frmElectric.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Checked Then
                 ' 1999 + combo index gives the calendar year, which matches the offset from 2000
                 ' used in GetGraphData, because combo index 1 stands for 2000.
-                lngStrYear3 = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & 40009) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & 10030)
-                lngStrYear = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & 40009) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & 10031)
+                lngStrYear3 = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MGENERATE)
+                lngStrYear = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MCONSUME)
 			Else
-                lngStrYear3 = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & 10028)
-                lngStrYear = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & 10029)
+                lngStrYear3 = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YGENERATE)
+                lngStrYear = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YCONSUME)
 			End If
 			
             size = ExplanatoryGrGrp.MeasureString(lngStrYear3, frmElectric.Font)

@@ -159,13 +159,13 @@ Module basRegistry
                     End If
                 Else
                     '     取得したCOM名が無効な場合
-                    MsgBox(My.Resources.ResourceManager.GetString("str" & 40005), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & 40000))
+                    MsgBox(My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_PORT_NOCONNECT), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))
                     Call SetComboList(FrmElectric)
                     GoTo Get_Port_Exit
                 End If
             Else
                 ' USB COM名が取得出来なかった場合
-                MsgBox(My.Resources.ResourceManager.GetString("str" & 40005), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & 40000))
+                MsgBox(My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_PORT_NOCONNECT), MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))
                 Call SetComboList(FrmElectric)
                 GoTo Get_Port_Exit
             End If

@@ -597,7 +597,7 @@ Err_CheckCommand:
                 If Not PortOpen() Then
                     Cursor.Current = Cursors.Default
                     frmElectric.SignalSwitch.Enabled = False
-                    MsgBox(My.Resources.ResourceManager.GetString("str" & 30010) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30018), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & 30000))
+                    MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_PORT_OPEN) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_CONNECT), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
                     SendReadRequireCmd = ERR_CRITICAL
                     Exit Function
                 End If
@@ -610,7 +610,7 @@ Err_CheckCommand:
                 If Not PortOpen() Then
                     Cursor.Current = Cursors.Default
                     frmElectric.SignalSwitch.Enabled = False
-                    MsgBox(My.Resources.ResourceManager.GetString("str" & 30010) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30018), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & 30000))
+                    MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_PORT_OPEN) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_CONNECT), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
                     SendReadRequireCmd = ERR_CRITICAL
                     Exit Function
                 End If
@@ -869,11 +869,11 @@ Err_RecvDataReplySend:
         If lngResult = ERR_GENERAL Then
             Cursor.Current = Cursors.Default
             If g_ConnectBusy Then
-                MsgBox(My.Resources.ResourceManager.GetString("str" & 30003) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30009), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & 30000))
+                MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
             End If
         Else
             Cursor.Current = Cursors.Default
-            MsgBox(My.Resources.ResourceManager.GetString("str" & 30004) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30009), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & 30000))
+            MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TRANSMIT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
         End If
 
         With frmElectric

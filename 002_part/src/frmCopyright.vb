@@ -17,7 +17,7 @@ Friend Class frmCopyright
 		Me.Text = "バージョン情報"
 		' エコノナビット: ソフト名
 		' プロダクトバージョン
-		lblVersion.Text = "エコノナビットⅱ " & My.Resources.ResourceManager.GetString("str" & CStr(10023)) & vbCrLf & "Version " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Resources.ResourceManager.GetString("str" & CStr(51000))
+		lblVersion.Text = "エコノナビットⅱ " & My.Resources.ResourceManager.GetString("str" & ID_MENU_VERSION_ELECTRIC) & vbCrLf & "Version " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & My.Resources.ResourceManager.GetString("str" & ID_COPYRIGHT_64BIT)
 		
 		lblCopyright.Text = "Copyright (C) 2010 JALROVIK Corporation" & vbCrLf & "All Rights Reserved."
 		

@@ -73,7 +73,7 @@ Partial Friend Class frmElectric
         If lblTranceSignal(0).BackColor = System.Drawing.SystemColors.Control Then
             lblWarning(0).Text = ""
         Else
-            lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & 20006)
+            lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & ID_MSG_READ_STANDBY)
         End If
 
         Exit Sub
@@ -84,7 +84,7 @@ L0:
             lblTranceSignal(i).BackColor = System.Drawing.SystemColors.Control
             lblWarning(0).Text = ""
         Next
-        If lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & 20006) Then
+        If lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & ID_MSG_READ_STANDBY) Then
             lblWarning(0).Text = ""
         End If
         'UPGRADE_WARNING: オブジェクト PortMonitor.Enabled の既定プロパティを解決できませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm' をクリックしてください。
@@ -96,12 +96,12 @@ L0:
         On Error GoTo L0
         Dim ret As DialogResult
         With dlgFileSaveSave
-            .Filter = My.Resources.ResourceManager.GetString("str" & 12002) & "(" & My.Resources.ResourceManager.GetString("str" & 12000) & ") |" & My.Resources.ResourceManager.GetString("str" & 12000)
+            .Filter = My.Resources.ResourceManager.GetString("str" & ID_FILE_TYPE_CSV) & "(" & My.Resources.ResourceManager.GetString("str" & ID_CSV_FILE_TYPE) & ") |" & My.Resources.ResourceManager.GetString("str" & ID_CSV_FILE_TYPE)
             ret = dlgFileSaveSave.ShowDialog()
             If ret = System.Windows.Forms.DialogResult.Cancel Then Exit Sub
 
             If Not Check_ExtendCSV(dlgFileSaveSave.FileName) Then
-                MsgBox(My.Resources.ResourceManager.GetString("str" & 30001) & vbCrLf & My.Resources.ResourceManager.GetString("str" & 30002), MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, My.Resources.ResourceManager.GetString("str" & 30000))
+                MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_EXTENSION_FIRST) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_EXTENSION_LAST), MsgBoxStyle.Critical + MsgBoxStyle.OKOnly, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
             Else
                 Call DataSaveCSVFile(dlgFileSaveSave.FileName, m_CSVoutput)
             End If
@@ -195,19 +195,19 @@ L0:
             ' The year is stored as SelectedIndex + 1999 and the month as the raw index, so
             ' whatever reads these values back must undo the same offsets.
             If m_BeforeVistaFlg = True Then
-                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & 11003), My.Resources.ResourceManager.GetString("str" & 11004), .cmbYear(0).SelectedIndex + 1999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & 11000))
-                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & 11003), My.Resources.ResourceManager.GetString("str" & 11005), .cmbMonth(0).SelectedIndex, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & 11000))
-                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & 11003), "Year2", .cmbYear(1).SelectedIndex + 1999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & 11000))
-                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & 11003), "Month2", .cmbMonth(1).SelectedIndex, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & 11000))
-                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & 11003), "Year3", .cmbYear(2).SelectedIndex + 1999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & 11000))
-                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & 11003), "Month3", .cmbMonth(2).SelectedIndex, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & 11000))
+                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), .cmbYear(0).SelectedIndex + 1999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), .cmbMonth(0).SelectedIndex, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Year2", .cmbYear(1).SelectedIndex + 1999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Month2", .cmbMonth(1).SelectedIndex, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Year3", .cmbYear(2).SelectedIndex + 1999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+                Call WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Month3", .cmbMonth(2).SelectedIndex, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
             Else
-                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & 11003), My.Resources.ResourceManager.GetString("str" & 11004), .cmbYear(0).SelectedIndex + 1999)
-                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & 11003), My.Resources.ResourceManager.GetString("str" & 11005), .cmbMonth(0).SelectedIndex)
-                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & 11003), "Year2", .cmbYear(1).SelectedIndex + 1999)
-                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & 11003), "Month2", .cmbMonth(1).SelectedIndex)
-                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & 11003), "Year3", .cmbYear(2).SelectedIndex + 1999)
-                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & 11003), "Month3", .cmbMonth(2).SelectedIndex)
+                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), .cmbYear(0).SelectedIndex + 1999)
+                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), .cmbMonth(0).SelectedIndex)
+                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Year2", .cmbYear(1).SelectedIndex + 1999)
+                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Month2", .cmbMonth(1).SelectedIndex)
+                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Year3", .cmbYear(2).SelectedIndex + 1999)
+                Call SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Month3", .cmbMonth(2).SelectedIndex)
             End If
         End With
 

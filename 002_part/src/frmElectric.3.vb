@@ -36,16 +36,16 @@ Partial Friend Class frmElectric
         ' is re-enabled so the user can change the choice.
         If optMachine(1).Checked And chkEconavi.CheckState = CheckState.Checked Then
             '保守モードの時にエコナビチェックは行えない
-            MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(30017)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(30000)))
+            MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_NO_READ), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
             cmdStart.Enabled = True
             '転送ボタンを有効にする（2015/03/12画面クリアバグ）
 
             Exit Sub
         End If
 
-        If chkEconavi.CheckState = CheckState.Checked And cmdStart.Text = My.Resources.ResourceManager.GetString("str" & CStr(10013)) Then
+        If chkEconavi.CheckState = CheckState.Checked And cmdStart.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START) Then
             '転送ボタンがエコナビ設定取得の時だけ転送に際してbpsをチェック
-            If MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(20003)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(20004)), MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Resources.ResourceManager.GetString("str" & CStr(20001))) = MsgBoxResult.No Then
+            If MsgBox(My.Resources.ResourceManager.GetString("str" & ID_MSG_OLD_DATA_READ1) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_MSG_OLD_DATA_READ2), MsgBoxStyle.Question + MsgBoxStyle.YesNo, My.Resources.ResourceManager.GetString("str" & ID_MSG_TITLE_CONVERT)) = MsgBoxResult.No Then
                 '該当のUSBシリアルポートがダメな場合は転送ボタンを有効にして処理を終了する
                 cmdStart.Enabled = True
                 Exit Sub
@@ -155,8 +155,8 @@ Partial Friend Class frmElectric
                 PortMonitor.Enabled = True
 
                 lblWarning(0).Text = ""
-                MsgBox("転送データの保存に失敗しました。" & vbCrLf & "管理者権限で実行されているかを確認してください。", MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & CStr(40000)))
-                lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & CStr(20002))
+                MsgBox("転送データの保存に失敗しました。" & vbCrLf & "管理者権限で実行されているかを確認してください。", MsgBoxStyle.Critical, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))
+                lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & ID_MSG_TRANCE_END)
                 lngErr = FormStateChangeMainte(Me)
                 cmdStart.Enabled = True '2015/03/12
 
@@ -174,9 +174,9 @@ Partial Friend Class frmElectric
         '変更点[O-37]END
 
         lblWarning(0).Text = ""
-        MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(20002)), vbInformation, My.Resources.ResourceManager.GetString("str" & CStr(40000)))   '正常終了
+        MsgBox(My.Resources.ResourceManager.GetString("str" & ID_MSG_TRANCE_END), vbInformation, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))   '正常終了
 
-        lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & CStr(20002))
+        lblWarning(0).Text = My.Resources.ResourceManager.GetString("str" & ID_MSG_TRANCE_END)
         lngErr = FormStateChangeMainte(Me)
         '2012/02/29 推奨環境追加
         System.Windows.Forms.Application.DoEvents()
@@ -187,8 +187,8 @@ Partial Friend Class frmElectric
         m_hFSO = New Scripting.FileSystemObject
 
         If optMachine(0).Checked Then
-            If m_hFSO.FileExists(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13000))) Then
-                m_hFile = m_hFSO.GetFile(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13000)))
+            If m_hFSO.FileExists(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE1)) Then
+                m_hFile = m_hFSO.GetFile(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE1))
                 ' Clears every attribute bit except Hidden, which drops ReadOnly so Delete can
                 ' remove a file that an earlier run marked read-only.
                 m_hFile.Attributes = m_hFile.Attributes And Scripting.FileAttribute.Hidden
@@ -197,14 +197,14 @@ Partial Friend Class frmElectric
 
             ' Both files are deleted first because a Binary-mode open does not truncate an
             ' existing file, so a shorter transfer would otherwise leave old bytes at the end.
-            If m_hFSO.FileExists(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13002))) Then
-                m_hFile = m_hFSO.GetFile(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13002)))
+            If m_hFSO.FileExists(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE1_B)) Then
+                m_hFile = m_hFSO.GetFile(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE1_B))
                 m_hFile.Attributes = m_hFile.Attributes And Scripting.FileAttribute.Hidden
                 m_hFile.Delete()
             End If
-            strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13000))
+            strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE1)
         Else
-            strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13005))
+            strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE3)
             If m_hFSO.FileExists(strFileName) Then m_hFSO.GetFile(strFileName).Delete()
         End If
 
@@ -229,28 +229,28 @@ Partial Friend Class frmElectric
         'エコナビからの読み出しの場合はコピー先はなし
         If optMachine(0).Checked Then
             ' The file just written is copied to the second data name for optMachine(0) only.
-            FileCopy(strFileName, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13002)))
+            FileCopy(strFileName, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE1_B))
         End If
 
         '変更前：編集ファイル取得処理
-        strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000))
+        strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH)
         ' Before Vista the settings go to the INI file in m_AppDataPath; from Vista on they go to
         ' the registry through SaveSetting under "ECONONAVIT2".
         If m_BeforeVistaFlg Then
-            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & CStr(11001)), My.Resources.ResourceManager.GetString("str" & CStr(11004)), CStr(Year(Today)), strFileName)
-            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & CStr(11001)), My.Resources.ResourceManager.GetString("str" & CStr(11005)), CStr(Month(Today)), strFileName)
-            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & CStr(11001)), My.Resources.ResourceManager.GetString("str" & CStr(11006)), CStr(DateAndTime.Day(Today)), strFileName)
+            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), CStr(Year(Today)), strFileName)
+            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), CStr(Month(Today)), strFileName)
+            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_DAY), CStr(DateAndTime.Day(Today)), strFileName)
         Else
-            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11001)), My.Resources.ResourceManager.GetString("str" & CStr(11004)), CStr(Year(Today)))
-            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11001)), My.Resources.ResourceManager.GetString("str" & CStr(11005)), CStr(Month(Today)))
-            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11001)), My.Resources.ResourceManager.GetString("str" & CStr(11006)), CStr(DateAndTime.Day(Today)))
+            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), CStr(Year(Today)))
+            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), CStr(Month(Today)))
+            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_DAY), CStr(DateAndTime.Day(Today)))
 
         End If
 
 
         'CSVファイルを作成する
         ''V1.5.8
-        strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13004))
+        strFileName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_CSV)
 
         '前回の転送時のCSVファイルが残っていたら消す
         If m_hFSO.FileExists(strFileName) Then
@@ -268,7 +268,7 @@ Partial Friend Class frmElectric
             Dim hFS As Scripting.FileSystemObject
             hFS = New Scripting.FileSystemObject
 
-            m_hFile = hFS.GetFile(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13004)))
+            m_hFile = hFS.GetFile(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_CSV))
             '読み取り専用・隠し属性
             m_hFile.Attributes = Scripting.FileAttribute.ReadOnly Or Scripting.FileAttribute.Hidden
             hFS = Nothing
@@ -300,14 +300,14 @@ Partial Friend Class frmElectric
     Private Sub frmElectric_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         'app.ini初期設定ファイルの設定
         If m_BeforeVistaFlg Then
-            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & CStr(11001)), "Initial", "1", m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
+            WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), "Initial", "1", m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
         Else
-            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11001)), "Initial", "1")
+            SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), "Initial", "1")
         End If
 
         ' Closing is refused while any of the three buttons shows the str10015 caption, so the
         ' window cannot close in the middle of an exchange.
-        If cmdStart.Text = My.Resources.ResourceManager.GetString("str" & CStr(10015)) Or cmdDataWrite.Text = My.Resources.ResourceManager.GetString("str" & CStr(10015)) Or cmdSoftWrite.Text = My.Resources.ResourceManager.GetString("str" & CStr(10015)) Then
+        If cmdStart.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP) Or cmdDataWrite.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP) Or cmdSoftWrite.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_STOP) Then
             eventArgs.Cancel = True
         End If
     End Sub
@@ -372,7 +372,7 @@ Partial Friend Class frmElectric
         End If
         On Error GoTo 0
         ''２－３．中間ファイル
-        strFilePath = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13001))
+        strFilePath = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)
         '属性ごとにサーチ
         If Dir(strFilePath, FileAttribute.ReadOnly Or FileAttribute.Hidden) <> "" Then
         ElseIf Dir(strFilePath, FileAttribute.Hidden) <> "" Then
@@ -416,21 +416,21 @@ Partial Friend Class frmElectric
         If m_BeforeVistaFlg Then
             '使用時間バージョンライト（2009/05までのバージョンをメモ帳起動でも
             'バージョンアップになるようにする）
-            m_IniBlock = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11008)), My.Resources.ResourceManager.GetString("str" & CStr(11010)), 0, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
+            m_IniBlock = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BAUDRATE), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BLOCKSIZE), 0, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
         Else
             '2012/02/03
             '旧COCOAからの移行を検証
-            m_IniBlock = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11008)), My.Resources.ResourceManager.GetString("str" & CStr(11010)), CStr(0)))
+            m_IniBlock = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BAUDRATE), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BLOCKSIZE), CStr(0)))
         End If
 
         m_IniBlock = 0
 
         'INIファイルの読み出し
         If m_BeforeVistaFlg Then
-            m_CSVoutput = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11001)), "CSVFILE", 0, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
+            m_CSVoutput = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), "CSVFILE", 0, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
         Else
             '2012/02/03
-            m_CSVoutput = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11001)), "CSVFILE", CStr(0)))
+            m_CSVoutput = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), "CSVFILE", CStr(0)))
         End If
 
         '二次元データエリアの確保
@@ -446,16 +446,16 @@ Partial Friend Class frmElectric
         '中間ファイル読み込み
         m_hFSO = New Scripting.FileSystemObject
         '中間ファイルが存在しなければ
-        If m_hFSO.FileExists(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(13001))) = False Then
+        If m_hFSO.FileExists(m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)) = False Then
             '中間ファイルを作り　実行開始日付けを入れる
             SaveMiddleFile2(Me)
 
             '開始日付け
             '変更前：編集ファイル取得処理
             If m_BeforeVistaFlg Then
-                WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & CStr(11001)), "StartDate", FormatDateTime(Now, DateFormat.GeneralDate), m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
+                WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), "StartDate", FormatDateTime(Now, DateFormat.GeneralDate), m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
             Else
-                SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11001)), "StartDate", FormatDateTime(Now, DateFormat.GeneralDate))
+                SaveSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_DOWNLOAD), "StartDate", FormatDateTime(Now, DateFormat.GeneralDate))
             End If
         Else
             bRet = Data_ReadMidlle3(m_AppDataPath)

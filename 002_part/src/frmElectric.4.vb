@@ -35,7 +35,7 @@ check_port:
             If GetOpened() = False Then
                 ' タイマーカウントを終了
                 SignalSwitch.Enabled = False
-                MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(30010)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(30018)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(30000)))
+                MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_PORT_OPEN) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_CONNECT), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
                 RecvCommand = -2
                 Exit Function
             End If
@@ -45,7 +45,7 @@ check_port:
                 ' タイマーカウントを終了
                 SignalSwitch.Enabled = False
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-                MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(30003)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(30009)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(30000)))
+                MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
                 RecvCommand = -2
                 Exit Function
             End If
@@ -65,7 +65,7 @@ check_port:
                     ' タイマーカウントを終了
                     SignalSwitch.Enabled = False
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-                    MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(30003)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(30009)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(30000)))
+                    MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
                     RecvCommand = -2
                     Exit Function
                 End If
@@ -126,7 +126,7 @@ check_port:
 RecvCommand_Err: 
         ' タイマーカウントを終了
         SignalSwitch.Enabled = False
-        MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(30000)))
+        MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
         RecvCommand = -2
         Exit Function
 	End Function
@@ -154,14 +154,14 @@ RecvCommand_Err:
 		If intRet < 0 Then
 			SignalSwitch.Enabled = False 'タイマを停止
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-			MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(30003)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(30009)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(30000)))
+			MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 			RecvReplyWrite = -2
 			Exit Function
 		ElseIf intRet = 0 Then 
             'タイムアウトエラー
 			SignalSwitch.Enabled = False 'タイマを停止
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
-			MsgBox(My.Resources.ResourceManager.GetString("str" & CStr(30004)) & vbCrLf & My.Resources.ResourceManager.GetString("str" & CStr(30009)), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & CStr(30000)))
+			MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TRANSMIT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
 			RecvReplyWrite = -2
 			Exit Function
 		End If
@@ -235,11 +235,11 @@ RecvCommand_Err:
 		' ACount stays 0 when the tab text matches none of the three strings, so the first
 		' indicator blinks.
 		Select Case SSTab.Text
-			Case My.Resources.ResourceManager.GetString("str" & CStr(10003))
+			Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_READ)
 				ACount = 0
-			Case My.Resources.ResourceManager.GetString("str" & CStr(10005))
+			Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_WRITE)
 				ACount = 1
-			Case My.Resources.ResourceManager.GetString("str" & CStr(10006))
+			Case My.Resources.ResourceManager.GetString("str" & ID_TAB_SOFT_WRITE)
 				ACount = 2
 		End Select
 		
@@ -260,11 +260,11 @@ RecvCommand_Err:
 		
 		If chkEconavi.CheckState = System.Windows.Forms.CheckState.Checked Then
 			Select Case SSTab.Text
-				Case My.Resources.ResourceManager.GetString("str" & CStr(10003))
+				Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_READ)
 					ACount = 0
-				Case My.Resources.ResourceManager.GetString("str" & CStr(10005))
+				Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_WRITE)
 					ACount = 1
-				Case My.Resources.ResourceManager.GetString("str" & CStr(10006))
+				Case My.Resources.ResourceManager.GetString("str" & ID_TAB_SOFT_WRITE)
 					ACount = 2
 			End Select
 			
@@ -381,38 +381,38 @@ RecvCommand_Err:
 	Public Sub Form_Setteing()
         Dim intRow As Byte
 
-		Me.SSTab.TabPages(0).Text = "       " & My.Resources.ResourceManager.GetString("str" & CStr(10003)) & "       "
-		Me.SSTab.TabPages(1).Text = "         " & My.Resources.ResourceManager.GetString("str" & CStr(10004)) & "         "
+		Me.SSTab.TabPages(0).Text = "       " & My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_READ) & "       "
+		Me.SSTab.TabPages(1).Text = "         " & My.Resources.ResourceManager.GetString("str" & ID_TAB_ELECTRIC_COMPARE) & "         "
 		
 		'TabStripの初期選択設定
 		Me.SSTab.SelectedIndex = 0
 
         ' ポート通信状況
 		For intRow = 0 To 2
-			lblPort(intRow).Text = My.Resources.ResourceManager.GetString("str" & CStr(10007))
-			lblSignal(intRow).Text = My.Resources.ResourceManager.GetString("str" & CStr(10008))
+			lblPort(intRow).Text = My.Resources.ResourceManager.GetString("str" & ID_LABEL_PORT)
+			lblSignal(intRow).Text = My.Resources.ResourceManager.GetString("str" & ID_LABEL_SIGNAL)
 		Next intRow
-		lblGraph1.Text = My.Resources.ResourceManager.GetString("str" & CStr(10009))
-		lblGraph2.Text = My.Resources.ResourceManager.GetString("str" & CStr(10010))
-		lblGraph3.Text = My.Resources.ResourceManager.GetString("str" & CStr(10011))
-		lblGrapgDisp.Text = My.Resources.ResourceManager.GetString("str" & CStr(10036))
+		lblGraph1.Text = My.Resources.ResourceManager.GetString("str" & ID_LABEL_GRAPH1)
+		lblGraph2.Text = My.Resources.ResourceManager.GetString("str" & ID_LABEL_GRAPH2)
+		lblGraph3.Text = My.Resources.ResourceManager.GetString("str" & ID_LABEL_GRAPH3)
+		lblGrapgDisp.Text = My.Resources.ResourceManager.GetString("str" & ID_LABEL_GRAPHDISP)
 		
 		'画面最下段ボタン
 		For intRow = 0 To 3
-			cmdEnd(intRow).Text = My.Resources.ResourceManager.GetString("str" & CStr(10016))
+			cmdEnd(intRow).Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_END)
 		Next intRow
-		cmdStart.Text = My.Resources.ResourceManager.GetString("str" & CStr(10013))
-		cmdOK.Text = My.Resources.ResourceManager.GetString("str" & CStr(10017))
-		cmdPrint.Text = My.Resources.ResourceManager.GetString("str" & CStr(10018))
-		cmdCreateCSV.Text = My.Resources.ResourceManager.GetString("str" & CStr(10019))
+		cmdStart.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_READ_START)
+		cmdOK.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_OK)
+		cmdPrint.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_PRINT)
+		cmdCreateCSV.Text = My.Resources.ResourceManager.GetString("str" & ID_BUTTON_CREATE_CSV)
 		
 		'エコナビチェックボタン
-		chkEconavi.Text = My.Resources.ResourceManager.GetString("str" & CStr(10037))
+		chkEconavi.Text = My.Resources.ResourceManager.GetString("str" & ID_LABEL_MESSAGE1)
 		
 		'月別予約チェックボタン
-		chkMonthAppoint.Text = My.Resources.ResourceManager.GetString("str" & CStr(10020))
+		chkMonthAppoint.Text = My.Resources.ResourceManager.GetString("str" & ID_CHECKBOX_MONTH)
 		
-		Me.Text = My.Resources.ResourceManager.GetString("str" & CStr(10001))
+		Me.Text = My.Resources.ResourceManager.GetString("str" & ID_FORM_TITLE_ELECTRIC)
 		
 		' Index 3 is removed before index 2; in the other order the old tab 3 would shift to index
 		' 2 and RemoveAt(3) would throw. Only tabs 0 and 1 remain.
@@ -455,14 +455,14 @@ RecvCommand_Err:
 		Dim profName, keyname, defName As String
 		Dim lpreturnstring As Integer
 		If m_BeforeVistaFlg Then
-			profName = My.Resources.ResourceManager.GetString("str" & CStr(11008))
-			keyname = My.Resources.ResourceManager.GetString("str" & CStr(11009))
-			defName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000))
+			profName = My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BAUDRATE)
+			keyname = My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_TRANCERATE)
+			defName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH)
 			m_BaudRate = GetPrivateProfileInt(profName, keyname, 38400, defName)
 		Else
 			' On Vista and later the rate comes from the per-user VB registry settings rather than
 			' the INI file; both sources default to 38400.
-			m_BaudRate = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & CStr(11008)), My.Resources.ResourceManager.GetString("str" & CStr(11009)), 38400))
+			m_BaudRate = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BAUDRATE), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_TRANCERATE), 38400))
 		End If
 		
 		'TRACE.INI の設定を取得し、正規以外はデフォルトの38400を設定する

@@ -28,17 +28,17 @@ Partial Friend Class frmElectric
 		For i = 0 To 2
 			' Each placeholder is added first so that it sits at index 0, which SetGraphCombo and
 			' the checks below rely on.
-			Me.cmbYear(CShort(i)).Items.Add(My.Resources.ResourceManager.GetString("str" & CStr(10032)))
-			Me.cmbMonth(CShort(i)).Items.Add(My.Resources.ResourceManager.GetString("str" & CStr(10032)))
+			Me.cmbYear(CShort(i)).Items.Add(My.Resources.ResourceManager.GetString("str" & ID_GRAPH_NO_APPOINT))
+			Me.cmbMonth(CShort(i)).Items.Add(My.Resources.ResourceManager.GetString("str" & ID_GRAPH_NO_APPOINT))
 		Next 
 		
 		For i = 0 To 2
 			For ii = 0 To 49
-				Me.cmbYear(CShort(i)).Items.Add(CStr(2000 + ii) & My.Resources.ResourceManager.GetString("str" & CStr(40009)))
+				Me.cmbYear(CShort(i)).Items.Add(CStr(2000 + ii) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR))
 			Next 
 			
 			For ii = 1 To 12
-				Me.cmbMonth(CShort(i)).Items.Add(CStr(ii) & My.Resources.ResourceManager.GetString("str" & CStr(40010)))
+				Me.cmbMonth(CShort(i)).Items.Add(CStr(ii) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH))
 			Next 
 			Me.cmbYear(CShort(i)).SelectedIndex = 0
 			Me.cmbMonth(CShort(i)).SelectedIndex = 0
@@ -54,16 +54,16 @@ Partial Friend Class frmElectric
 		'グラフ表示期間コンボボックス表示内容を決める
 		If m_BeforeVistaFlg Then '<---2012.03.06
 			'グラフ表示期間コンボボックス表示内容を決める
-			YearCombo = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11003)), My.Resources.ResourceManager.GetString("str" & CStr(11004)), 9999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
-			MonthCombo = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11003)), My.Resources.ResourceManager.GetString("str" & CStr(11005)), 99, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
-			YearCombo1 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11003)), "Year2", 9999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
-			MonthCombo1 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11003)), "Month2", 99, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
-			YearCombo2 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11003)), "Year3", 9999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
-			MonthCombo2 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & CStr(11003)), "Month3", 99, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
+			YearCombo = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), 9999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+			MonthCombo = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), 99, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+			YearCombo1 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Year2", 9999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+			MonthCombo1 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Month2", 99, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+			YearCombo2 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Year3", 9999, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+			MonthCombo2 = GetPrivateProfileInt(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), "Month3", 99, m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
 		Else 'Vistaの場合は読み書き違うPATHになる
-			tmpstr = My.Resources.ResourceManager.GetString("str" & CStr(11003))
-			YearCombo = Val(GetSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & CStr(11004)), 9999))
-			MonthCombo = Val(GetSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & CStr(11005)), 99))
+			tmpstr = My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH)
+			YearCombo = Val(GetSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), 9999))
+			MonthCombo = Val(GetSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), 99))
 			
 			YearCombo1 = Val(GetSetting("ECONONAVIT2", tmpstr, "Year2", 9999))
 			MonthCombo1 = Val(GetSetting("ECONONAVIT2", tmpstr, "Month2", 99))
@@ -94,12 +94,12 @@ Partial Friend Class frmElectric
 			YearCombo = Year(Today)
 			MonthCombo = Month(Today)
 			If m_BeforeVistaFlg Then '<---2012.03.06
-				WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & CStr(11003)), My.Resources.ResourceManager.GetString("str" & CStr(11004)), CStr(YearCombo), m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
-				WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & CStr(11003)), My.Resources.ResourceManager.GetString("str" & CStr(11005)), CStr(MonthCombo), m_AppDataPath & My.Resources.ResourceManager.GetString("str" & CStr(11000)))
+				WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), CStr(YearCombo), m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
+				WritePrivateProfileString(My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), CStr(MonthCombo), m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH))
 			Else 'Vistaの場合は読み書きのPATHが違う
-				tmpstr = My.Resources.ResourceManager.GetString("str" & CStr(11003))
-				SaveSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & CStr(11004)), CStr(YearCombo))
-				SaveSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & CStr(11005)), CStr(MonthCombo))
+				tmpstr = My.Resources.ResourceManager.GetString("str" & ID_INIFILE_SECTION_GRAPH)
+				SaveSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_YEAR), CStr(YearCombo))
+				SaveSetting("ECONONAVIT2", tmpstr, My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_MONTH), CStr(MonthCombo))
 			End If
 		End If
 		

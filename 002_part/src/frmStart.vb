@@ -52,7 +52,7 @@ Friend Class frmStart
         ' End stops the whole application, not just this form.
         If System.Diagnostics.Process.GetProcessesByName(System.Diagnostics.Process.GetCurrentProcess.ProcessName).Length > 1 Then
             'すでに起動していると判断する
-            MsgBox("既に起動しています。", MsgBoxStyle.Information, My.Resources.ResourceManager.GetString("str" & 40000))
+            MsgBox("既に起動しています。", MsgBoxStyle.Information, My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_TITLE))
             End
         End If
 
