@@ -353,9 +353,9 @@ Get_Port_Exit:
                 End If
             Next ShortIndex
             If CheckCOMPort = True Then
-                ' Type 1 is REG_SZ. The value's data under SERIALCOMM is the port name, and
-                ' the port name and the active port are set to the same text.
-                frmElectric.m_strPortName = CStr(RegGetValue(HKEY_LOCAL_MACHINE, "HARDWARE\DEVICEMAP\SERIALCOMM", strPortName, 1, ""))
+                ' The value's data under SERIALCOMM is the port name, and the port name and
+                ' the active port are set to the same text.
+                frmElectric.m_strPortName = CStr(RegGetValue(HKEY_LOCAL_MACHINE, "HARDWARE\DEVICEMAP\SERIALCOMM", strPortName, REG_SZ, ""))
                 frmElectric.m_strActiveCOM = frmElectric.m_strPortName
             End If
         End If

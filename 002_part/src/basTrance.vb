@@ -981,9 +981,9 @@ LABEL_readSum:
 
             strHex = Microsoft.VisualBasic.Right(Hex(lngSum), 2)
 
-            ' LF (10) serves here as the index of the checksum byte, the last of the 11 read. A
-            ' sum of ten bytes stays below &HFF01, so strHex always has two digits.
-            If strHex <> Microsoft.VisualBasic.Right("0" & Hex(bytTempIn(LF)), 2) Then
+            ' Index 10 is the checksum byte, the last of the 11 read. A sum of ten bytes stays
+            ' below &HFF01, so strHex always has two digits.
+            If strHex <> Microsoft.VisualBasic.Right("0" & Hex(bytTempIn(10)), 2) Then
                 RecvMonitorVersion = ERR_CRITICAL
                 Exit Function
             End If
@@ -1011,7 +1011,7 @@ Err_RecvMonitorVersion:
         ' If the constructor throws, e.g. on a baud rate of zero or less, g_serialPort keeps its
         ' previous value, which is Nothing on first use.
         On Error Resume Next
-        g_serialPort = New SerialPort("COM" & objForm.m_PortNumber.ToString, objForm.m_BaudRate, System.IO.Ports.Parity.None, 8, StopBits.One)
+        g_serialPort = New SerialPort("COM" & objForm.m_PortNumber.ToString, objForm.m_BaudRate, System.IO.Ports.Parity.None, DATA_BITS, StopBits.One)
     End Sub
 
     Public Function GetOpened() As Boolean

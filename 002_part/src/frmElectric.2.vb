@@ -128,7 +128,7 @@ L0:
 	
 	Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         picExplanatory.Visible = True
-        GraphValueDraw(1)
+        GraphValueDraw(GRAPH_DISP)
 	End Sub
 	
 	''' <summary>
@@ -153,7 +153,7 @@ L0:
             Exit Sub
         End If
 
-        If objPicture1 = 1 Then
+        If objPicture1 = GRAPH_DISP Then
             Gra = Graphics.FromImage(picTarget.Image)
             If Not picValue.Image Is Nothing Then
                 picValue.Image.Dispose()
@@ -184,8 +184,8 @@ L0:
             ObjSrcCtrl = picBackGraph
         End If
 
-        ' 1 is CheckState.Checked. The scroll bar is shown only in the daily view.
-        If chkMonthAppoint.CheckState = 1 Then
+        ' The scroll bar is shown only in the daily view.
+        If chkMonthAppoint.CheckState = CheckState.Checked Then
             HScroll1.Visible = True
         Else
             HScroll1.Visible = False
@@ -326,7 +326,7 @@ L0:
         If PD.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             ' Printing draws into the back buffers. DoEvents lets pending window messages run
             ' before PrintForClipbord.
-            Call GraphValueDraw(0)
+            Call GraphValueDraw(GRAPH_PRINT)
             Application.DoEvents()
             Call PrintForClipbord(Me)
         End If

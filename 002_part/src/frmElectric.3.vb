@@ -50,9 +50,8 @@ Partial Friend Class frmElectric
                 cmdStart.Enabled = True
                 Exit Sub
             End If
-            ' &H9600 is 38400 bps, used only for this read; it is set back to m_BaudRate once
-            ' phase 8 is done.
-            g_serialPort.BaudRate = &H9600
+            ' Used only for this transfer; it is set back to m_BaudRate after the read below.
+            g_serialPort.BaudRate = CBR_38400
         End If
 
         If g_ConnectBusy = False Then
@@ -79,10 +78,10 @@ Partial Friend Class frmElectric
 
             Cursor.Current = Cursors.AppStarting  'マウスカーソルを砂時計にする
 
-            lngErr = SendReadRequireCmd(8, Me)  'エコナビ以外はライトコマンドからのインタフェース
-            ' -2 means the read request could not be sent; the buttons, port state and polling are
-            ' put back as they were before the click.
-            If lngErr = -2 Then
+            lngErr = SendReadRequireCmd(MCMD_READDATA_S, Me)  'エコナビ以外はライトコマンドからのインタフェース
+            ' ERR_CRITICAL means the read request could not be sent; the buttons, port state and
+            ' polling are put back as they were before the click.
+            If lngErr = ERR_CRITICAL Then
                 SignalSwitch.Enabled = False
                 'データの転送を行えないため、ボタンの状態を初期状態に戻す
                 ButtonOnOff_ChangeMain(2, Me)
@@ -101,7 +100,7 @@ Partial Friend Class frmElectric
 
             lblWarning(0).Text = "データを転送中です。"
             'フェーズ 8
-            lngErr = ReadDataEco2(8, m_bytRecvData, Me)
+            lngErr = ReadDataEco2(MCMD_READDATA_S, m_bytRecvData, Me)
             If lngErr <> 0 Then
                 SignalSwitch.Enabled = False
                 'データの転送を行えないため、ボタンの状態を初期状態に戻す
@@ -337,7 +336,6 @@ Partial Friend Class frmElectric
         Dim iWinVer As Integer
         Dim strWinPath As String
         Dim strFilePath As String
-        Dim lngTmpCode As Integer
         Dim strMsg As String
 
         m_AppName = "電力管理ソフト"
@@ -357,11 +355,9 @@ Partial Friend Class frmElectric
         'レジストリ or iniファイルパスの変更
         'システムのドライブを調べる
         If iWinVer < 500 Then
-            lngTmpCode = 26
-            strWinPath = getWindowsFolder(lngTmpCode)
+            strWinPath = getWindowsFolder(CSIDL_APPDATA)
         Else
-            lngTmpCode = 35
-            strWinPath = getWindowsFolder(lngTmpCode)
+            strWinPath = getWindowsFolder(CSIDL_COMMON_APPDATA)
         End If
         m_AppDataPath = strWinPath & "\ECONONAVIT2"
         'ディレクトリの存在をチェック
@@ -398,7 +394,7 @@ Partial Friend Class frmElectric
         Combo_Init()
 
         'ライン初期化
-        Call LineDraw(1, Me)
+        Call LineDraw(GRAPH_DISP, Me)
 
         'SSTabの処理
         SSTab_SelectedIndexChanged(SSTab, New System.EventArgs())
@@ -530,13 +526,13 @@ Partial Friend Class frmElectric
         If Not GetOpened() Then
             g_serialPort.PortName() = "COM" & m_PortNumber.ToString()
             g_serialPort.BaudRate = m_BaudRate
-            g_serialPort.DataBits = 8
+            g_serialPort.DataBits = DATA_BITS
             g_serialPort.StopBits = System.IO.Ports.StopBits.One
             g_serialPort.Parity = System.IO.Ports.Parity.None
             ' Both timeouts are 10000 ms, so a silent unit blocks a read or write for 10 seconds
             ' before it fails.
-            g_serialPort.ReadTimeout = 10000
-            g_serialPort.WriteTimeout = 10000
+            g_serialPort.ReadTimeout = IN_TIME_OUT
+            g_serialPort.WriteTimeout = OUT_TIME_OUT
         Else
             ' During form load (g_bInitFlag True) the buffers are left alone. Otherwise any stale
             ' bytes from an aborted exchange are dropped.

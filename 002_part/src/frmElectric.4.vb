@@ -31,12 +31,12 @@ Partial Friend Class frmElectric
 
 check_port:
             ' The port is checked before every byte, so a closed port ends the read at once with
-            ' -2.
+            ' ERR_CRITICAL.
             If GetOpened() = False Then
                 ' タイマーカウントを終了
                 SignalSwitch.Enabled = False
                 MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_PORT_OPEN) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_CONNECT), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
-                RecvCommand = -2
+                RecvCommand = ERR_CRITICAL
                 Exit Function
             End If
             intRet = ReadB(bytBuffer, 1)
@@ -46,7 +46,7 @@ check_port:
                 SignalSwitch.Enabled = False
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                 MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
-                RecvCommand = -2
+                RecvCommand = ERR_CRITICAL
                 Exit Function
             End If
             ' For other commands, bytes are appended one at a time until the port buffer is empty.
@@ -55,8 +55,8 @@ check_port:
             bytData(intLoopCount) = bytBuffer(0)
             intLoopCount = intLoopCount + 1
 
-            If lngSelCommand = 3 Then
-                ' For command 3 the first byte is a count. That many more bytes are read and
+            If lngSelCommand = MCMD_BIN Then
+                ' For MCMD_BIN the first byte is a count. That many more bytes are read and
                 ' stored from index 1, so a count of 16 yields bytData(0 To 16), and the loop ends
                 ' after this one frame.
                 intRecvLen = bytBuffer(0)
@@ -66,7 +66,7 @@ check_port:
                     SignalSwitch.Enabled = False
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
                     MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
-                    RecvCommand = -2
+                    RecvCommand = ERR_CRITICAL
                     Exit Function
                 End If
                 ReDim bytData(intRecvLen)
@@ -93,18 +93,18 @@ check_port:
             Exit Function
         End If
 
-        If lngSelCommand = 1 Then
+        If lngSelCommand = MCMD_BIN_S Then
             '旧機種の時にファイルの全体の長さを取得する
             m_lngFileLength = GetFileLength(bytData)
             ' Example: a length of 10 gives 32 Mod 10 + 1 = 3. A length of 0 raises a division
             ' error, which the handler turns into -2.
             m_lngRecvMaxRecord = (32 Mod m_lngFileLength) + 1
-        ElseIf lngSelCommand = 4 Then
-            ' Command 4 returns after the checksum check and stocks no data.
+        ElseIf lngSelCommand = MCMD_DATA_E Then
+            ' MCMD_DATA_E returns after the checksum check and stocks no data.
             RecvCommand = NomalEnd
             Exit Function
         End If
-        If lngSelCommand = 3 Then 'データ読込の時は受信データをストックする
+        If lngSelCommand = MCMD_BIN Then 'データ読込の時は受信データをストックする
             intRet = CheckLength(bytData)
             '入力データの長さが16以外の場合
             If intRet <> NomalEnd Then
@@ -122,12 +122,12 @@ check_port:
         End If
         RecvCommand = intRet
         Exit Function
-' Any runtime error in this function stops the blink timer, shows the error text and returns -2.
+' Any runtime error in this function stops the blink timer, shows the error text and returns ERR_CRITICAL.
 RecvCommand_Err: 
         ' タイマーカウントを終了
         SignalSwitch.Enabled = False
         MsgBox(Err.Description, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
-        RecvCommand = -2
+        RecvCommand = ERR_CRITICAL
         Exit Function
 	End Function
     ''********************************************************************************
@@ -155,31 +155,30 @@ RecvCommand_Err:
 			SignalSwitch.Enabled = False 'タイマを停止
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 			MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TIMEOUT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
-			RecvReplyWrite = -2
+			RecvReplyWrite = ERR_CRITICAL
 			Exit Function
 		ElseIf intRet = 0 Then 
             'タイムアウトエラー
 			SignalSwitch.Enabled = False 'タイマを停止
 			System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 			MsgBox(My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TRANSMIT) & vbCrLf & My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_RESTART), MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str" & ID_ERROR_MSG_TITLE))
-			RecvReplyWrite = -2
+			RecvReplyWrite = ERR_CRITICAL
 			Exit Function
 		End If
 		
-		' Commands 7 and 10 expect 'E', commands 13 and 14 expect 'F', and every other command
-		' expects 'e'.
-		If lngSelCommand = 7 Or lngSelCommand = 10 Then 'タイマー設定要求時
-			tmpCommand = &H45 'E
-		ElseIf lngSelCommand = 13 Or lngSelCommand = 14 Then 'ソフトバージョン書込要求時
-			tmpCommand = &H46 'F
+		' Data writes expect 'E', software writes expect 'F', and every other command expects 'e'.
+		If lngSelCommand = MCMD_WRITEDATA_S Or lngSelCommand = MCMD_WRITEDATA_P Then 'タイマー設定要求時
+			tmpCommand = CMD_NUM_DATAWRITE 'E
+		ElseIf lngSelCommand = MCMD_WRITESOFTDATA_S Or lngSelCommand = MCMD_WRITESOFT Then 'ソフトバージョン書込要求時
+			tmpCommand = CMD_NUM_SOFTWRITE 'F
 		Else
-			tmpCommand = &H65 'e
+			tmpCommand = CMD_NUM_DATAREAD 'e
 		End If
 		
-		' Byte 0 must echo the expected reply code and byte 2 must be 6. A mismatch returns -2
-		' without a message, unlike the read errors above.
-		If (tmpCommand <> bytCommandData(0)) Or (bytCommandData(2) <> &H6S) Then
-			RecvReplyWrite = -2
+		' Byte 0 must echo the expected reply code and byte 2 must be ACK. A mismatch returns
+		' ERR_CRITICAL without a message, unlike the read errors above.
+		If (tmpCommand <> bytCommandData(0)) Or (bytCommandData(2) <> ACK) Then
+			RecvReplyWrite = ERR_CRITICAL
 			Exit Function
 		End If
 		
@@ -190,10 +189,10 @@ RecvCommand_Err:
 		' Two's-complement checksum of the first three reply bytes, compared by its last two hex
 		' digits. Example: 0x45, 0x00 and 0x06 sum to 0x4B; 0x4B Xor 0xFF = 0xB4, plus 1 gives
 		' 0xB5, which must match byte 3.
-		sumValue = CShort(tmpValue Xor sumValue) + 1
+		sumValue = (tmpValue Xor sumValue) + 1
 		
 		If Strings.Right(Hex(sumValue), 2) <> Hex(bytCommandData(3)) Then
-			RecvReplyWrite = -2
+			RecvReplyWrite = ERR_CRITICAL
 			Exit Function
 		End If
 		RecvReplyWrite = NomalEnd
@@ -279,9 +278,9 @@ RecvCommand_Err:
 			End If
 			
 		Else
-			' Otherwise a version request (command 12) is the test, and all three indicators show
+			' Otherwise a version request (MCMD_MONITOR) is the test, and all three indicators show
 			' its result.
-			intRet = RecvMonitorVersion(12, Me)
+			intRet = RecvMonitorVersion(MCMD_MONITOR, Me)
 			
 			If intRet <> NomalEnd Then
 				lblTranceSignal(0).BackColor = System.Drawing.SystemColors.Control
@@ -425,7 +424,7 @@ RecvCommand_Err:
 		cmdCreateCSV.Visible = False
 		
 		'線を書く
-		LineDraw(1, Me)
+		LineDraw(GRAPH_DISP, Me)
 		
 		'背景用イメージを作成
 		picValue.Image = New Bitmap(picValue.Size.Width, picValue.Size.Height)
@@ -458,11 +457,11 @@ RecvCommand_Err:
 			profName = My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BAUDRATE)
 			keyname = My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_TRANCERATE)
 			defName = m_AppDataPath & My.Resources.ResourceManager.GetString("str" & ID_INIFILE_PATH)
-			m_BaudRate = GetPrivateProfileInt(profName, keyname, 38400, defName)
+			m_BaudRate = GetPrivateProfileInt(profName, keyname, CBR_38400, defName)
 		Else
 			' On Vista and later the rate comes from the per-user VB registry settings rather than
 			' the INI file; both sources default to 38400.
-			m_BaudRate = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BAUDRATE), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_TRANCERATE), 38400))
+			m_BaudRate = Val(GetSetting("ECONONAVIT2", My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_BAUDRATE), My.Resources.ResourceManager.GetString("str" & ID_INIFILE_KEY_TRANCERATE), CBR_38400))
 		End If
 		
 		'TRACE.INI の設定を取得し、正規以外はデフォルトの38400を設定する

@@ -59,9 +59,9 @@ Friend Class frmStart
 
         rv = getWindowsVersion()
         If rv < 500 Then
-            strWinFolder = getWindowsFolder(26)
+            strWinFolder = getWindowsFolder(CSIDL_APPDATA)
         Else
-            strWinFolder = getWindowsFolder(35)
+            strWinFolder = getWindowsFolder(CSIDL_COMMON_APPDATA)
         End If
         m_NewAppPath = strWinFolder & "\" & "ECONONAVIT2"
         ' This keeps the drive part of the data folder, for example "C:", so the old install
@@ -451,7 +451,7 @@ Err_MainExit:
         checkFSize = False
         myFile = myFSO.GetFile(destFname)
         fSize = myFile.Size
-        If fSize <> 11255356 Then
+        If fSize <> DATA2_FILE_SIZE Then
             checkFSize = False
         Else
             checkFSize = True
