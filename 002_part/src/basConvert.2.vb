@@ -61,10 +61,9 @@ Partial Module basConvert
 		
 		bytExistingData(0) = 1
 		bytExistingData(1) = 5
-		' The hex round trip leaves the value unchanged, so these store 85 and 83.
-		bytExistingData(4) = CByte("&H" & Hex(85))
-		bytExistingData(5) = CByte("&H" & Hex(83))
-		bytExistingData(18) = CByte("&H" & Hex(bytInput(107)))
+		bytExistingData(4) = 85
+		bytExistingData(5) = 83
+		bytExistingData(18) = bytInput(107)
 		bytExistingData(19) = 0
 		bytExistingData(20) = 0
 		bytExistingData(21) = 0
@@ -88,11 +87,11 @@ Partial Module basConvert
 		Next 
 		bytExistingData(440) = 11
 		bytExistingData(441) = 0
-		bytExistingData(442) = CType("&H" & Hex(bytInput(110)), Short)
+		bytExistingData(442) = bytInput(110)
 		bytExistingData(443) = 0
-		bytExistingData(444) = CType("&H" & Hex(bytInput(111)), Byte) + 5
-		bytExistingData(445) = CByte("&H" & Hex(bytInput(112)))
-		bytExistingData(446) = CByte("&H" & Hex(bytInput(113)))
+		bytExistingData(444) = bytInput(111) + 5
+		bytExistingData(445) = bytInput(112)
+		bytExistingData(446) = bytInput(113)
 		bytExistingData(447) = 0
 		For sinc = 0 To 3
 			bytExistingData(448 + sinc) = 0
@@ -253,7 +252,7 @@ Partial Module basConvert
 		k = 0
 		For sinc = 0 To nMonth - 1
 			' Because a Byte is never below zero, k and bytTemp3 end equal to the entry count.
-			If CType("&H" & Hex(bytInput(nYear)), Byte) >= 0 Then
+			If bytInput(nYear) >= 0 Then
 				' CType(Hex(b), Byte) without "&H" reads the hex digits as decimal, so a BCD byte
 				' &H19 gives 19. With "&H" the byte keeps its own value. Year gets +5 and dates
 				' are later built as Year + 1995, so the stored year counts from 2000.
@@ -333,12 +332,12 @@ Partial Module basConvert
 				
 				' A slot whose second byte is 48 or whose first byte is 117 is written as zero.
 				' Otherwise the pair is stored low byte first, reversing the input order.
-				If (CType("&H" & Hex(bytInput(nForCount + 1)), Byte) <> 48) And (CType("&H" & Hex(bytInput(nForCount)), Byte) <> 117) Then
+				If (bytInput(nForCount + 1) <> 48) And (bytInput(nForCount) <> 117) Then
 					' Output records are 12 bytes long and start at 640, one per kept slot.
 					' sLoopNum must advance the same way in the energy pass below so that both
 					' passes fill the same record.
-					bytExistingData(640 + (12 * sLoopNum)) = CType("&H" & Hex(bytInput(nForCount + 1)), Byte)
-					bytExistingData(641 + (12 * sLoopNum)) = CType("&H" & Hex(bytInput(nForCount)), Byte)
+					bytExistingData(640 + (12 * sLoopNum)) = bytInput(nForCount + 1)
+					bytExistingData(641 + (12 * sLoopNum)) = bytInput(nForCount)
 				Else
 					bytExistingData(640 + (12 * sLoopNum)) = 0
 					bytExistingData(641 + (12 * sLoopNum)) = 0
@@ -388,14 +387,14 @@ Partial Module basConvert
 				
 				nForCount = nYear + (((nMonth * 2) - (96 * (sdatecount + 1))) + (j * 2))
 				
-				If (CType("&H" & Hex(bytInput(nForCount + 1)), Byte) <> 48) And (CType("&H" & Hex(bytInput(nForCount)), Byte) <> 117) Then
+				If (bytInput(nForCount + 1) <> 48) And (bytInput(nForCount) <> 117) Then
 					' A set high bit in the first byte marks a negative value. A positive value
 					' goes to 644/645 with 642/643 zeroed. A negative value stores its magnitude
 					' (value Xor &HFFFF) + 1 in 642/643, low byte first, with 644/645 zeroed;
 					' &HFFF6 gives 10.
 					If (bytInput(nForCount) And &H80) <> &H80 Then
-						bytExistingData(644 + (12 * sLoopNum)) = CType("&H" & Hex(bytInput(nForCount + 1)), Byte)
-						bytExistingData(645 + (12 * sLoopNum)) = CType("&H" & Hex(bytInput(nForCount)), Byte)
+						bytExistingData(644 + (12 * sLoopNum)) = bytInput(nForCount + 1)
+						bytExistingData(645 + (12 * sLoopNum)) = bytInput(nForCount)
 						bytExistingData(642 + (12 * sLoopNum)) = 0
 						bytExistingData(643 + (12 * sLoopNum)) = 0
 					Else
@@ -461,7 +460,7 @@ Partial Module basConvert
 		' cut, 4-5 negative energy, 6-7 energy, 10-11 the section at 32/33, and 14-16 are 255.
 		nData = 20823 + (nMonth * 24)
 		For sinc = 0 To nMonth - 1
-			If CType("&H" & Hex(bytInput(nYear + (3 * sinc))), Byte) >= 0 Then
+			If bytInput(nYear + (3 * sinc)) >= 0 Then
 				' The date is packed into 16 bits: 7 year bits, 4 month bits and 5 day bits. Each
 				' part is padded with leading zeros before joining, and the result is stored high
 				' byte first.
@@ -584,12 +583,12 @@ Partial Module basConvert
 		' One byte per entry from the section at 32/33 goes to byte 10 of each 24-byte record, and
 		' byte 11 is zeroed.
 		For sinc = 0 To nMonth - 1
-			bytExistingData(nData - (24 * k) - 13) = CType("&H" & Hex(bytInput(nYear + sinc)), Byte)
+			bytExistingData(nData - (24 * k) - 13) = bytInput(nYear + sinc)
 			bytExistingData(nData - (24 * k) - 12) = 0
 			k = k + 1
 		Next 
 		' 604 takes the byte at position i of this section, where i is the latest 35-day entry.
-		bytExistingData(604) = CType("&H" & Hex(bytInput(nYear + i)), Byte)
+		bytExistingData(604) = bytInput(nYear + i)
 		bytExistingData(605) = 0
 		bytExistingData(nData - (24 * bytTemp6) - 13) = 0
 		bytExistingData(nData - (24 * bytTemp6) - 12) = 0
@@ -612,8 +611,8 @@ Partial Module basConvert
 			' This pass rewrites the 24-byte record except bytes 10-11, including the energy
 			' slots. It must therefore run after the pass at 539 and before the energy pass.
 			If m_Date100Day(k).Year_Renamed <> 0 Then
-				bytExistingData(nData - (24 * sinc) - 21) = CType("&H" & Hex(bytInput((nYear + (sinc * 2)) + 1)), Byte)
-				bytExistingData(nData - (24 * sinc) - 20) = CType("&H" & Hex(bytInput(nYear + (sinc * 2))), Byte)
+				bytExistingData(nData - (24 * sinc) - 21) = bytInput((nYear + (sinc * 2)) + 1)
+				bytExistingData(nData - (24 * sinc) - 20) = bytInput(nYear + (sinc * 2))
 				bytExistingData(nData - (24 * sinc) - 19) = 0
 				bytExistingData(nData - (24 * sinc) - 18) = 0
 				bytExistingData(nData - (24 * sinc) - 17) = 0
@@ -640,8 +639,8 @@ Partial Module basConvert
 		bytExistingData(nData - (24 * bytTemp5) - 20) = 0
 		' The latest day's peak-cut value moves to 32144/32145, low byte first, and its table slot
 		' is cleared.
-		bytExistingData(32144) = CType("&H" & Hex(bytInput((nYear + (bytTemp5 * 2)) + 1)), Byte)
-		bytExistingData(32145) = CType("&H" & Hex(bytInput(nYear + (bytTemp5 * 2))), Byte)
+		bytExistingData(32144) = bytInput((nYear + (bytTemp5 * 2)) + 1)
+		bytExistingData(32145) = bytInput(nYear + (bytTemp5 * 2))
 		bytExistingData(32146) = 0
 		bytExistingData(32147) = 0
 		
@@ -663,10 +662,10 @@ Partial Module basConvert
 		k = 0
 		For sinc = 0 To nMonth - 1
 			If m_Date100Day(sinc).Month_Renamed <> 0 Then
-				If (CType("&H" & Hex(bytInput(nYear + 1 + (sinc * 2))), Byte) <> 48) And (CType("&H" & Hex(bytInput(nYear + (sinc * 2))), Byte) <> 117) Then
+				If (bytInput(nYear + 1 + (sinc * 2)) <> 48) And (bytInput(nYear + (sinc * 2)) <> 117) Then
 					If (bytInput(nYear + (2 * sinc)) And &H80) <> &H80 Then
-						bytExistingData(nData - (24 * sinc) - 17) = CType("&H" & Hex(bytInput(nYear + (2 * sinc) + 1)), Byte)
-						bytExistingData(nData - (24 * sinc) - 16) = CType("&H" & Hex(bytInput(nYear + (2 * sinc))), Byte)
+						bytExistingData(nData - (24 * sinc) - 17) = bytInput(nYear + (2 * sinc) + 1)
+						bytExistingData(nData - (24 * sinc) - 16) = bytInput(nYear + (2 * sinc))
 						bytExistingData(nData - (24 * sinc) - 19) = 0
 						bytExistingData(nData - (24 * sinc) - 18) = 0
 					Else
@@ -767,7 +766,7 @@ Partial Module basConvert
 			' 612 gets the byte only when the chosen entry equals header bytes 12 and 13;
 			' otherwise it stays zero.
 			If (bytMonth(sdatecount) = bytExistingData(12)) And (bytDcount(sdatecount) = bytExistingData(13)) Then
-				bytExistingData(612) = CType("&H" & Hex(bytInput(nYear + sdatecount)), Byte)
+				bytExistingData(612) = bytInput(nYear + sdatecount)
 				bytExistingData(613) = 0
 			Else
 				bytExistingData(612) = 0
@@ -870,8 +869,8 @@ Partial Module basConvert
 		
 		If sdatecount <> 0 Then
 			For sinc = 0 To nMonth - 1
-				bytExistingData(k - (28 * sinc) - 25) = CType("&H" & Hex(bytInput(nYear + (sinc * 2) + 1)), Byte)
-				bytExistingData(k - (28 * sinc) - 24) = CType("&H" & Hex(bytInput(nYear + (sinc * 2))), Byte)
+				bytExistingData(k - (28 * sinc) - 25) = bytInput(nYear + (sinc * 2) + 1)
+				bytExistingData(k - (28 * sinc) - 24) = bytInput(nYear + (sinc * 2))
 				bytExistingData(k - (28 * sinc) - 23) = 0
 				bytExistingData(k - (28 * sinc) - 22) = 0
 				bytExistingData(k - (28 * sinc) - 21) = 0
@@ -902,8 +901,8 @@ Partial Module basConvert
 		' in the table.
 		bytExistingData(k - (28 * nDayCountOf100) - 25) = 0
 		bytExistingData(k - (28 * nDayCountOf100) - 24) = 0
-		bytExistingData(32168) = CType("&H" & Hex(bytInput((nYear + (nDayCountOf100 * 2)) + 1)), Byte)
-		bytExistingData(32169) = CType("&H" & Hex(bytInput(nYear + (nDayCountOf100 * 2))), Byte)
+		bytExistingData(32168) = bytInput((nYear + (nDayCountOf100 * 2)) + 1)
+		bytExistingData(32169) = bytInput(nYear + (nDayCountOf100 * 2))
 		bytExistingData(32170) = 0
 		bytExistingData(32171) = 0
 		
@@ -925,12 +924,12 @@ Partial Module basConvert
 			' When i is non-zero, the energy bytes are shifted down by i records.
 			If i <> 0 Then
 				For sinc = 0 To nMonth - 1
-					bytExistingData((k - (28 * (sinc + i))) - 17) = CType("&H" & Hex(bytInput(nYear + sinc)), Byte)
+					bytExistingData((k - (28 * (sinc + i))) - 17) = bytInput(nYear + sinc)
 					bytExistingData((k - (28 * (sinc + i))) - 16) = 0
 				Next sinc
 			Else
 				For sinc = 0 To nMonth - 1
-					bytExistingData(k - (28 * sinc) - 17) = CType("&H" & Hex(bytInput(nYear + sinc)), Byte)
+					bytExistingData(k - (28 * sinc) - 17) = bytInput(nYear + sinc)
 					bytExistingData(k - (28 * sinc) - 16) = 0
 				Next sinc
 			End If
@@ -959,10 +958,10 @@ Partial Module basConvert
 		j = 0
 		For sinc = 0 To nMonth - 1
 			If sdatecount <> 0 Then
-				If (CType("&H" & Hex(bytInput(nYear + 1 + (sinc * 2))), Byte) <> 48) And (CType("&H" & Hex(bytInput(nYear + (sinc * 2))), Byte) <> 117) Then
+				If (bytInput(nYear + 1 + (sinc * 2)) <> 48) And (bytInput(nYear + (sinc * 2)) <> 117) Then
 					If (bytInput(nYear + (2 * sinc)) And &H80) <> &H80 Then
-						bytExistingData(k - (28 * sinc) - 21) = CType("&H" & Hex(bytInput(nYear + (2 * sinc) + 1)), Byte)
-						bytExistingData(k - (28 * sinc) - 20) = CType("&H" & Hex(bytInput(nYear + (2 * sinc))), Byte)
+						bytExistingData(k - (28 * sinc) - 21) = bytInput(nYear + (2 * sinc) + 1)
+						bytExistingData(k - (28 * sinc) - 20) = bytInput(nYear + (2 * sinc))
 						bytExistingData(k - (28 * sinc) - 23) = 0
 						bytExistingData(k - (28 * sinc) - 22) = 0
 					Else
@@ -1033,7 +1032,7 @@ Partial Module basConvert
 		sdatecount = 0
 		' bytResult holds five entries, so a count above 5 errors into -2.
 		For sinc = 0 To (nMonth) - 1
-			bytResult(sinc) = CByte("&H" & Hex(bytInput(nYear + sinc)))
+			bytResult(sinc) = bytInput(nYear + sinc)
 		Next sinc
 		
 		'最大時刻の位置を求める
@@ -1050,7 +1049,7 @@ Partial Module basConvert
 		
 		'ピーク最大値の月日を比較する
 		If (bytResult(sdatecount) + 5) = bytExistingData(12) Then
-			bytExistingData(620) = CByte("&H" & Hex(bytInput(nYear + sdatecount)))
+			bytExistingData(620) = bytInput(nYear + sdatecount)
 			bytExistingData(621) = 0
 		Else
 			bytExistingData(620) = 0

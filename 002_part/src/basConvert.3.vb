@@ -42,37 +42,37 @@ Partial Module basConvert
         InitMiddleFile1()
 
         'EEPROMバージョン情報　16進表記
-        m_bfMiddleFile1.LatestSetting.ManagementData.EEPROMVersion(0) = CStr("&H" & Hex(bytInput(0)))
+        m_bfMiddleFile1.LatestSetting.ManagementData.EEPROMVersion(0) = "&H" & Hex(bytInput(0))
         ' Single-byte fields are stored as text, "&H" plus the hex digits, so 26 becomes "&H1A".
         ' Under Option Strict Off that text converts back to 26 wherever a number is needed, as in
         ' the zero checks and the slot count below.
-        m_bfMiddleFile1.LatestSetting.ManagementData.EEPROMVersion(1) = CStr("&H" & Hex(bytInput(1)))
-        m_bfMiddleFile1.LatestSetting.ManagementData.Reserve(0) = CStr("&H" & Hex(bytInput(2)))
-        m_bfMiddleFile1.LatestSetting.ManagementData.Reserve(1) = CStr("&H" & Hex(bytInput(3)))
+        m_bfMiddleFile1.LatestSetting.ManagementData.EEPROMVersion(1) = "&H" & Hex(bytInput(1))
+        m_bfMiddleFile1.LatestSetting.ManagementData.Reserve(0) = "&H" & Hex(bytInput(2))
+        m_bfMiddleFile1.LatestSetting.ManagementData.Reserve(1) = "&H" & Hex(bytInput(3))
         '動作設定
-        m_bfMiddleFile1.LatestSetting.OperateState.CheckCoad(0) = CStr("&H" & Hex(bytInput(4)))
-        m_bfMiddleFile1.LatestSetting.OperateState.CheckCoad(1) = CStr("&H" & Hex(bytInput(5)))
-        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Year_Renamed = CStr("&H" & Hex(bytInput(6)))
-        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Month_Renamed = CStr("&H" & Hex(bytInput(7)))
-        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Day_Renamed = CStr("&H" & Hex(bytInput(8)))
-        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Hour_Renamed = CStr("&H" & Hex(bytInput(9)))
-        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Minutes = CStr("&H" & Hex(bytInput(10)))
-        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Second_Renamed = CStr("&H" & Hex(bytInput(11)))
-        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Year_Renamed = CStr("&H" & Hex(bytInput(12)))
-        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Month_Renamed = CStr("&H" & Hex(bytInput(13)))
-        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Day_Renamed = CStr("&H" & Hex(bytInput(14)))
-        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Hour_Renamed = CStr("&H" & Hex(bytInput(15)))
-        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Minutes = CStr("&H" & Hex(bytInput(16)))
-        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Second_Renamed = CStr("&H" & Hex(bytInput(17)))
-        m_bfMiddleFile1.LatestSetting.OperateState.ReceptionProbability = CStr("&H" & Hex(bytInput(18)))
-        m_bfMiddleFile1.LatestSetting.OperateState.Demo = CStr("&H" & Hex(bytInput(19)))
-        m_bfMiddleFile1.LatestSetting.OperateState.Parents = CStr("&H" & Hex(bytInput(20)))
-        m_bfMiddleFile1.LatestSetting.OperateState.IndicateRelay = CStr("&H" & Hex(bytInput(21)))
-        m_bfMiddleFile1.LatestSetting.OperateState.GenerateStart_Record = CStr("&H" & Hex(bytInput(22)))
-        m_bfMiddleFile1.LatestSetting.OperateState.GenerateEnd_Record = CStr("&H" & Hex(bytInput(23)))
-        m_bfMiddleFile1.LatestSetting.OperateState.GenerateAnniversary_Record = CStr("&H" & Hex(bytInput(24)))
-        m_bfMiddleFile1.LatestSetting.OperateState.AdditionGenerateArrive_Record = CStr("&H" & Hex(bytInput(25)))
-        m_bfMiddleFile1.LatestSetting.OperateState.ChildInitEndFlag = CStr("&H" & Hex(bytInput(26)))
+        m_bfMiddleFile1.LatestSetting.OperateState.CheckCoad(0) = "&H" & Hex(bytInput(4))
+        m_bfMiddleFile1.LatestSetting.OperateState.CheckCoad(1) = "&H" & Hex(bytInput(5))
+        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Year_Renamed = "&H" & Hex(bytInput(6))
+        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Month_Renamed = "&H" & Hex(bytInput(7))
+        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Day_Renamed = "&H" & Hex(bytInput(8))
+        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Hour_Renamed = "&H" & Hex(bytInput(9))
+        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Minutes = "&H" & Hex(bytInput(10))
+        m_bfMiddleFile1.LatestSetting.OperateState.OparateStartDate.Second_Renamed = "&H" & Hex(bytInput(11))
+        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Year_Renamed = "&H" & Hex(bytInput(12))
+        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Month_Renamed = "&H" & Hex(bytInput(13))
+        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Day_Renamed = "&H" & Hex(bytInput(14))
+        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Hour_Renamed = "&H" & Hex(bytInput(15))
+        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Minutes = "&H" & Hex(bytInput(16))
+        m_bfMiddleFile1.LatestSetting.OperateState.LastOperateDate.Second_Renamed = "&H" & Hex(bytInput(17))
+        m_bfMiddleFile1.LatestSetting.OperateState.ReceptionProbability = "&H" & Hex(bytInput(18))
+        m_bfMiddleFile1.LatestSetting.OperateState.Demo = "&H" & Hex(bytInput(19))
+        m_bfMiddleFile1.LatestSetting.OperateState.Parents = "&H" & Hex(bytInput(20))
+        m_bfMiddleFile1.LatestSetting.OperateState.IndicateRelay = "&H" & Hex(bytInput(21))
+        m_bfMiddleFile1.LatestSetting.OperateState.GenerateStart_Record = "&H" & Hex(bytInput(22))
+        m_bfMiddleFile1.LatestSetting.OperateState.GenerateEnd_Record = "&H" & Hex(bytInput(23))
+        m_bfMiddleFile1.LatestSetting.OperateState.GenerateAnniversary_Record = "&H" & Hex(bytInput(24))
+        m_bfMiddleFile1.LatestSetting.OperateState.AdditionGenerateArrive_Record = "&H" & Hex(bytInput(25))
+        m_bfMiddleFile1.LatestSetting.OperateState.ChildInitEndFlag = "&H" & Hex(bytInput(26))
         ' This one is kept as the raw byte, not as "&H" text.
         m_bfMiddleFile1.LatestSetting.OperateState.Reserve = bytInput(27)
 
@@ -148,7 +148,7 @@ Partial Module basConvert
         m_bfMiddleFile1.LatestSetting.CalibrationValue.TPanelAdjustment_4 = Convert.ToInt16(CalibrationValue, 16)
 
         '過去のエラー
-        m_bfMiddleFile1.LatestSetting.PastError.LatestErrorNo = CStr("&H" & Hex(bytInput(36)))
+        m_bfMiddleFile1.LatestSetting.PastError.LatestErrorNo = "&H" & Hex(bytInput(36))
         ' Bytes 37 to 39 are kept raw; the error log starts at 40.
         For intCount = 0 To 2
             m_bfMiddleFile1.LatestSetting.PastError.Reserve(intCount) = bytInput(37 + intCount)
@@ -162,15 +162,15 @@ Partial Module basConvert
         For intCount = 0 To 49
             With m_bfMiddleFile1.LatestSetting.PastError.ErrorDate(intCount)
 
-                .ErrorCoadDivide = CStr("&H" & Hex(bytInput(intOffset + 0)))
-                .ErrorCoadDetail = CStr("&H" & Hex(bytInput(intOffset + 1)))
+                .ErrorCoadDivide = "&H" & Hex(bytInput(intOffset + 0))
+                .ErrorCoadDetail = "&H" & Hex(bytInput(intOffset + 1))
 
-                .ErrorDate.Year_Renamed = CStr("&H" & Hex(bytInput(intOffset + 2)))
-                .ErrorDate.Month_Renamed = CStr("&H" & Hex(bytInput(intOffset + 3)))
-                .ErrorDate.Day_Renamed = CStr("&H" & Hex(bytInput(intOffset + 4)))
-                .ErrorDate.Hour_Renamed = CStr("&H" & Hex(bytInput(intOffset + 5)))
-                .ErrorDate.Minutes = CStr("&H" & Hex(bytInput(intOffset + 6)))
-                .ErrorDate.Reserve = CStr("&H" & Hex(bytInput(intOffset + 7)))
+                .ErrorDate.Year_Renamed = "&H" & Hex(bytInput(intOffset + 2))
+                .ErrorDate.Month_Renamed = "&H" & Hex(bytInput(intOffset + 3))
+                .ErrorDate.Day_Renamed = "&H" & Hex(bytInput(intOffset + 4))
+                .ErrorDate.Hour_Renamed = "&H" & Hex(bytInput(intOffset + 5))
+                .ErrorDate.Minutes = "&H" & Hex(bytInput(intOffset + 6))
+                .ErrorDate.Reserve = "&H" & Hex(bytInput(intOffset + 7))
             End With
             intOffset = intOffset + 8
         Next
@@ -181,7 +181,7 @@ Partial Module basConvert
         'センサー容量  1バイト
         m_bfMiddleFile1.LatestSetting.InitialSetting.SensorCapacity = bytInput(440)
         '予備  1バイト
-        m_bfMiddleFile1.LatestSetting.InitialSetting.Reserve1 = CStr("&H" & Hex(bytInput(441)))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.Reserve1 = "&H" & Hex(bytInput(441))
 
         'ソーラーバッテリー容量 2バイト
         CalibrationWork = ""
@@ -196,22 +196,22 @@ Partial Module basConvert
         m_bfMiddleFile1.LatestSetting.InitialSetting.SolarBattelyCapa = Convert.ToInt16(CalibrationValue, 16)
 
         '設置日
-        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Year_Renamed = CStr("&H" & Hex(bytInput(444)))
-        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Month_Renamed = CStr("&H" & Hex(bytInput(445)))
-        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Day_Renamed = CStr("&H" & Hex(bytInput(446)))
-        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Reserve = CStr("&H" & Hex(bytInput(447)))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Year_Renamed = "&H" & Hex(bytInput(444))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Month_Renamed = "&H" & Hex(bytInput(445))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Day_Renamed = "&H" & Hex(bytInput(446))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.SettingDay.Reserve = "&H" & Hex(bytInput(447))
 
         '住宅面積
         For intCount = 0 To 3
             ' These are four separate bytes, 448 to 451, each kept as its own hex text and not
             ' combined into one number.
-            m_bfMiddleFile1.LatestSetting.InitialSetting.InhabitableArea(intCount) = CStr("&H" & Hex(bytInput(448 + intCount)))
+            m_bfMiddleFile1.LatestSetting.InitialSetting.InhabitableArea(intCount) = "&H" & Hex(bytInput(448 + intCount))
         Next
         '屋外発電量フラグ 1
-        m_bfMiddleFile1.LatestSetting.InitialSetting.OutsideGenerate_Flag = CStr("&H" & Hex(bytInput(452)))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.OutsideGenerate_Flag = "&H" & Hex(bytInput(452))
 
         '予備
-        m_bfMiddleFile1.LatestSetting.InitialSetting.Reserve2 = CStr("&H" & Hex(bytInput(453)))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.Reserve2 = "&H" & Hex(bytInput(453))
 
         '屋外発電量
         CalibrationWork = ""
@@ -226,26 +226,26 @@ Partial Module basConvert
 
         m_bfMiddleFile1.LatestSetting.InitialSetting.OutSideGenerate_Capa = Convert.ToInt16(CalibrationValue, 16)
 
-        m_bfMiddleFile1.LatestSetting.InitialSetting.WaterSensor_Flag = CStr("&H" & Hex(bytInput(456)))
-        m_bfMiddleFile1.LatestSetting.InitialSetting.GasSensor_Flag = CStr("&H" & Hex(bytInput(457)))
-        m_bfMiddleFile1.LatestSetting.InitialSetting.RegularCheckDisp_Flag = CStr("&H" & Hex(bytInput(458)))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.WaterSensor_Flag = "&H" & Hex(bytInput(456))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.GasSensor_Flag = "&H" & Hex(bytInput(457))
+        m_bfMiddleFile1.LatestSetting.InitialSetting.RegularCheckDisp_Flag = "&H" & Hex(bytInput(458))
         m_bfMiddleFile1.LatestSetting.InitialSetting.Reserve3 = bytInput(459)
 
         For intCount = 0 To 5
             ' Six entries of 4 bytes cover 460 to 483. +0 and +1 are single fields, and +2 and +3
             ' are the two bytes of FrmVersion.
-            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).TermEnd = CStr("&H" & Hex(bytInput(460 + intCount * 4)))
-            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).TermKind = CStr("&H" & Hex(bytInput(461 + intCount * 4)))
-            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).FrmVersion(0) = CStr("&H" & Hex(bytInput(462 + intCount * 4)))
-            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).FrmVersion(1) = CStr("&H" & Hex(bytInput(463 + intCount * 4)))
+            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).TermEnd = "&H" & Hex(bytInput(460 + intCount * 4))
+            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).TermKind = "&H" & Hex(bytInput(461 + intCount * 4))
+            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).FrmVersion(0) = "&H" & Hex(bytInput(462 + intCount * 4))
+            m_bfMiddleFile1.LatestSetting.TermVersion(intCount).FrmVersion(1) = "&H" & Hex(bytInput(463 + intCount * 4))
         Next
 
         For intCount = 0 To 1
 
             ' Two entries of 8 bytes cover 484 to 499: +0 and +1 single fields, +2/+3 a
             ' little-endian 16-bit address, +4 a single field and +5 to +7 raw bytes.
-            m_bfMiddleFile1.LatestSetting.Trancemit(intCount).Model = CStr("&H" & Hex(bytInput(484 + intCount * 8)))
-            m_bfMiddleFile1.LatestSetting.Trancemit(intCount).SetiingState = CStr("&H" & Hex(bytInput(485 + intCount * 8)))
+            m_bfMiddleFile1.LatestSetting.Trancemit(intCount).Model = "&H" & Hex(bytInput(484 + intCount * 8))
+            m_bfMiddleFile1.LatestSetting.Trancemit(intCount).SetiingState = "&H" & Hex(bytInput(485 + intCount * 8))
 
             CalibrationWork = ""
             CalibrationValue = ""
@@ -259,19 +259,19 @@ Partial Module basConvert
             Next
             m_bfMiddleFile1.LatestSetting.Trancemit(intCount).ShortAddress = Convert.ToInt16(CalibrationValue, 16)
 
-            m_bfMiddleFile1.LatestSetting.Trancemit(intCount).AttachDevice = CStr("&H" & Hex(bytInput(488 + intCount * 8)))
+            m_bfMiddleFile1.LatestSetting.Trancemit(intCount).AttachDevice = "&H" & Hex(bytInput(488 + intCount * 8))
             For cnt = 0 To 2
                 m_bfMiddleFile1.LatestSetting.Trancemit(intCount).Reserve(cnt) = bytInput(489 + cnt + intCount * 8)
             Next
         Next
 
         '入力属性設定
-        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.Pawacon1 = CStr("&H" & Hex(bytInput(500)))
-        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.Pawacon2 = CStr("&H" & Hex(bytInput(501)))
-        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.EnhancingCT = CStr("&H" & Hex(bytInput(502)))
-        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.Gas = CStr("&H" & Hex(bytInput(503)))
+        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.Pawacon1 = "&H" & Hex(bytInput(500))
+        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.Pawacon2 = "&H" & Hex(bytInput(501))
+        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.EnhancingCT = "&H" & Hex(bytInput(502))
+        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.Gas = "&H" & Hex(bytInput(503))
 
-        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.WaterService = CStr("&H" & Hex(bytInput(504)))
+        m_bfMiddleFile1.LatestSetting.InputAttributeSetting.WaterService = "&H" & Hex(bytInput(504))
 
 
         For intCount = 0 To 2
@@ -281,48 +281,48 @@ Partial Module basConvert
 
         ''システム設定
         'ＬＣ間隔方法設定
-        m_bfMiddleFile1.LatestSetting.SystemSetting.DispStyle = CStr("&H" & Hex(bytInput(508)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.DispStyle = "&H" & Hex(bytInput(508))
 
         '壁紙設定
-        m_bfMiddleFile1.LatestSetting.SystemSetting.WallPaper = CStr("&H" & Hex(bytInput(509)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.WallPaper = "&H" & Hex(bytInput(509))
         '発電設定
-        m_bfMiddleFile1.LatestSetting.SystemSetting.GenarateScall = CStr("&H" & Hex(bytInput(510)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.GenarateScall = "&H" & Hex(bytInput(510))
         '消費設定
-        m_bfMiddleFile1.LatestSetting.SystemSetting.ConsumptionScall = CStr("&H" & Hex(bytInput(511)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.ConsumptionScall = "&H" & Hex(bytInput(511))
         'グラフ表示設定
-        m_bfMiddleFile1.LatestSetting.SystemSetting.GraphDisplay = CStr("&H" & Hex(bytInput(512)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.GraphDisplay = "&H" & Hex(bytInput(512))
         '水道設定
-        m_bfMiddleFile1.LatestSetting.SystemSetting.WaterScall = CStr("&H" & Hex(bytInput(513)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.WaterScall = "&H" & Hex(bytInput(513))
         'ガス設定
-        m_bfMiddleFile1.LatestSetting.SystemSetting.GasScall = CStr("&H" & Hex(bytInput(514)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.GasScall = "&H" & Hex(bytInput(514))
         '明るさ調整
-        m_bfMiddleFile1.LatestSetting.SystemSetting.BrightRegulation = CStr("&H" & Hex(bytInput(515)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.BrightRegulation = "&H" & Hex(bytInput(515))
         '背景明るさ連動変動任
-        m_bfMiddleFile1.LatestSetting.SystemSetting.BackRight_Action = CStr("&H" & Hex(bytInput(516)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.BackRight_Action = "&H" & Hex(bytInput(516))
         '変動周期
-        m_bfMiddleFile1.LatestSetting.SystemSetting.BackRight_Time = CStr("&H" & Hex(bytInput(517)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.BackRight_Time = "&H" & Hex(bytInput(517))
         '照度値
-        m_bfMiddleFile1.LatestSetting.SystemSetting.Illumination = CStr("&H" & Hex(bytInput(518)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.Illumination = "&H" & Hex(bytInput(518))
         '売電単位
-        m_bfMiddleFile1.LatestSetting.SystemSetting.SellElectric_Scall = CStr("&H" & Hex(bytInput(519)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.SellElectric_Scall = "&H" & Hex(bytInput(519))
         '買電単位　250406 追加
-        m_bfMiddleFile1.LatestSetting.SystemSetting.BuyElectric_Scall = CStr("&H" & Hex(bytInput(520)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.BuyElectric_Scall = "&H" & Hex(bytInput(520))
         'ボリューム
-        m_bfMiddleFile1.LatestSetting.SystemSetting.Volume = CStr("&H" & Hex(bytInput(521)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.Volume = "&H" & Hex(bytInput(521))
         'ＴＶ音声
-        m_bfMiddleFile1.LatestSetting.SystemSetting.TVSound_Flag = CStr("&H" & Hex(bytInput(522)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.TVSound_Flag = "&H" & Hex(bytInput(522))
         '画面切り替え間隔有のなし
-        m_bfMiddleFile1.LatestSetting.SystemSetting.DisplayChange_Flag = CStr("&H" & Hex(bytInput(523)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.DisplayChange_Flag = "&H" & Hex(bytInput(523))
         '開始時間 時
-        m_bfMiddleFile1.LatestSetting.SystemSetting.DisplayChange_StartTime.Hour_Renamed = CStr("&H" & Hex(bytInput(524)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.DisplayChange_StartTime.Hour_Renamed = "&H" & Hex(bytInput(524))
         '開始時間 分
-        m_bfMiddleFile1.LatestSetting.SystemSetting.DisplayChange_StartTime.Minutes = CStr("&H" & Hex(bytInput(525)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.DisplayChange_StartTime.Minutes = "&H" & Hex(bytInput(525))
         '終了時間　時
-        m_bfMiddleFile1.LatestSetting.SystemSetting.DiaplayChange_EndTime.Hour_Renamed = CStr("&H" & Hex(bytInput(526)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.DiaplayChange_EndTime.Hour_Renamed = "&H" & Hex(bytInput(526))
         '終了時間　分
-        m_bfMiddleFile1.LatestSetting.SystemSetting.DiaplayChange_EndTime.Minutes = CStr("&H" & Hex(bytInput(527)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.DiaplayChange_EndTime.Minutes = "&H" & Hex(bytInput(527))
         '0:通常モード1:節電モード
-        m_bfMiddleFile1.LatestSetting.SystemSetting.CongratulationFlag = CStr("&H" & Hex(bytInput(528)))
+        m_bfMiddleFile1.LatestSetting.SystemSetting.CongratulationFlag = "&H" & Hex(bytInput(528))
         For intCount = 0 To 2
             m_bfMiddleFile1.LatestSetting.SystemSetting.Reserve(intCount) = bytInput(529 + intCount)
         Next
@@ -330,21 +330,21 @@ Partial Module basConvert
 
         '' インターネット設定
         'ＤＨＣＰサーバー利用フラグ　250406 追加
-        m_bfMiddleFile1.LatestSetting.InternetSetting.DHCPServer_Flag = CStr("&H" & Hex(bytInput(532)))
+        m_bfMiddleFile1.LatestSetting.InternetSetting.DHCPServer_Flag = "&H" & Hex(bytInput(532))
 
         ' The IP address, subnet mask, gateway, DNS server and proxy server each take four
         ' consecutive bytes: 533-536, 537-540, 541-544, 545-548 and 549-552.
         For intCount = 0 To 3
             'ＩＰアドレス
-            m_bfMiddleFile1.LatestSetting.InternetSetting.IPAddress(intCount) = CStr("&H" & Hex(bytInput(533 + intCount)))
+            m_bfMiddleFile1.LatestSetting.InternetSetting.IPAddress(intCount) = "&H" & Hex(bytInput(533 + intCount))
             'サブネットマスク
-            m_bfMiddleFile1.LatestSetting.InternetSetting.SubnetMask(intCount) = CStr("&H" & Hex(bytInput(537 + intCount)))
+            m_bfMiddleFile1.LatestSetting.InternetSetting.SubnetMask(intCount) = "&H" & Hex(bytInput(537 + intCount))
             'デフォルトゲートゥエイ
-            m_bfMiddleFile1.LatestSetting.InternetSetting.DefaultGateway(intCount) = CStr("&H" & Hex(bytInput(541 + intCount)))
+            m_bfMiddleFile1.LatestSetting.InternetSetting.DefaultGateway(intCount) = "&H" & Hex(bytInput(541 + intCount))
             'DNSサーバーアドレス
-            m_bfMiddleFile1.LatestSetting.InternetSetting.DNSServer(intCount) = CStr("&H" & Hex(bytInput(545 + intCount)))
+            m_bfMiddleFile1.LatestSetting.InternetSetting.DNSServer(intCount) = "&H" & Hex(bytInput(545 + intCount))
             'プロキシーサーバー　250406 追加
-            m_bfMiddleFile1.LatestSetting.InternetSetting.ProxyServer(intCount) = CStr("&H" & Hex(bytInput(549 + intCount)))
+            m_bfMiddleFile1.LatestSetting.InternetSetting.ProxyServer(intCount) = "&H" & Hex(bytInput(549 + intCount))
         Next
         ''予備項目
         For intCount = 0 To 2
@@ -393,46 +393,46 @@ Partial Module basConvert
         m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.WaterTargetValue = Convert.ToInt16(CalibrationValue, 16)
         'でんき
         'イベント記録機能　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.EleEventRecord = CStr("&H" & Hex(bytInput(562)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.EleEventRecord = "&H" & Hex(bytInput(562))
         'アイでき数　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.EleIdeaCount = CStr("&H" & Hex(bytInput(563)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.EleIdeaCount = "&H" & Hex(bytInput(563))
         '情報表示機能ON/OFF　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.EleInfoDisp_Flag = CStr("&H" & Hex(bytInput(564)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.EleInfoDisp_Flag = "&H" & Hex(bytInput(564))
         'みず
         'イベント記録機能　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.WaterEventRecord = CStr("&H" & Hex(bytInput(565)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.WaterEventRecord = "&H" & Hex(bytInput(565))
         'アイでき数　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.WaterIdeaCount = CStr("&H" & Hex(bytInput(566)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.WaterIdeaCount = "&H" & Hex(bytInput(566))
         '情報表示機能ON/OFF　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.WaterInfoDisp_Flag = CStr("&H" & Hex(bytInput(567)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.WaterInfoDisp_Flag = "&H" & Hex(bytInput(567))
         'ガス
         'イベント記録機能　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.GasEventRecord = CStr("&H" & Hex(bytInput(568)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.GasEventRecord = "&H" & Hex(bytInput(568))
         'アイでき数　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.GasIdeaCount = CStr("&H" & Hex(bytInput(569)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.GasIdeaCount = "&H" & Hex(bytInput(569))
         '情報表示機能ON/OFF　250406 追加
-        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.GasInfoDisp = CStr("&H" & Hex(bytInput(570)))
+        m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.GasInfoDisp = "&H" & Hex(bytInput(570))
         m_bfMiddleFile1.LatestSetting.EnergyConservationSetting.Reserve = bytInput(571)
         '　...................................................
         ''バーチャルナビメーター設定
         '　-----------------------------------------------
         'バーチャルナビゲーター
-        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.VertualNavi_Flag = CStr("&H" & Hex(bytInput(572)))
+        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.VertualNavi_Flag = "&H" & Hex(bytInput(572))
         '仮想太陽電池角度　-180～180 0～90　180～270　所々マイナス方向のため
-        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.PseudoSolarbattery_Azimuth = CStr("&H" & Hex(bytInput(573)))
+        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.PseudoSolarbattery_Azimuth = "&H" & Hex(bytInput(573))
         '仮想太陽電池向き
-        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.PseudoSolarbattery_Angle = CStr("&H" & Hex(bytInput(574)))
+        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.PseudoSolarbattery_Angle = "&H" & Hex(bytInput(574))
         '仮想屋根角度
-        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.VirtualRoof_Azimuth = CStr("&H" & Hex(bytInput(575)))
+        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.VirtualRoof_Azimuth = "&H" & Hex(bytInput(575))
         '仮想屋根向き
-        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.VirtualRoof_Angle = CStr("&H" & Hex(bytInput(576)))
+        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.VirtualRoof_Angle = "&H" & Hex(bytInput(576))
         '瞬時電力の並び方向　初期値１
-        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.SidesArrangement_Flag = CStr("&H" & Hex(bytInput(577)))
+        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.SidesArrangement_Flag = "&H" & Hex(bytInput(577))
         '時刻オフセット現在の時間と時刻オフセットを足すと正しい時間になる
         'マイナスのあり
         m_bfMiddleFile1.LatestSetting.VertualNaviSetting.CurrentValue = bytInput(578)
         '時刻オフセット基本
-        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.BasicOffset = CStr("&H" & Hex(bytInput(579)))
+        m_bfMiddleFile1.LatestSetting.VertualNaviSetting.BasicOffset = "&H" & Hex(bytInput(579))
 
 
         '　...................................................
@@ -470,10 +470,10 @@ Partial Module basConvert
         For intCount = 0 To 2
             ' Water and gas are each three separate bytes, 596-598 and 599-601, kept as hex text
             ' and not combined.
-            m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionWater(intCount) = CStr("&H" & Hex(bytInput(596 + intCount)))
+            m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionWater(intCount) = "&H" & Hex(bytInput(596 + intCount))
         Next
         For intCount = 0 To 2
-            m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionGas(intCount) = CStr("&H" & Hex(bytInput(599 + intCount)))
+            m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionGas(intCount) = "&H" & Hex(bytInput(599 + intCount))
         Next
         For intCount = 0 To 1
             m_bfMiddleFile1.LatestValue.LatestAdditionValue.Reserve(intCount) = bytInput(602 + intCount)
@@ -494,12 +494,12 @@ Partial Module basConvert
 
         m_bfMiddleFile1.LatestValue.LatestValueDay.PeakGenerate_Day = Convert.ToInt16(CalibrationValue, 16)
 
-        m_bfMiddleFile1.LatestValue.LatestValueDay.PeakTime_Day.Hour_Renamed = CStr("&H" & Hex(bytInput(606)))
-        m_bfMiddleFile1.LatestValue.LatestValueDay.PeakTime_Day.Minutes = CStr("&H" & Hex(bytInput(607)))
-        m_bfMiddleFile1.LatestValue.LatestValueDay.MaxTemperature_Day = CStr("&H" & Hex(bytInput(608)))
-        m_bfMiddleFile1.LatestValue.LatestValueDay.MinTemperature_Day = CStr("&H" & Hex(bytInput(609)))
-        m_bfMiddleFile1.LatestValue.LatestValueDay.MaxHumidity_Day = CStr("&H" & Hex(bytInput(610)))
-        m_bfMiddleFile1.LatestValue.LatestValueDay.MinHumidity_Day = CStr("&H" & Hex(bytInput(611)))
+        m_bfMiddleFile1.LatestValue.LatestValueDay.PeakTime_Day.Hour_Renamed = "&H" & Hex(bytInput(606))
+        m_bfMiddleFile1.LatestValue.LatestValueDay.PeakTime_Day.Minutes = "&H" & Hex(bytInput(607))
+        m_bfMiddleFile1.LatestValue.LatestValueDay.MaxTemperature_Day = "&H" & Hex(bytInput(608))
+        m_bfMiddleFile1.LatestValue.LatestValueDay.MinTemperature_Day = "&H" & Hex(bytInput(609))
+        m_bfMiddleFile1.LatestValue.LatestValueDay.MaxHumidity_Day = "&H" & Hex(bytInput(610))
+        m_bfMiddleFile1.LatestValue.LatestValueDay.MinHumidity_Day = "&H" & Hex(bytInput(611))
         '　-----------------------------------------------
         '今月の発電量
         CalibrationWork = ""
@@ -514,11 +514,11 @@ Partial Module basConvert
 
         m_bfMiddleFile1.LatestValue.LatestValueMonth.PeakGenerate_Month = Convert.ToInt16(CalibrationValue, 16)
 
-        m_bfMiddleFile1.LatestValue.LatestValueMonth.PeakTime_Month.Month_Renamed = CStr("&H" & Hex(bytInput(614)))
-        m_bfMiddleFile1.LatestValue.LatestValueMonth.PeakTime_Month.Day_Renamed = CStr("&H" & Hex(bytInput(615)))
-        m_bfMiddleFile1.LatestValue.LatestValueMonth.MaxTemperature_Month = CStr("&H" & Hex(bytInput(616)))
-        m_bfMiddleFile1.LatestValue.LatestValueMonth.MinTemperature_Month = CStr("&H" & Hex(bytInput(617)))
-        m_bfMiddleFile1.LatestValue.LatestValueMonth.AveHumidity = CStr("&H" & Hex(bytInput(618)))
+        m_bfMiddleFile1.LatestValue.LatestValueMonth.PeakTime_Month.Month_Renamed = "&H" & Hex(bytInput(614))
+        m_bfMiddleFile1.LatestValue.LatestValueMonth.PeakTime_Month.Day_Renamed = "&H" & Hex(bytInput(615))
+        m_bfMiddleFile1.LatestValue.LatestValueMonth.MaxTemperature_Month = "&H" & Hex(bytInput(616))
+        m_bfMiddleFile1.LatestValue.LatestValueMonth.MinTemperature_Month = "&H" & Hex(bytInput(617))
+        m_bfMiddleFile1.LatestValue.LatestValueMonth.AveHumidity = "&H" & Hex(bytInput(618))
         m_bfMiddleFile1.LatestValue.LatestValueMonth.Reserve = bytInput(619)
         '　-----------------------------------------------
         '今年の発電量
@@ -534,18 +534,18 @@ Partial Module basConvert
 
         m_bfMiddleFile1.LatestValue.LatestValueYear.PeakGenerate_Year = Convert.ToInt16(CalibrationValue, 16)
 
-        m_bfMiddleFile1.LatestValue.LatestValueYear.PeakTime_Year.Year_Renamed = CStr("&H" & Hex(bytInput(622)))
-        m_bfMiddleFile1.LatestValue.LatestValueYear.PeakTime_Year.Month_Renamed = CStr("&H" & Hex(bytInput(623)))
-        m_bfMiddleFile1.LatestValue.LatestValueYear.MaxTemperature_Year = CStr("&H" & Hex(bytInput(624)))
-        m_bfMiddleFile1.LatestValue.LatestValueYear.MinTemperature_Year = CStr("&H" & Hex(bytInput(625)))
-        m_bfMiddleFile1.LatestValue.LatestValueYear.AveHumidity = CStr("&H" & Hex(bytInput(626)))
+        m_bfMiddleFile1.LatestValue.LatestValueYear.PeakTime_Year.Year_Renamed = "&H" & Hex(bytInput(622))
+        m_bfMiddleFile1.LatestValue.LatestValueYear.PeakTime_Year.Month_Renamed = "&H" & Hex(bytInput(623))
+        m_bfMiddleFile1.LatestValue.LatestValueYear.MaxTemperature_Year = "&H" & Hex(bytInput(624))
+        m_bfMiddleFile1.LatestValue.LatestValueYear.MinTemperature_Year = "&H" & Hex(bytInput(625))
+        m_bfMiddleFile1.LatestValue.LatestValueYear.AveHumidity = "&H" & Hex(bytInput(626))
         m_bfMiddleFile1.LatestValue.LatestValueYear.Reserve = bytInput(627)
         '　-----------------------------------------------
         '前回の値
         For intCount = 0 To 2
             ' These are two groups of three bytes: 628-630 for water and 631-633 for gas.
-            m_bfMiddleFile1.BeforeAddtionAmount.AdditionWaterAmount_HalrHour(intCount) = CStr("&H" & Hex(bytInput(628 + intCount)))
-            m_bfMiddleFile1.BeforeAddtionAmount.AdditionGasAmount_HalrHour(intCount) = CStr("&H" & Hex(bytInput(631 + intCount)))
+            m_bfMiddleFile1.BeforeAddtionAmount.AdditionWaterAmount_HalrHour(intCount) = "&H" & Hex(bytInput(628 + intCount))
+            m_bfMiddleFile1.BeforeAddtionAmount.AdditionGasAmount_HalrHour(intCount) = "&H" & Hex(bytInput(631 + intCount))
         Next
 
         For intCount = 0 To 1
@@ -571,16 +571,16 @@ Partial Module basConvert
         '　-----------------------------------------------
 
         '最新の30分日時データ
-        m_bfMiddleFile1.Latest30minDate.Year_Renamed = CStr("&H" & Hex(bytInput(32128))) '2005年から256年分までDATE型 1バイト
+        m_bfMiddleFile1.Latest30minDate.Year_Renamed = "&H" & Hex(bytInput(32128)) '2005年から256年分までDATE型 1バイト
         ' The latest half-hour timestamp sits right after the monthly area, at 32128 to 32135,
         ' with one byte per field.
-        m_bfMiddleFile1.Latest30minDate.Month_Renamed = CStr("&H" & Hex(bytInput(32129))) '1バイト
-        m_bfMiddleFile1.Latest30minDate.Day_Renamed = CStr("&H" & Hex(bytInput(32130))) '1バイト
-        m_bfMiddleFile1.Latest30minDate.Hour_Renamed = CStr("&H" & Hex(bytInput(32131))) '1バイト
-        m_bfMiddleFile1.Latest30minDate.Minutes = CStr("&H" & Hex(bytInput(32132))) '1バイト
-        m_bfMiddleFile1.Latest30minDate.Second_Renamed = CStr("&H" & Hex(bytInput(32133))) '1バイト
-        m_bfMiddleFile1.Latest30minDate.Reserve(0) = CStr("&H" & Hex(bytInput(32134))) '予約　2バイト
-        m_bfMiddleFile1.Latest30minDate.Reserve(1) = CStr("&H" & Hex(bytInput(32135)))
+        m_bfMiddleFile1.Latest30minDate.Month_Renamed = "&H" & Hex(bytInput(32129)) '1バイト
+        m_bfMiddleFile1.Latest30minDate.Day_Renamed = "&H" & Hex(bytInput(32130)) '1バイト
+        m_bfMiddleFile1.Latest30minDate.Hour_Renamed = "&H" & Hex(bytInput(32131)) '1バイト
+        m_bfMiddleFile1.Latest30minDate.Minutes = "&H" & Hex(bytInput(32132)) '1バイト
+        m_bfMiddleFile1.Latest30minDate.Second_Renamed = "&H" & Hex(bytInput(32133)) '1バイト
+        m_bfMiddleFile1.Latest30minDate.Reserve(0) = "&H" & Hex(bytInput(32134)) '予約　2バイト
+        m_bfMiddleFile1.Latest30minDate.Reserve(1) = "&H" & Hex(bytInput(32135))
 
         '' 初期値が 0/0/0/0/ 0/0 の時 データ無しフラグを立てる
         If m_bfMiddleFile1.Latest30minDate.Month_Renamed = 0 Or m_bfMiddleFile1.Latest30minDate.Day_Renamed = 0 Then
@@ -685,15 +685,15 @@ Partial Module basConvert
                     m_bfMiddleFile1.DayData_35Day(intCount2).BuyEle_HalfHour = Convert.ToInt16(CalibrationValue, 16)
 
                     '古いデータの場合（屋外発電）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).OutSide_Generate_Day = CStr("&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 6)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).OutSide_Generate_Day = "&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 6))
                     '古いデータの場合（温度）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).Temperature_HalfHour = CStr("&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 7)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).Temperature_HalfHour = "&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 7))
                     '古いデータの場合（湿度）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).Humidity_HalfHour = CStr("&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 8)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).Humidity_HalfHour = "&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 8))
                     '古いデータの場合（水道）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).UseWater_HalfHour = CStr("&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 9)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).UseWater_HalfHour = "&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 9))
                     '古いデータの場合（ガス）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).UseGas_HalfHour = CStr("&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 10)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).UseGas_HalfHour = "&H" & Hex(bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 10))
                     '予約項目
                     m_bfMiddleFile1.DayData_35Day(intCount2).Reserve = bytInput(m_bfMiddleFile1.EEPROMAddress * 12 + 640 - (intCount2 + 1) * 12 + 11)
                 Else
@@ -754,15 +754,15 @@ Partial Module basConvert
                     m_bfMiddleFile1.DayData_35Day(intCount2).BuyEle_HalfHour = Convert.ToInt16(CalibrationValue, 16)
 
                     '新しいデータの場合（屋外発電）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).OutSide_Generate_Day = CStr("&H" & Hex(bytInput(20799 - intCount * 12 - 5)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).OutSide_Generate_Day = "&H" & Hex(bytInput(20799 - intCount * 12 - 5))
                     '新しいデータの場合（温度）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).Temperature_HalfHour = CStr("&H" & Hex(bytInput(20799 - intCount * 12 - 4)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).Temperature_HalfHour = "&H" & Hex(bytInput(20799 - intCount * 12 - 4))
                     '新しいデータの場合（湿度）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).Humidity_HalfHour = CStr("&H" & Hex(bytInput(20799 - intCount * 12 - 3)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).Humidity_HalfHour = "&H" & Hex(bytInput(20799 - intCount * 12 - 3))
                     '新しいデータの場合（水道）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).UseWater_HalfHour = CStr("&H" & Hex(bytInput(20799 - intCount * 12 - 2)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).UseWater_HalfHour = "&H" & Hex(bytInput(20799 - intCount * 12 - 2))
                     '新しいデータの場合（ガス）
-                    m_bfMiddleFile1.DayData_35Day(intCount2).UseGas_HalfHour = CStr("&H" & Hex(bytInput(20799 - intCount * 12 - 1)))
+                    m_bfMiddleFile1.DayData_35Day(intCount2).UseGas_HalfHour = "&H" & Hex(bytInput(20799 - intCount * 12 - 1))
                     '予約項目
                     m_bfMiddleFile1.DayData_35Day(intCount2).Reserve = bytInput(20799 - intCount * 12)
                     intCount = intCount + 1
@@ -819,10 +819,10 @@ Partial Module basConvert
         m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionOutSide_Generate_Day = Convert.ToInt32(CalibrationValue, 16)
 
         For intCount = 0 To 2
-            m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionWater_Day(intCount) = CStr("&H" & Hex(bytInput(20816 + intCount)))
+            m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionWater_Day(intCount) = "&H" & Hex(bytInput(20816 + intCount))
         Next
         For intCount = 0 To 2
-            m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionGas_Day(intCount) = CStr("&H" & Hex(bytInput(20819 + intCount)))
+            m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionGas_Day(intCount) = "&H" & Hex(bytInput(20819 + intCount))
         Next
         m_bfMiddleFile1.AddtionAmount_DayBefore.Reserve(0) = bytInput(20822)
         m_bfMiddleFile1.AddtionAmount_DayBefore.Reserve(1) = bytInput(20823)
@@ -843,14 +843,13 @@ Partial Module basConvert
         ' keeps in maxindex the slot with the latest valid date.
         For intCount2 = 0 To 399
             ' Unlike the value fields, the packed date is stored high byte first: the byte at
-            ' 20824 + 24 × i is the upper half. CInt and CStr give back the same number, so the
-            ' result equals Hex of the byte. The pad makes each half exactly two hex digits before
-            ' they are joined.
-            work = Hex(CInt(CStr(bytInput(20824 + 24 * intCount2))))
+            ' 20824 + 24 × i is the upper half. The pad makes each half exactly two hex digits
+            ' before they are joined.
+            work = Hex(bytInput(20824 + 24 * intCount2))
             If Len(work) <> 2 Then
                 work = "0" & work
             End If
-            work1 = Hex(CInt(CStr(bytInput(20825 + 24 * intCount2))))
+            work1 = Hex(bytInput(20825 + 24 * intCount2))
             If Len(work1) <> 2 Then
                 work1 = "0" & work1
             End If
@@ -871,11 +870,10 @@ Partial Module basConvert
                         work = "0" & work
                     Next
                 End If
-                ' CByte("&H" & Hex(n)) gives back the same number n. It cannot overflow, because
-                ' the three fields are at most 127, 15 and 31.
-                year = CByte("&H" & Hex(ConvDemical(CStr(Left(work, 7)))))
-                month = CByte("&H" & Hex(ConvDemical(CStr(Left(Right(work, 9), 4)))))
-                day = CByte("&H" & Hex(ConvDemical(CStr(Right(work, 5)))))
+                ' The three fields are at most 127, 15 and 31, so each fits in its Byte.
+                year = ConvDemical(Left(work, 7))
+                month = ConvDemical(Left(Right(work, 9), 4))
+                day = ConvDemical(Right(work, 5))
 
 
                 ' Year offsets count from 1995, so 7 bits cover 1995 to 2122. IsDate turns away
@@ -1017,21 +1015,21 @@ Partial Module basConvert
 
 
                     ' ピーク時刻
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).PeakTime.Hour_Renamed = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 11)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).PeakTime.Hour_Renamed = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 11))
                     ' ピーク時刻 分
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).PeakTime.Minutes = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 10)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).PeakTime.Minutes = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 10))
                     '最高気温
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).MaxTemperature = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 9)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).MaxTemperature = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 9))
                     '最低気温
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).MinTemperature = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 8)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).MinTemperature = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 8))
                     '平均湿度
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).AveHumidity = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 7)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).AveHumidity = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 7))
                     '電気累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).EleAccumulationDiff = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 6)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).EleAccumulationDiff = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 6))
                     'ガス累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).GasAccumulationDiff = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 5)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).GasAccumulationDiff = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 5))
                     '水道累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).WaterAccumulationDiff = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 4)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(intCount2).WaterAccumulationDiff = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 4))
 
                     ' 追加値 水道
                     CalibrationWork = ""
@@ -1173,21 +1171,21 @@ Partial Module basConvert
                     m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakGenerate = Convert.ToInt16(CalibrationValue, 16)
 
                     ' ピーク時刻
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Hour_Renamed = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 12)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Hour_Renamed = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 12))
                     ' ピーク時刻 分
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Minutes = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 13)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Minutes = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 13))
                     '最高気温
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MaxTemperature = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 14)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MaxTemperature = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 14))
                     '最低気温
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MinTemperature = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 15)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MinTemperature = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 15))
                     '平均湿度
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).AveHumidity = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 16)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).AveHumidity = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 16))
                     '電気累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).EleAccumulationDiff = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 17)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).EleAccumulationDiff = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 17))
                     'ガス累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).GasAccumulationDiff = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 18)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).GasAccumulationDiff = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 18))
                     '水道累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).WaterAccumulationDiff = CStr("&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 19)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).WaterAccumulationDiff = "&H" & Hex(bytInput((20824 + 24 * (maxindex - intCount2)) + 19))
 
                     ' 追加値 水道
                     CalibrationWork = ""
@@ -1328,21 +1326,21 @@ Partial Module basConvert
 
 
                     ' ピーク時刻
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Hour_Renamed = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 11)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Hour_Renamed = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 11))
                     ' ピーク時刻 分
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Minutes = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 10)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).PeakTime.Minutes = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 10))
                     '最高気温
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MaxTemperature = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 9)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MaxTemperature = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 9))
                     '最低気温
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MinTemperature = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 8)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).MinTemperature = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 8))
                     '平均湿度
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).AveHumidity = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 7)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).AveHumidity = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 7))
                     '電気累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).EleAccumulationDiff = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 6)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).EleAccumulationDiff = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 6))
                     'ガス累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).GasAccumulationDiff = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 5)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).GasAccumulationDiff = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 5))
                     '水道累積窒
-                    m_bfMiddleFile1.AddtionAmount_13Mon(added).WaterAccumulationDiff = CStr("&H" & Hex(bytInput(30423 - intCount2 * 24 - 4)))
+                    m_bfMiddleFile1.AddtionAmount_13Mon(added).WaterAccumulationDiff = "&H" & Hex(bytInput(30423 - intCount2 * 24 - 4))
 
                     ' 追加値 水道
                     CalibrationWork = ""
@@ -1390,13 +1388,13 @@ Partial Module basConvert
         m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionOutSide_Generate_Day = calcDword2Long(bytInput, 30436)
 
 
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionWater_Day(0) = CStr("&H" & Hex(bytInput(30440)))
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionWater_Day(1) = CStr("&H" & Hex(bytInput(30441)))
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionWater_Day(2) = CStr("&H" & Hex(bytInput(30442)))
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionWater_Day(0) = "&H" & Hex(bytInput(30440))
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionWater_Day(1) = "&H" & Hex(bytInput(30441))
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionWater_Day(2) = "&H" & Hex(bytInput(30442))
 
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(0) = CStr("&H" & Hex(bytInput(30443)))
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(1) = CStr("&H" & Hex(bytInput(30444)))
-        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(2) = CStr("&H" & Hex(bytInput(30445)))
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(0) = "&H" & Hex(bytInput(30443))
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(1) = "&H" & Hex(bytInput(30444))
+        m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionGas_Day(2) = "&H" & Hex(bytInput(30445))
 
         m_bfMiddleFile1.AddtionAmount_MonthBefore.Reserve(0) = bytInput(30446)
         m_bfMiddleFile1.AddtionAmount_MonthBefore.Reserve(1) = bytInput(30447)
@@ -1418,9 +1416,9 @@ Partial Module basConvert
         ' 32128). The packed date has the same 7-bit year and 4-bit month as the daily area. The
         ' low 5 bits are not read, and day 1 is used for both validation and comparison.
         For intCount2 = 0 To 59
-            work = Hex(CInt(CStr(bytInput(30448 + 28 * intCount2))))
+            work = Hex(bytInput(30448 + 28 * intCount2))
             If Len(work) <> 2 Then work = "0" & work
-            work1 = Hex(CInt(CStr(bytInput(30449 + 28 * intCount2))))
+            work1 = Hex(bytInput(30449 + 28 * intCount2))
             If Len(work1) <> 2 Then work1 = "0" & work1
 
             work7 = Convert.ToInt32(work & work1, 16)
@@ -1433,10 +1431,9 @@ Partial Module basConvert
                     Next
                 End If
 
-                ' The result goes straight into the Byte with no CByte round trip. It fits, since
-                ' the two fields are at most 127 and 15.
-                year = ConvDemical(CStr(Left(work, 7)))
-                month = ConvDemical(CStr(Left(Right(work, 9), 4)))
+                ' The two fields are at most 127 and 15, so each fits in its Byte.
+                year = ConvDemical(Left(work, 7))
+                month = ConvDemical(Left(Right(work, 9), 4))
 
                 work3 = CStr(year + 1995) & "/" & CStr(month) & "/" & "1"
                 If IsDate(work3) Then
@@ -1566,16 +1563,16 @@ Partial Module basConvert
 
 
                     ' ピーク日
-                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).PeakDays.Month_Renamed = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 15)))
-                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).PeakDays.Day_Renamed = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 14)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).PeakDays.Month_Renamed = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 15))
+                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).PeakDays.Day_Renamed = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 14))
                     '最高気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).MaxTemperature = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 13)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).MaxTemperature = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 13))
                     '最低気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).MinTemperature = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 12)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).MinTemperature = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 12))
                     '平均湿度
-                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).AveHumidity = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 11)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).AveHumidity = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 11))
                     '予約
-                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).Reserve = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 10)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(intCount2).Reserve = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 10))
 
                     ' 追加値 水道
                     CalibrationWork = ""
@@ -1773,16 +1770,16 @@ Partial Module basConvert
                     m_bfMiddleFile1.AddtionAmount_5Year(added).PeakGenerate = Convert.ToInt16(CalibrationValue, 16)
 
                     ' ピーク日
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Month_Renamed = CStr("&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 12)))
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Day_Renamed = CStr("&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 13)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Month_Renamed = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 12))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Day_Renamed = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 13))
                     '最高気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).MaxTemperature = CStr("&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 14)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).MaxTemperature = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 14))
                     '最低気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).MinTemperature = CStr("&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 15)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).MinTemperature = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 15))
                     '平均湿度
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).AveHumidity = CStr("&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 16)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).AveHumidity = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 16))
                     '予約
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).Reserve = CStr("&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 17)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).Reserve = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 17))
 
                     ' 追加値 水道
                     CalibrationWork = ""
@@ -1970,16 +1967,16 @@ Partial Module basConvert
 
 
                     ' ピーク日
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Month_Renamed = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 15)))
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Day_Renamed = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 14)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Month_Renamed = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 15))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Day_Renamed = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 14))
                     '最高気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).MaxTemperature = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 13)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).MaxTemperature = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 13))
                     '最低気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).MinTemperature = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 12)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).MinTemperature = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 12))
                     '平均湿度
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).AveHumidity = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 11)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).AveHumidity = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 11))
                     '予約
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).Reserve = CStr("&H" & Hex(bytInput(32127 - intCount2 * 28 - 10)))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).Reserve = "&H" & Hex(bytInput(32127 - intCount2 * 28 - 10))
 
                     ' 追加値 水道
                     CalibrationWork = ""

@@ -344,7 +344,7 @@ Module basDataMove
                         i <> 0 Then
                         ' ToOADate counts days as a Double, so subtracting 1 moves exactly one
                         ' calendar day back, across month and year ends.
-                        DateAfter = CDate(DateTime.FromOADate(DateAfter.ToOADate() - 1))
+                        DateAfter = DateTime.FromOADate(DateAfter.ToOADate() - 1)
                         btytemp = 0
                         ' DayDifference tracks the zero-based day of the year of DateAfter
                         ' alongside it. From index 0 (1 January), the step back lands on 31
@@ -424,7 +424,7 @@ Module basDataMove
                     ' same placement as the other path with m_bytOldNumber 48, but without the
                     ' m_bytNewNumber boundary.
                     If i Mod 48 = 0 And i <> 0 Then
-                        DateAfter = CDate(DateTime.FromOADate(DateAfter.ToOADate() - 1))
+                        DateAfter = DateTime.FromOADate(DateAfter.ToOADate() - 1)
                         btytemp = 0
                         If DayDifference <> 0 Then
                             DayDifference = DayDifference - 1
@@ -546,7 +546,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionGenerate = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionGenerate = Convert.ToInt16(strData, 16)
 
             '*** 売電 ***
             Data = basConvert.m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionSellEle - basConvert.m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionSellEle_Day + basConvert.m_bfMiddleFile1.TotalDeltaDay.SellEleDeff
@@ -556,7 +556,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionSellEle = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionSellEle = Convert.ToInt16(strData, 16)
 
             '*** 買電量 ***
             Data = basConvert.m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionBuyEle - basConvert.m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionBuyEle_Day + basConvert.m_bfMiddleFile1.TotalDeltaDay.BuyEleDeff
@@ -566,7 +566,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionBuyEle = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionBuyEle = Convert.ToInt16(strData, 16)
 
             '*** 外部発電量 付加***
             Data = basConvert.m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionOutSide_Generate - basConvert.m_bfMiddleFile1.AddtionAmount_DayBefore.AdditionOutSide_Generate_Day + basConvert.m_bfMiddleFile1.TotalDeltaDay.OutSideEleDeff
@@ -577,7 +577,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionOutSide_Generate = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).AdditionOutSide_Generate = Convert.ToInt16(strData, 16)
 
         Else
             basConvert.m_bfMiddleFile2.YearData1day(intYear).YearData1day(cnt).Date_Renamed.Year_Renamed = System.DateTime.Today.Year - 1995
@@ -673,7 +673,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AddtionGenerate = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AddtionGenerate = Convert.ToInt16(strData, 16)
 
             '*** 売電 ***
             Data = basConvert.m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionSellEle - basConvert.m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionSellEle_Day + basConvert.m_bfMiddleFile1.ToataDeltaMonth.SellEleDeff
@@ -682,7 +682,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AddtionSellEle = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AddtionSellEle = Convert.ToInt16(strData, 16)
 
             '*** 買電 ***
             Data = basConvert.m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionBuyEle - basConvert.m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionBuyEle_Day + basConvert.m_bfMiddleFile1.ToataDeltaMonth.BuyEleDeff
@@ -691,7 +691,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AddtionBuyEle = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AddtionBuyEle = Convert.ToInt16(strData, 16)
 
             '*** 外部発電量 付加***
             Data = basConvert.m_bfMiddleFile1.LatestValue.LatestAdditionValue.AdditionOutSide_Generate - basConvert.m_bfMiddleFile1.AddtionAmount_MonthBefore.AdditionOutSide_Generate_Day + basConvert.m_bfMiddleFile1.ToataDeltaMonth.OutSideEleDeff
@@ -700,7 +700,7 @@ Module basDataMove
                 strData = "0" & strData
             Next
             strData = Right(strData, 4)
-            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AdditionOutSide_Generate = CShort(Convert.ToInt16(strData, 16))
+            basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).AdditionOutSide_Generate = Convert.ToInt16(strData, 16)
         Else
             basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).Years.Year_Renamed = System.DateTime.Today.Year - 1995
             basConvert.m_bfMiddleFile2.YearData1year(intYear).YearData1year(cnt).Years.Month_Renamed = System.DateTime.Today.Month

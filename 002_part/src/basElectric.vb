@@ -714,11 +714,11 @@ ErrorHandler:
 			If frmElectric.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Checked Then
                 ' 1999 + combo index gives the calendar year, which matches the offset from 2000
                 ' used in GetGraphData, because combo index 1 stands for 2000.
-                lngStrYear3 = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MGENERATE)
-                lngStrYear = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MCONSUME)
+                lngStrYear3 = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MGENERATE)
+                lngStrYear = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MCONSUME)
 			Else
-                lngStrYear3 = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YGENERATE)
-                lngStrYear = (1999 + CInt(frmElectric.cmbYear(i).SelectedIndex)) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YCONSUME)
+                lngStrYear3 = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YGENERATE)
+                lngStrYear = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YCONSUME)
 			End If
 			
             size = ExplanatoryGrGrp.MeasureString(lngStrYear3, frmElectric.Font)
@@ -740,7 +740,7 @@ ErrorHandler:
             With ExplanatoryGrGrp
                 .FillRectangle(m_SolidColor(i), Left, lngHeight + top, CSng(VB6.TwipsToPixelsX(80)), lngTextHeight)
                 lngTotalBounds = (CInt(Left * 2 + VB6.TwipsToPixelsX(80)))
-                .DrawString(lngStrYear3, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, CInt(lngHeight + top))
+                .DrawString(lngStrYear3, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, lngHeight + top)
                 
                 size = ExplanatoryGrGrp.MeasureString(lngStrYear, frmElectric.Font)
                 lngHeight2 = size.Height
@@ -748,7 +748,7 @@ ErrorHandler:
                 ' pattern.
                 top = lngHeight + ((lngHeight2 + lngHeight) * i) + ((lngHeight + lngTextHeight) * TheNumberOfData)
                 .FillRectangle(m_SolidColor(i + 3), Left, top, CSng(VB6.TwipsToPixelsX(80)), lngTextHeight)
-                .DrawString(lngStrYear, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, CInt(top))
+                .DrawString(lngStrYear, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, top)
                     
             End With
 		Next i

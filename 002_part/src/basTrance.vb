@@ -164,10 +164,9 @@ Module basTrance
                 bytTmpOut(0) = CMD_NUM_DATAWRITE
                 bytTmpOut(1) = &H2  '2byte for RecordNum
 
-                ' Str adds a leading space, which the numeric conversion inside Hex ignores. The
-                ' loop pads to four digits, e.g. 8 gives "0008" and 300 gives "012C". Values above
-                ' &HFFFF skip the padding and keep more digits.
-                strHex = Hex(Microsoft.VisualBasic.Str(m_BlockSize))
+                ' The loop pads to four digits, e.g. 8 gives "0008" and 300 gives "012C". Values
+                ' above &HFFFF skip the padding and keep more digits.
+                strHex = Hex(m_BlockSize)
                 bytDatalen = Len(strHex)
                 If bytDatalen <> 4 Then
                     For lngTmpOutLen = 0 To (3 - bytDatalen)
@@ -207,7 +206,7 @@ Module basTrance
 
                 ' m_SendCount selects both the block number sent and the row of m_bytSendData. It
                 ' is not advanced here.
-                strHex = Hex(Microsoft.VisualBasic.Str(m_SendCount))
+                strHex = Hex(m_SendCount)
                 bytDatalen = Len(strHex)
                 If bytDatalen <> 4 Then
                     For lngTmpOutLen = 0 To (3 - bytDatalen)

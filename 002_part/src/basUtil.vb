@@ -132,7 +132,7 @@ Module basUtil
 	' <OUT> :  抽出値( WORD )
 	Private Function fLoWord(ByVal dwValue As Integer) As Integer
 		' Keeps the low 16 bits, so &H12345 (74565) gives &H2345 (9029).
-		fLoWord = CInt(dwValue) And 65535
+		fLoWord = dwValue And 65535
 	End Function
 	
 	' ＮＵＬＬ終端文字列 から VB文字列　に変換

@@ -28,28 +28,28 @@ Partial Friend Class frmElectric
 		For i = 0 To 2
 			' Each placeholder is added first so that it sits at index 0, which SetGraphCombo and
 			' the checks below rely on.
-			Me.cmbYear(CShort(i)).Items.Add(My.Resources.ResourceManager.GetString("str" & ID_GRAPH_NO_APPOINT))
-			Me.cmbMonth(CShort(i)).Items.Add(My.Resources.ResourceManager.GetString("str" & ID_GRAPH_NO_APPOINT))
+			Me.cmbYear(i).Items.Add(My.Resources.ResourceManager.GetString("str" & ID_GRAPH_NO_APPOINT))
+			Me.cmbMonth(i).Items.Add(My.Resources.ResourceManager.GetString("str" & ID_GRAPH_NO_APPOINT))
 		Next 
 		
 		For i = 0 To 2
 			For ii = 0 To 49
-				Me.cmbYear(CShort(i)).Items.Add(CStr(2000 + ii) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR))
+				Me.cmbYear(i).Items.Add(CStr(2000 + ii) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR))
 			Next 
 			
 			For ii = 1 To 12
-				Me.cmbMonth(CShort(i)).Items.Add(CStr(ii) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH))
+				Me.cmbMonth(i).Items.Add(CStr(ii) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH))
 			Next 
-			Me.cmbYear(CShort(i)).SelectedIndex = 0
-			Me.cmbMonth(CShort(i)).SelectedIndex = 0
+			Me.cmbYear(i).SelectedIndex = 0
+			Me.cmbMonth(i).SelectedIndex = 0
 		Next 
 		
 		'グラフ表示機能（指定した期間のグラフを表示する）
 		Me.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Unchecked
 		' The month lists stay disabled unless a saved period turns the check box on.
-		Me.cmbMonth(CShort(0)).Enabled = False
-		Me.cmbMonth(CShort(1)).Enabled = False
-		Me.cmbMonth(CShort(2)).Enabled = False
+		Me.cmbMonth(0).Enabled = False
+		Me.cmbMonth(1).Enabled = False
+		Me.cmbMonth(2).Enabled = False
 		
 		'グラフ表示期間コンボボックス表示内容を決める
 		If m_BeforeVistaFlg Then '<---2012.03.06
@@ -113,15 +113,15 @@ Partial Friend Class frmElectric
 		
 		' Period 1 counts as chosen when its month alone is set, while periods 2 and 3 need both
 		' year and month.
-		If Me.cmbMonth(CShort(0)).SelectedIndex <> 0 Then ComboFlag = True
-		If Me.cmbYear(CShort(1)).SelectedIndex <> 0 And Me.cmbMonth(CShort(1)).SelectedIndex <> 0 Then ComboFlag = True
-		If Me.cmbYear(CShort(2)).SelectedIndex <> 0 And Me.cmbMonth(CShort(2)).SelectedIndex <> 0 Then ComboFlag = True
+		If Me.cmbMonth(0).SelectedIndex <> 0 Then ComboFlag = True
+		If Me.cmbYear(1).SelectedIndex <> 0 And Me.cmbMonth(1).SelectedIndex <> 0 Then ComboFlag = True
+		If Me.cmbYear(2).SelectedIndex <> 0 And Me.cmbMonth(2).SelectedIndex <> 0 Then ComboFlag = True
 		
 		If ComboFlag Then
 			Me.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Checked
-			Me.cmbMonth(CShort(0)).Enabled = True
-			Me.cmbMonth(CShort(1)).Enabled = True
-			Me.cmbMonth(CShort(2)).Enabled = True
+			Me.cmbMonth(0).Enabled = True
+			Me.cmbMonth(1).Enabled = True
+			Me.cmbMonth(2).Enabled = True
 		End If
 		
 		Exit Sub
