@@ -17,7 +17,7 @@ Module basCommon
 	Public m_BeforeVistaFlg As Boolean
 	Public mlngScreensaveTimeout As Integer
 	
-	Public m_bYearDays As Boolean
+	Public m_bLeapYear As Boolean
 	
 	''' <summary>
 	''' When the key is missing, the call returns nDefault, which Check_Day uses as its "not
@@ -83,8 +83,8 @@ Module basCommon
 		
 		' Reads the same file as Data_ReadMidlle3, but fills m_bfMiddleFile2 in one FileGet call
 		' using VB's binary record rules instead of explicit offsets.
-		Dim featFileHandle As Short
-		Dim FileNo As String
+		Dim intFileNo As Short
+		Dim strFileName As String
 		Dim ret As Boolean
 		
 		'エラーを無視
@@ -94,11 +94,11 @@ Module basCommon
 		
 		' FilePath is a prefix. The file name is appended from resource str13001, so both readers
 		' always open the same name.
-		FileNo = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)
+		strFileName = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)
 		
-		featFileHandle = FreeFile
+		intFileNo = FreeFile
 		
-		Call FileOpen(featFileHandle, FileNo, OpenMode.Binary, OpenAccess.Read)
+		Call FileOpen(intFileNo, strFileName, OpenMode.Binary, OpenAccess.Read)
 		
 		' DoEvents lets queued UI events run here, so form handlers may execute before the read
 		' begins.
@@ -106,16 +106,16 @@ Module basCommon
 		
 		' FileGet fills the structure by the field order of its declaration. Reordering or
 		' resizing fields changes what is read.
-		FileGet(featFileHandle, m_bfMiddleFile2)
+		FileGet(intFileNo, m_bfMiddleFile2)
 		
-		Call FileClose(featFileHandle)
+		Call FileClose(intFileNo)
 		
 		Return True
 		
 ' The handler closes the handle and returns ret, which is still False at this point.
 ReadPrg_Error: 
 		
-		FileClose(featFileHandle)
+		FileClose(intFileNo)
 		
 		Data_Read = ret
 		
@@ -134,15 +134,15 @@ ReadPrg_Error:
 		' Loads the file through GetByte_AllData and shows a message only for errors raised
 		' outside that call.
 		Dim ret As Boolean
-		Dim FileNo As String
+		Dim strFileName As String
 		
 		ret = False
 		
-		FileNo = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)
+		strFileName = FilePath & My.Resources.Resources.ResourceManager.GetString("str" & ID_FILENAME_INTERM_FILE2)
 		
 		' Errors inside GetByte_AllData are caught there and arrive only as False. The handler
 		' below is reached only by failures in this function itself, such as the resource lookup.
-		ret = GetByte_AllData(FileNo)
+		ret = GetByte_AllData(strFileName)
 		
 		Data_ReadMidlle3 = ret
 		
@@ -184,7 +184,7 @@ ReadPrg_Error:
 		Dim iGetPosi30 As Integer
 		Dim iOffset1 As Integer
 		Dim iOffset2 As Integer
-		Dim iOffset100 As Integer
+		Dim iHeaderLen As Integer
 		
 		result = False
 		
@@ -587,12 +587,12 @@ ReadPrg_Error:
 			iGetPosi30 = 0
 			iOffset2 = 0
 			iOffset1 = 0
-			iOffset100 = 0
+			iHeaderLen = 0
 			iCount = 0
 			
 			iOffset = 12
 			
-			iOffset100 = 10
+			iHeaderLen = 10
 			
 			' Both strides are taken from element 0 only. Every Data30min entry must have the same
 			' YearData30min length, and every day the same DayData30min length, or later years and
@@ -606,7 +606,7 @@ ReadPrg_Error:
 			For iCount = 0 To m_bfMiddleFile2.Data30min.Length - 1
 				
 				'新しい年の位置
-				iGetPosi = iOffset * iOffset2 * iCount + iOffset100 * (iCount + 1)
+				iGetPosi = iOffset * iOffset2 * iCount + iHeaderLen * (iCount + 1)
 				
 				For iGetIndex2 = 0 To m_bfMiddleFile2.Data30min(iCount).YearData30min.Length - 1
 					
@@ -1163,7 +1163,7 @@ NoLoad_Err:
 		Dim strFileName As String
 		Dim strDLDate As String
 		Dim Cnt As Byte
-		Dim SensorLast As Date
+		Dim dtLastDownload As Date
 		
 		'エラーを無視
 		On Error GoTo NoLoad_Err
@@ -1206,9 +1206,9 @@ NoLoad_Err:
 		End If
 		
 		'2週間前の日付取得
-		SensorLast = CDate(frmElectric.m_nDLYear & "/" & frmElectric.m_bDLMonth & "/" & frmElectric.m_bDLDay)
+		dtLastDownload = CDate(frmElectric.m_nDLYear & "/" & frmElectric.m_bDLMonth & "/" & frmElectric.m_bDLDay)
 		' Abs makes a stored date 14 or more days in the future also trigger the warning.
-		If Not (Math.Abs(DateDiff(DateInterval.Day, SensorLast, Today)) >= 14) Then
+		If Not (Math.Abs(DateDiff(DateInterval.Day, dtLastDownload, Today)) >= 14) Then
 			Exit Sub
 		End If
 		
@@ -1216,7 +1216,7 @@ NoLoad_Err:
 		For Cnt = 0 To 2
 			' ToOADate counts in days, so adding 35 gives the download day plus 35. For example, a
 			' download 20 days ago shows a deadline 15 days from today.
-			frmElectric.lblWarning(Cnt).Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_FIRST) & frmElectric.m_nDLYear & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.m_bDLMonth & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH) & frmElectric.m_bDLDay & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DAY) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_MIDDLE) & Year(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & Month(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH) & DateAndTime.Day(System.DateTime.FromOADate(SensorLast.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DAY) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_LAST)
+			frmElectric.lblWarning(Cnt).Text = My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_FIRST) & frmElectric.m_nDLYear & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.m_bDLMonth & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH) & frmElectric.m_bDLDay & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DAY) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_MIDDLE) & Year(System.DateTime.FromOADate(dtLastDownload.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & Month(System.DateTime.FromOADate(dtLastDownload.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_MONTH) & DateAndTime.Day(System.DateTime.FromOADate(dtLastDownload.ToOADate + 35)) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DAY) & My.Resources.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_DOWNLOAD_LAST)
 		Next 
 		
 		Exit Sub
@@ -1486,12 +1486,12 @@ NoLoad_Err:
 	End Sub
 	
 	'
-	Public Function GetYearDays(ByRef iYear As Short) As Boolean
+	Public Function IsLeapYear(ByRef iYear As Short) As Boolean
 		
 		' Returns True for a leap year under the Gregorian rule. iYear is not changed.
 		Dim I As Short
 		
-		GetYearDays = True
+		IsLeapYear = True
 		
 		' For example, 2000 is divisible by 400 and is a leap year. 1900 is divisible by 100 but
 		' not by 400 and is not. Other years are leap years only when divisible by 4.
@@ -1501,13 +1501,13 @@ NoLoad_Err:
 		Else
 			I = iYear Mod 100
 			If I = 0 Then
-				GetYearDays = False
+				IsLeapYear = False
 			Else
 				I = iYear Mod 4
 				If I = 0 Then
 					
 				Else
-					GetYearDays = False
+					IsLeapYear = False
 				End If
 			End If
 		End If

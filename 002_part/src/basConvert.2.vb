@@ -229,8 +229,8 @@ Partial Module basConvert
 		'１．日付情報(35日分)を取得する
 		'１−１日付情報を取得する
 		Dim sdatecount As Short
-		Dim nYear As Short
-		Dim nMonth As Short
+		Dim nSecOffset As Short
+		Dim nSecCount As Short
 		Dim nDay As Short
 		
 		strTemp = Hex(bytInput(15))
@@ -238,27 +238,27 @@ Partial Module basConvert
 			strTemp = "0" & strTemp
 		End If
 		' Each section is found by a 16-bit offset and count, read high byte first. The low byte
-		' is padded to two hex digits, so bytes &H01 and &H2C give "&H12C" = 300. Here nYear
-		' receives the offset from 14/15 and nMonth the count from 18/19.
-		nYear = CType("&H" & Hex(bytInput(14)) & strTemp, Short)
+		' is padded to two hex digits, so bytes &H01 and &H2C give "&H12C" = 300. Here nSecOffset
+		' receives the offset from 14/15 and nSecCount the count from 18/19.
+		nSecOffset = CType("&H" & Hex(bytInput(14)) & strTemp, Short)
 		strTemp = Hex(bytInput(19))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(18)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(18)) & strTemp, Short)
 		
-		ReDim m_Date35Day(nMonth - 1)
+		ReDim m_Date35Day(nSecCount - 1)
 		
 		k = 0
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			' Because a Byte is never below zero, k and bytTemp3 end equal to the entry count.
-			If bytInput(nYear) >= 0 Then
+			If bytInput(nSecOffset) >= 0 Then
 				' CType(Hex(b), Byte) without "&H" reads the hex digits as decimal, so a BCD byte
 				' &H19 gives 19. With "&H" the byte keeps its own value. Year gets +5 and dates
 				' are later built as Year + 1995, so the stored year counts from 2000.
-				m_Date35Day(k).Year_Renamed = CType(Hex(bytInput(nYear + (sinc * 3))), Byte) + 5
-				m_Date35Day(k).Month_Renamed = CByte(Hex(bytInput(nYear + (sinc * 3) + 1)))
-				m_Date35Day(k).Day_Renamed = CByte(Hex(bytInput(nYear + (sinc * 3) + 2)))
+				m_Date35Day(k).Year_Renamed = CType(Hex(bytInput(nSecOffset + (sinc * 3))), Byte) + 5
+				m_Date35Day(k).Month_Renamed = CByte(Hex(bytInput(nSecOffset + (sinc * 3) + 1)))
+				m_Date35Day(k).Day_Renamed = CByte(Hex(bytInput(nSecOffset + (sinc * 3) + 2)))
 				bytTemp3 = bytTemp3 + 1
 				k = k + 1
 			End If
@@ -271,7 +271,7 @@ Partial Module basConvert
 		' m_dDayStartDate.
 		dYearMonth = CDate((2000) & "/" & (1) & "/" & (1)) ' 基準日をセット
 		
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			If m_Date35Day(sinc).Year_Renamed <> 0 Then
 				dYearMonth1 = CDate((m_Date35Day(sinc).Year_Renamed + 1995) & "/" & (m_Date35Day(sinc).Month_Renamed) & "/" & (m_Date35Day(sinc).Day_Renamed))
 				
@@ -315,20 +315,20 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(20)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(20)) & strTemp, Short)
 		strTemp = Hex(bytInput(25))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(24)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(24)) & strTemp, Short)
 		
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			If m_Date35Day(sdatecount).Year_Renamed <> 0 Then
 				
 				' Each day's 48 two-byte slots are read backwards from the end of the block. With
 				' a count of 1680 the address is offset + 3360 - 96 × (day + 1) + 2 × slot, so day
 				' 0 reads the last 96 bytes.
-				nForCount = nYear + (((nMonth * 2) - (96 * (sdatecount + 1))) + (j * 2))
+				nForCount = nSecOffset + (((nSecCount * 2) - (96 * (sdatecount + 1))) + (j * 2))
 				
 				' A slot whose second byte is 48 or whose first byte is 117 is written as zero.
 				' Otherwise the pair is stored low byte first, reversing the input order.
@@ -374,18 +374,18 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(26)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(26)) & strTemp, Short)
 		strTemp = Hex(bytInput(31))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(30)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(30)) & strTemp, Short)
 		
 		j = 0
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			If m_Date35Day(sdatecount).Year_Renamed <> 0 Then
 				
-				nForCount = nYear + (((nMonth * 2) - (96 * (sdatecount + 1))) + (j * 2))
+				nForCount = nSecOffset + (((nSecCount * 2) - (96 * (sdatecount + 1))) + (j * 2))
 				
 				If (bytInput(nForCount + 1) <> 48) And (bytInput(nForCount) <> 117) Then
 					' A set high bit in the first byte marks a negative value. A positive value
@@ -441,14 +441,14 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(38)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(38)) & strTemp, Short)
 		strTemp = Hex(bytInput(43))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(42)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(42)) & strTemp, Short)
 		
-		ReDim m_Date100Day(nMonth - 1)
+		ReDim m_Date100Day(nSecCount - 1)
 		
 		k = 0
 		sLoopNum = 0
@@ -458,15 +458,15 @@ Partial Module basConvert
 		' to nData - 24s. With 100 entries nData = 23223, so record 0 sits at 23200..23223 and
 		' record 99 at 20824..20847. Within a record, bytes 0-1 hold the packed date, 2-3 peak
 		' cut, 4-5 negative energy, 6-7 energy, 10-11 the section at 32/33, and 14-16 are 255.
-		nData = 20823 + (nMonth * 24)
-		For sinc = 0 To nMonth - 1
-			If bytInput(nYear + (3 * sinc)) >= 0 Then
+		nData = 20823 + (nSecCount * 24)
+		For sinc = 0 To nSecCount - 1
+			If bytInput(nSecOffset + (3 * sinc)) >= 0 Then
 				' The date is packed into 16 bits: 7 year bits, 4 month bits and 5 day bits. Each
 				' part is padded with leading zeros before joining, and the result is stored high
 				' byte first.
-				strTemp = ConvBinary(CType(Hex(bytInput(nYear + (3 * sinc))), Byte) + 5)
-				strTemp1 = ConvBinary(CType(Hex(bytInput(nYear + (3 * sinc) + 1)), Byte))
-				strTemp2 = ConvBinary(CType(Hex(bytInput(nYear + (3 * sinc) + 2)), Byte))
+				strTemp = ConvBinary(CType(Hex(bytInput(nSecOffset + (3 * sinc))), Byte) + 5)
+				strTemp1 = ConvBinary(CType(Hex(bytInput(nSecOffset + (3 * sinc) + 1)), Byte))
+				strTemp2 = ConvBinary(CType(Hex(bytInput(nSecOffset + (3 * sinc) + 2)), Byte))
 				If Len(strTemp) <> 7 Then
 					For ksindex = 0 To (6 - Len(strTemp))
 						strTemp = "0" & strTemp
@@ -489,9 +489,9 @@ Partial Module basConvert
 				End If
 				bytExistingData(nData - (24 * sinc) - 23) = CByte("&H" & Left(strTemp, 2))
 				bytExistingData(nData - (24 * sinc) - 22) = CByte("&H" & Right(strTemp, 2))
-				m_Date100Day(k).Year_Renamed = CType(Hex(bytInput(nYear + (3 * sinc))), Byte) + 5
-				m_Date100Day(k).Month_Renamed = CByte(Hex(bytInput(nYear + (3 * sinc) + 1)))
-				m_Date100Day(k).Day_Renamed = CByte(Hex(bytInput(nYear + (3 * sinc) + 2)))
+				m_Date100Day(k).Year_Renamed = CType(Hex(bytInput(nSecOffset + (3 * sinc))), Byte) + 5
+				m_Date100Day(k).Month_Renamed = CByte(Hex(bytInput(nSecOffset + (3 * sinc) + 1)))
+				m_Date100Day(k).Day_Renamed = CByte(Hex(bytInput(nSecOffset + (3 * sinc) + 2)))
 				
 				dYearMonth1 = CDate((m_Date100Day(k).Year_Renamed + 1995) & "/" & (m_Date100Day(k).Month_Renamed) & "/" & (m_Date100Day(k).Day_Renamed))
 				' The first entry seeds dYearMonth, and later entries replace it only when
@@ -520,7 +520,7 @@ Partial Module basConvert
 		' m_Date100Day(0) must exist, so a zero 100-day count ends in the error path with -2. The
 		' scan leaves bytDayCountof100 at the earliest date, and ties keep the lower index.
 		dYearMonth1 = CDate((m_Date100Day(0).Year_Renamed + 1995) & "/" & (m_Date100Day(0).Month_Renamed) & "/" & (m_Date100Day(0).Day_Renamed))
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			dYearMonth2 = CDate((m_Date100Day(sinc).Year_Renamed + 1995) & "/" & (m_Date100Day(sinc).Month_Renamed) & "/" & (m_Date100Day(sinc).Day_Renamed))
 			If DateDiff(Microsoft.VisualBasic.DateInterval.Day, dYearMonth1, dYearMonth2) < 0 Then
 				dYearMonth1 = CDate((m_Date100Day(sinc).Year_Renamed + 1995) & "/" & (m_Date100Day(sinc).Month_Renamed) & "/" & (m_Date100Day(sinc).Day_Renamed))
@@ -554,12 +554,12 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(32)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(32)) & strTemp, Short)
 		strTemp = Hex(bytInput(37))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(36)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(36)) & strTemp, Short)
 		
 		bData = False
 		nDayCountOf100 = 0
@@ -582,13 +582,13 @@ Partial Module basConvert
 		k = bytTemp6
 		' One byte per entry from the section at 32/33 goes to byte 10 of each 24-byte record, and
 		' byte 11 is zeroed.
-		For sinc = 0 To nMonth - 1
-			bytExistingData(nData - (24 * k) - 13) = bytInput(nYear + sinc)
+		For sinc = 0 To nSecCount - 1
+			bytExistingData(nData - (24 * k) - 13) = bytInput(nSecOffset + sinc)
 			bytExistingData(nData - (24 * k) - 12) = 0
 			k = k + 1
 		Next 
 		' 604 takes the byte at position i of this section, where i is the latest 35-day entry.
-		bytExistingData(604) = bytInput(nYear + i)
+		bytExistingData(604) = bytInput(nSecOffset + i)
 		bytExistingData(605) = 0
 		bytExistingData(nData - (24 * bytTemp6) - 13) = 0
 		bytExistingData(nData - (24 * bytTemp6) - 12) = 0
@@ -598,21 +598,21 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(44)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(44)) & strTemp, Short)
 		strTemp = Hex(bytInput(49))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(48)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(48)) & strTemp, Short)
 		
 		k = 0
 		sLoopNum = 0
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			' This pass rewrites the 24-byte record except bytes 10-11, including the energy
-			' slots. It must therefore run after the pass at 539 and before the energy pass.
+			' slots, so it must run before the energy pass.
 			If m_Date100Day(k).Year_Renamed <> 0 Then
-				bytExistingData(nData - (24 * sinc) - 21) = bytInput((nYear + (sinc * 2)) + 1)
-				bytExistingData(nData - (24 * sinc) - 20) = bytInput(nYear + (sinc * 2))
+				bytExistingData(nData - (24 * sinc) - 21) = bytInput((nSecOffset + (sinc * 2)) + 1)
+				bytExistingData(nData - (24 * sinc) - 20) = bytInput(nSecOffset + (sinc * 2))
 				bytExistingData(nData - (24 * sinc) - 19) = 0
 				bytExistingData(nData - (24 * sinc) - 18) = 0
 				bytExistingData(nData - (24 * sinc) - 17) = 0
@@ -639,8 +639,8 @@ Partial Module basConvert
 		bytExistingData(nData - (24 * bytTemp5) - 20) = 0
 		' The latest day's peak-cut value moves to 32144/32145, low byte first, and its table slot
 		' is cleared.
-		bytExistingData(32144) = bytInput((nYear + (bytTemp5 * 2)) + 1)
-		bytExistingData(32145) = bytInput(nYear + (bytTemp5 * 2))
+		bytExistingData(32144) = bytInput((nSecOffset + (bytTemp5 * 2)) + 1)
+		bytExistingData(32145) = bytInput(nSecOffset + (bytTemp5 * 2))
 		bytExistingData(32146) = 0
 		bytExistingData(32147) = 0
 		
@@ -652,31 +652,31 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(50)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(50)) & strTemp, Short)
 		strTemp = Hex(bytInput(55))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(54)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(54)) & strTemp, Short)
 		
 		k = 0
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			If m_Date100Day(sinc).Month_Renamed <> 0 Then
-				If (bytInput(nYear + 1 + (sinc * 2)) <> 48) And (bytInput(nYear + (sinc * 2)) <> 117) Then
-					If (bytInput(nYear + (2 * sinc)) And &H80) <> &H80 Then
-						bytExistingData(nData - (24 * sinc) - 17) = bytInput(nYear + (2 * sinc) + 1)
-						bytExistingData(nData - (24 * sinc) - 16) = bytInput(nYear + (2 * sinc))
+				If (bytInput(nSecOffset + 1 + (sinc * 2)) <> 48) And (bytInput(nSecOffset + (sinc * 2)) <> 117) Then
+					If (bytInput(nSecOffset + (2 * sinc)) And &H80) <> &H80 Then
+						bytExistingData(nData - (24 * sinc) - 17) = bytInput(nSecOffset + (2 * sinc) + 1)
+						bytExistingData(nData - (24 * sinc) - 16) = bytInput(nSecOffset + (2 * sinc))
 						bytExistingData(nData - (24 * sinc) - 19) = 0
 						bytExistingData(nData - (24 * sinc) - 18) = 0
 					Else
 						bytExistingData(nData - (24 * sinc) - 17) = 0
 						bytExistingData(nData - (24 * sinc) - 16) = 0
 						
-						strTemp = Hex(bytInput(nYear + (2 * sinc) + 1))
+						strTemp = Hex(bytInput(nSecOffset + (2 * sinc) + 1))
 						If Len(strTemp) <> 2 Then
 							strTemp = "0" & strTemp
 						End If
-						nTempData01 = CType("&H" & Hex(bytInput(nYear + (2 * sinc))) & strTemp, Integer)
+						nTempData01 = CType("&H" & Hex(bytInput(nSecOffset + (2 * sinc))) & strTemp, Integer)
 						nTempData03 = &HFFFF
 						
 						
@@ -756,17 +756,17 @@ Partial Module basConvert
 			If Len(strTemp) <> 2 Then
 				strTemp = "0" & strTemp
 			End If
-			nYear = CType("&H" & Hex(bytInput(80)) & strTemp, Short)
+			nSecOffset = CType("&H" & Hex(bytInput(80)) & strTemp, Short)
 			strTemp = Hex(bytInput(85))
 			If Len(strTemp) <> 2 Then
 				strTemp = "0" & strTemp
 			End If
-			nMonth = CType("&H" & Hex(bytInput(84)) & strTemp, Short)
+			nSecCount = CType("&H" & Hex(bytInput(84)) & strTemp, Short)
 			
 			' 612 gets the byte only when the chosen entry equals header bytes 12 and 13;
 			' otherwise it stays zero.
 			If (bytMonth(sdatecount) = bytExistingData(12)) And (bytDcount(sdatecount) = bytExistingData(13)) Then
-				bytExistingData(612) = bytInput(nYear + sdatecount)
+				bytExistingData(612) = bytInput(nSecOffset + sdatecount)
 				bytExistingData(613) = 0
 			Else
 				bytExistingData(612) = 0
@@ -779,22 +779,22 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(56)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(56)) & strTemp, Short)
 		strTemp = Hex(bytInput(61))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(60)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(60)) & strTemp, Short)
 		
 		' More than 60 entries would run past the 60-day table into the block at 32128. In that
 		' case conversion stops with a message and -2, keeping whatever was already written.
-		If nMonth > 60 Then
-			MsgBox(My.Resources.ResourceManager.GetString("str30013") & nMonth, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str30000"))
+		If nSecCount > 60 Then
+			MsgBox(My.Resources.ResourceManager.GetString("str30013") & nSecCount, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str30000"))
 			Return -2
 		End If
 		
-		For sinc = 0 To nMonth - 1
-			If (CType(Hex(bytInput(nYear + (sinc * 2))), Byte) + 5 = bytMonth(0)) And (CType(Hex(bytInput(nYear + 1 + (sinc * 2))), Byte) = bytDcount(0)) Then
+		For sinc = 0 To nSecCount - 1
+			If (CType(Hex(bytInput(nSecOffset + (sinc * 2))), Byte) + 5 = bytMonth(0)) And (CType(Hex(bytInput(nSecOffset + 1 + (sinc * 2))), Byte) = bytDcount(0)) Then
 				i = CByte(sinc)
 				Exit For
 			End If
@@ -806,11 +806,11 @@ Partial Module basConvert
 		ksindex = 0
 		' 60-day records are 28 bytes, laid top down. With 60 entries k = 30447 + 1680 = 32127, so
 		' record 0 ends just below the block at 32128.
-		k = 30447 + (nMonth * 28)
-		For sinc = 0 To nMonth - 1
-			If CType(Hex(bytInput(nYear + (2 * sinc))), Byte) >= 0 Then
-				strTemp2 = ConvBinary(CType(Hex(bytInput(nYear + (3 * sinc))), Byte) + 5)
-				strTemp = ConvBinary(CType(Hex(bytInput(nYear + (3 * sinc) + 1)), Byte))
+		k = 30447 + (nSecCount * 28)
+		For sinc = 0 To nSecCount - 1
+			If CType(Hex(bytInput(nSecOffset + (2 * sinc))), Byte) >= 0 Then
+				strTemp2 = ConvBinary(CType(Hex(bytInput(nSecOffset + (3 * sinc))), Byte) + 5)
+				strTemp = ConvBinary(CType(Hex(bytInput(nSecOffset + (3 * sinc) + 1)), Byte))
 				' The day bits are fixed at zero, so each key holds only year and month.
 				strBin = "00000"
 				If Len(strTemp2) <> 7 Then
@@ -834,7 +834,7 @@ Partial Module basConvert
 				' Entries whose year and month equal header 12/13 get no date. sdatecount counts
 				' the entries that were written, and the peak-cut pass below runs only when it is
 				' non-zero.
-				If (bytExistingData(12) <> CType(Hex(bytInput(nYear + 3 * sinc)), Byte) + 5) Or (bytExistingData(13) <> CType(Hex(bytInput(nYear + (3 * sinc) + 1)), Byte)) Then
+				If (bytExistingData(12) <> CType(Hex(bytInput(nSecOffset + 3 * sinc)), Byte) + 5) Or (bytExistingData(13) <> CType(Hex(bytInput(nSecOffset + (3 * sinc) + 1)), Byte)) Then
 					bytExistingData(k - (28 * sinc) - 27) = CType("&H" & Left(strTemp3, 2), Byte)
 					bytExistingData(k - (28 * sinc) - 26) = CType("&H" & Right(strTemp3, 2), Byte)
 					sdatecount = sdatecount + 1
@@ -845,8 +845,8 @@ Partial Module basConvert
 		'ピークカット
 		nDayCountOf100 = 0
 		bytTemp6 = 0
-		For sinc = 0 To nMonth - 1
-			If (CType(Hex(bytInput(nYear + (3 * nDayCountOf100))), Byte) + 5 > CType(Hex(bytInput(nYear + (3 * sinc))), Byte) + 5) And (CType(Hex(bytInput(nYear + (3 * nDayCountOf100) + 1)), Byte) > CType(Hex(bytInput(nYear + (3 * sinc) + 1)), Byte)) Then
+		For sinc = 0 To nSecCount - 1
+			If (CType(Hex(bytInput(nSecOffset + (3 * nDayCountOf100))), Byte) + 5 > CType(Hex(bytInput(nSecOffset + (3 * sinc))), Byte) + 5) And (CType(Hex(bytInput(nSecOffset + (3 * nDayCountOf100) + 1)), Byte) > CType(Hex(bytInput(nSecOffset + (3 * sinc) + 1)), Byte)) Then
 				nDayCountOf100 = CByte(sinc)
 			End If
 		Next sinc
@@ -855,22 +855,22 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(62)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(62)) & strTemp, Short)
 		strTemp = Hex(bytInput(67))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(66)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(66)) & strTemp, Short)
 		
-		If nMonth > 60 Then
-			MsgBox(My.Resources.ResourceManager.GetString("str30014") & nMonth, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str30000"))
+		If nSecCount > 60 Then
+			MsgBox(My.Resources.ResourceManager.GetString("str30014") & nSecCount, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str30000"))
 			Return -2
 		End If
 		
 		If sdatecount <> 0 Then
-			For sinc = 0 To nMonth - 1
-				bytExistingData(k - (28 * sinc) - 25) = bytInput(nYear + (sinc * 2) + 1)
-				bytExistingData(k - (28 * sinc) - 24) = bytInput(nYear + (sinc * 2))
+			For sinc = 0 To nSecCount - 1
+				bytExistingData(k - (28 * sinc) - 25) = bytInput(nSecOffset + (sinc * 2) + 1)
+				bytExistingData(k - (28 * sinc) - 24) = bytInput(nSecOffset + (sinc * 2))
 				bytExistingData(k - (28 * sinc) - 23) = 0
 				bytExistingData(k - (28 * sinc) - 22) = 0
 				bytExistingData(k - (28 * sinc) - 21) = 0
@@ -901,8 +901,8 @@ Partial Module basConvert
 		' in the table.
 		bytExistingData(k - (28 * nDayCountOf100) - 25) = 0
 		bytExistingData(k - (28 * nDayCountOf100) - 24) = 0
-		bytExistingData(32168) = bytInput((nYear + (nDayCountOf100 * 2)) + 1)
-		bytExistingData(32169) = bytInput(nYear + (nDayCountOf100 * 2))
+		bytExistingData(32168) = bytInput((nSecOffset + (nDayCountOf100 * 2)) + 1)
+		bytExistingData(32169) = bytInput(nSecOffset + (nDayCountOf100 * 2))
 		bytExistingData(32170) = 0
 		bytExistingData(32171) = 0
 		
@@ -913,23 +913,23 @@ Partial Module basConvert
 			strTemp = "0" & strTemp
 		End If
 		
-		nYear = CType("&H" & Hex(bytInput(80)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(80)) & strTemp, Short)
 		strTemp = Hex(bytInput(85))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(84)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(84)) & strTemp, Short)
 		
 		If sLoopNum <> 0 Then
 			' When i is non-zero, the energy bytes are shifted down by i records.
 			If i <> 0 Then
-				For sinc = 0 To nMonth - 1
-					bytExistingData((k - (28 * (sinc + i))) - 17) = bytInput(nYear + sinc)
+				For sinc = 0 To nSecCount - 1
+					bytExistingData((k - (28 * (sinc + i))) - 17) = bytInput(nSecOffset + sinc)
 					bytExistingData((k - (28 * (sinc + i))) - 16) = 0
 				Next sinc
 			Else
-				For sinc = 0 To nMonth - 1
-					bytExistingData(k - (28 * sinc) - 17) = bytInput(nYear + sinc)
+				For sinc = 0 To nSecCount - 1
+					bytExistingData(k - (28 * sinc) - 17) = bytInput(nSecOffset + sinc)
 					bytExistingData(k - (28 * sinc) - 16) = 0
 				Next sinc
 			End If
@@ -943,36 +943,36 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(68)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(68)) & strTemp, Short)
 		strTemp = Hex(bytInput(73))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(72)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(72)) & strTemp, Short)
 		
-		If nMonth > 60 Then
-			MsgBox(My.Resources.ResourceManager.GetString("str30013") & nMonth, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str30000"))
+		If nSecCount > 60 Then
+			MsgBox(My.Resources.ResourceManager.GetString("str30013") & nSecCount, MsgBoxStyle.Exclamation, My.Resources.ResourceManager.GetString("str30000"))
 			Return -2
 		End If
 		
 		j = 0
-		For sinc = 0 To nMonth - 1
+		For sinc = 0 To nSecCount - 1
 			If sdatecount <> 0 Then
-				If (bytInput(nYear + 1 + (sinc * 2)) <> 48) And (bytInput(nYear + (sinc * 2)) <> 117) Then
-					If (bytInput(nYear + (2 * sinc)) And &H80) <> &H80 Then
-						bytExistingData(k - (28 * sinc) - 21) = bytInput(nYear + (2 * sinc) + 1)
-						bytExistingData(k - (28 * sinc) - 20) = bytInput(nYear + (2 * sinc))
+				If (bytInput(nSecOffset + 1 + (sinc * 2)) <> 48) And (bytInput(nSecOffset + (sinc * 2)) <> 117) Then
+					If (bytInput(nSecOffset + (2 * sinc)) And &H80) <> &H80 Then
+						bytExistingData(k - (28 * sinc) - 21) = bytInput(nSecOffset + (2 * sinc) + 1)
+						bytExistingData(k - (28 * sinc) - 20) = bytInput(nSecOffset + (2 * sinc))
 						bytExistingData(k - (28 * sinc) - 23) = 0
 						bytExistingData(k - (28 * sinc) - 22) = 0
 					Else
 						bytExistingData(k - (28 * sinc) - 21) = 0
 						bytExistingData(k - (28 * sinc) - 20) = 0
 						
-						strTemp = Hex(bytInput(nYear + (2 * sinc) + 1))
+						strTemp = Hex(bytInput(nSecOffset + (2 * sinc) + 1))
 						If Len(strTemp) <> 2 Then
 							strTemp = "0" & strTemp
 						End If
-						nTempData01 = CType("&H" & Hex(bytInput(nYear + (2 * sinc))) & strTemp, Integer)
+						nTempData01 = CType("&H" & Hex(bytInput(nSecOffset + (2 * sinc))) & strTemp, Integer)
 						nTempData03 = &HFFFF
 						
 						
@@ -1022,21 +1022,21 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(86)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(86)) & strTemp, Short)
 		strTemp = Hex(bytInput(91))
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nMonth = CType("&H" & Hex(bytInput(90)) & strTemp, Short)
+		nSecCount = CType("&H" & Hex(bytInput(90)) & strTemp, Short)
 		
 		sdatecount = 0
 		' bytResult holds five entries, so a count above 5 errors into -2.
-		For sinc = 0 To (nMonth) - 1
-			bytResult(sinc) = bytInput(nYear + sinc)
+		For sinc = 0 To (nSecCount) - 1
+			bytResult(sinc) = bytInput(nSecOffset + sinc)
 		Next sinc
 		
 		'最大時刻の位置を求める
-		For sinc = 0 To (nMonth) - 1
+		For sinc = 0 To (nSecCount) - 1
 			If bytResult(sdatecount) < bytResult(sinc) Then
 				sdatecount = sinc
 			End If
@@ -1045,11 +1045,11 @@ Partial Module basConvert
 		If Len(strTemp) <> 2 Then
 			strTemp = "0" & strTemp
 		End If
-		nYear = CType("&H" & Hex(bytInput(92)) & strTemp, Short)
+		nSecOffset = CType("&H" & Hex(bytInput(92)) & strTemp, Short)
 		
 		'ピーク最大値の月日を比較する
 		If (bytResult(sdatecount) + 5) = bytExistingData(12) Then
-			bytExistingData(620) = bytInput(nYear + sdatecount)
+			bytExistingData(620) = bytInput(nSecOffset + sdatecount)
 			bytExistingData(621) = 0
 		Else
 			bytExistingData(620) = 0

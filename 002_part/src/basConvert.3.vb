@@ -19,7 +19,7 @@ Partial Module basConvert
         Dim intCount As Integer
         Dim dat(), dat2() As Byte
         Dim maxindex As Integer
-        Dim maxindex30min As Integer
+        Dim maxindexMonth As Integer
         Dim added As Short
         Dim work As String
         Dim work1 As String
@@ -1405,10 +1405,10 @@ Partial Module basConvert
         ReDim dat(59)
         ReDim dat2(59)
 
-        ' maxindex30min and maxday are reset here, so the daily scan has no effect on which
+        ' maxindexMonth and maxday are reset here, so the daily scan has no effect on which
         ' monthly slot counts as latest. ReDim without Preserve gives fresh zero-filled arrays for
         ' the 60 slots.
-        maxindex30min = 0
+        maxindexMonth = 0
         year = 0
         month = 0
         work3 = "0"
@@ -1445,7 +1445,7 @@ Partial Module basConvert
 
                         compday = CDate(CStr(dat(intCount2) + 1995) & "/" & CStr(dat2(intCount2)) & "/" & "1")
 
-                        If DateDiff(DateInterval.Day, maxday, compday) > 0 Then maxindex30min = intCount2 : maxday = compday
+                        If DateDiff(DateInterval.Day, maxday, compday) > 0 Then maxindexMonth = intCount2 : maxday = compday
                     End If
                 Else
 
@@ -1460,7 +1460,7 @@ Partial Module basConvert
         ' This is the same choice as for the daily area: a latest slot of 59 needs one backward
         ' pass, and any other value splits the walk into two passes. When all 60 slots are
         ' checked, AddtionAmount_5Year needs at least 60 entries.
-        If maxindex30min = 59 Then
+        If maxindexMonth = 59 Then
             For intCount2 = 0 To 59
                 ' As in the daily area, this path writes to AddtionAmount_5Year(intCount2), so a
                 ' skipped slot leaves its entry unchanged.
@@ -1665,13 +1665,13 @@ Partial Module basConvert
             ' added packs the monthly output in the same way as for the daily area, and it stays
             ' below 60.
             added = 0
-            ' The first pass runs from maxindex30min down to slot 0. With maxindex30min = 10 it
+            ' The first pass runs from maxindexMonth down to slot 0. With maxindexMonth = 10 it
             ' visits 10 … 0, and the second pass then takes 59 down to 11.
-            For intCount2 = 0 To maxindex30min
-                If dat(maxindex30min - intCount2) >= 0 And dat2(maxindex30min - intCount2) > 0 Then
+            For intCount2 = 0 To maxindexMonth
+                If dat(maxindexMonth - intCount2) >= 0 And dat2(maxindexMonth - intCount2) > 0 Then
 
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).Years.Year_Renamed = dat(maxindex30min - intCount2)
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).Years.Month_Renamed = dat2(maxindex30min - intCount2)
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).Years.Year_Renamed = dat(maxindexMonth - intCount2)
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).Years.Month_Renamed = dat2(maxindexMonth - intCount2)
 
                     CalibrationWork = ""
                     CalibrationValue = ""
@@ -1679,14 +1679,14 @@ Partial Module basConvert
                     ' slot: +3/+2 generation, +5/+4 sale, +7/+6 purchase, +9/+8 outdoor
                     ' generation, +11/+10 peak, single bytes +12 to +17, then water, gas and the
                     ' three totals in pairs up to +27.
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 3))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 3))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 2))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 2))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1697,14 +1697,14 @@ Partial Module basConvert
                     ' 追加値 売電
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 5))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 5))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 4))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 4))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1716,14 +1716,14 @@ Partial Module basConvert
                     ' 追加値 買電
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 7))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 7))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 6))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 6))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1735,14 +1735,14 @@ Partial Module basConvert
                     ' 追加値 屋外発電
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 9))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 9))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 8))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 8))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1754,14 +1754,14 @@ Partial Module basConvert
                     ' ピーク発電量
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 11))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 11))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 10))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 10))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1770,28 +1770,28 @@ Partial Module basConvert
                     m_bfMiddleFile1.AddtionAmount_5Year(added).PeakGenerate = Convert.ToInt16(CalibrationValue, 16)
 
                     ' ピーク日
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Month_Renamed = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 12))
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Day_Renamed = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 13))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Month_Renamed = "&H" & Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 12))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).PeakDays.Day_Renamed = "&H" & Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 13))
                     '最高気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).MaxTemperature = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 14))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).MaxTemperature = "&H" & Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 14))
                     '最低気温
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).MinTemperature = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 15))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).MinTemperature = "&H" & Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 15))
                     '平均湿度
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).AveHumidity = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 16))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).AveHumidity = "&H" & Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 16))
                     '予約
-                    m_bfMiddleFile1.AddtionAmount_5Year(added).Reserve = "&H" & Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 17))
+                    m_bfMiddleFile1.AddtionAmount_5Year(added).Reserve = "&H" & Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 17))
 
                     ' 追加値 水道
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 19))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 19))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 18))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 18))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1801,14 +1801,14 @@ Partial Module basConvert
                     ' 追加値 ガス
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 21))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 21))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 20))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 20))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1818,14 +1818,14 @@ Partial Module basConvert
                     ' 電気累積窒
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 23))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 23))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 22))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 22))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1835,14 +1835,14 @@ Partial Module basConvert
                     ' ガス累積窒
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 25))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 25))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 24))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 24))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1852,14 +1852,14 @@ Partial Module basConvert
                     ' 水道累積窒
                     CalibrationWork = ""
                     CalibrationValue = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 27))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 27))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
                     CalibrationValue = CalibrationValue & CalibrationWork
 
                     CalibrationWork = ""
-                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindex30min - intCount2) + 26))
+                    CalibrationWork = Hex(bytInput(30448 + 28 * (maxindexMonth - intCount2) + 26))
                     If Len(CalibrationWork) < 2 Then
                         CalibrationWork = "0" & CalibrationWork
                     End If
@@ -1870,9 +1870,9 @@ Partial Module basConvert
                 End If
             Next
 
-            ' The second pass covers slots 59 down to maxindex30min + 1, which is 59 -
-            ' maxindex30min slots, using the end-relative offsets.
-            For intCount2 = 0 To 59 - maxindex30min - 1
+            ' The second pass covers slots 59 down to maxindexMonth + 1, which is 59 -
+            ' maxindexMonth slots, using the end-relative offsets.
+            For intCount2 = 0 To 59 - maxindexMonth - 1
 
                 If dat(59 - intCount2) >= 0 And dat2(59 - intCount2) > 0 Then
                     m_bfMiddleFile1.AddtionAmount_5Year(added).Years.Year_Renamed = dat(59 - intCount2)

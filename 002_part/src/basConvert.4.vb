@@ -9,7 +9,7 @@ Partial Module basConvert
 
         On Error GoTo ErrorHandler
 
-        Dim firstLoop As String = Nothing
+        Dim strBits As String = Nothing
         Dim i As Integer
         ' Zero is handled apart because the loop below stops at once when nDate is below 1 and
         ' would return Nothing. A negative nDate also ends the loop at once and returns Nothing.
@@ -23,14 +23,14 @@ Partial Module basConvert
         ' "101", and the loop stops when 2 ^ i reaches 8, so there are no leading zeros.
         Do Until nDate < 2 ^ i
             If nDate And CLng((2 ^ i)) Then
-                firstLoop = "1" & firstLoop
+                strBits = "1" & strBits
             Else
-                firstLoop = "0" & firstLoop
+                strBits = "0" & strBits
             End If
             i = i + 1
         Loop
 
-        ConvBinary = firstLoop
+        ConvBinary = strBits
 
         Exit Function
 

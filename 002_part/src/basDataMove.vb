@@ -43,15 +43,14 @@ Module basDataMove
         Dim DateAfter As Date
 
         Dim i As Short
-        Dim z As Short
         Dim j As Short
         Dim cnt As Integer
         Dim YearsMonth As Short
         Dim YearsDay As Short
         Dim intYear As Short
         Dim DayDifference As Short
-        Dim btytemp As Short
-        Dim btytemp2 As Short
+        Dim nSlotCount As Short
+        Dim iYear As Short
 
         ' LatestDay is stamped from the PC clock, not taken from the device data. Its year is
         ' stored as an offset from 1995, so 2024 is written as 29.
@@ -292,9 +291,9 @@ Module basDataMove
 
 
         '*** ２０年間分データ ***
-        btytemp = 0
+        nSlotCount = 0
         ' When m_blDataFlag is False, the half-hour area of m_bfMiddleFile2 keeps its previous
-        ' contents, and SetByte_AllData still writes all of it. btytemp was cleared just before
+        ' contents, and SetByte_AllData still writes all of it. nSlotCount was cleared just before
         ' this test so that the first day after a boundary begins at slot 47.
         If basConvert.m_blDataFlag Then
             ' Latest30minDate stores its year as an offset from 1995. Here YearsDay receives the
@@ -345,18 +344,18 @@ Module basDataMove
                         ' ToOADate counts days as a Double, so subtracting 1 moves exactly one
                         ' calendar day back, across month and year ends.
                         DateAfter = DateTime.FromOADate(DateAfter.ToOADate() - 1)
-                        btytemp = 0
+                        nSlotCount = 0
                         ' DayDifference tracks the zero-based day of the year of DateAfter
                         ' alongside it. From index 0 (1 January), the step back lands on 31
                         ' December of the previous year. That day's index is 365 in a 366-day year
-                        ' and 364 otherwise, and the choice follows GetYearDays for the new year.
-                        ' The call also leaves its result in the shared basCommon.m_bYearDays.
+                        ' and 364 otherwise, and the choice follows IsLeapYear for the new year.
+                        ' The call also leaves its result in the shared basCommon.m_bLeapYear.
                         If DayDifference <> 0 Then
                             DayDifference = DayDifference - 1
                         Else
-                            btytemp2 = Year(DateAfter)
-                            basCommon.m_bYearDays = basCommon.GetYearDays(btytemp2)
-                            If basCommon.m_bYearDays = True Then
+                            iYear = Year(DateAfter)
+                            basCommon.m_bLeapYear = basCommon.IsLeapYear(iYear)
+                            If basCommon.m_bLeapYear = True Then
                                 DayDifference = 365
                             Else
                                 DayDifference = 364
@@ -368,16 +367,15 @@ Module basDataMove
                     ' index, which raises and makes the whole move return False.
                     intYear = Year(DateAfter) - 2000
                     cnt = DayDifference
-                    z = i
                     ' Select Case True runs only the first branch whose condition holds. Index
                     ' Data − m_bytNewNumber − 1 meets both the second and the third condition and
-                    ' takes the second. Both branches write the same slot and advance btytemp
+                    ' takes the second. Both branches write the same slot and advance nSlotCount
                     ' alike.
                     Select Case True
                 ' This is the latest, partly filled day. Index 0 goes to slot m_bytOldNumber − 1
                 ' and index m_bytOldNumber − 1 to slot 0. With m_bytOldNumber 20, index 5 goes to
                 ' slot 14.
-                Case z >= 0 And z <= basConvert.m_bytOldNumber - 1
+                Case i >= 0 And i <= basConvert.m_bytOldNumber - 1
                     YearsMonth = basConvert.m_bytOldNumber - 1 - i
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).GenerateEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).GenerateEle_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).SellEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).SellEle_HalfHour
@@ -388,11 +386,11 @@ Module basDataMove
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseGas_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseGas_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseWater_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseWater_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).Reserve = basConvert.m_bfMiddleFile1.DayData_35Day(i).Reserve
-                ' These are whole days between the latest and the oldest. btytemp counts records
+                ' These are whole days between the latest and the oldest. nSlotCount counts records
                 ' since the last boundary, so the slots run 47, 46 … 0 and a day never takes more
                 ' than 48 records.
-                Case z >= basConvert.m_bytOldNumber And z <= Data - basConvert.m_bytNewNumber - 1
-                    YearsMonth = 47 - btytemp
+                Case i >= basConvert.m_bytOldNumber And i <= Data - basConvert.m_bytNewNumber - 1
+                    YearsMonth = 47 - nSlotCount
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).GenerateEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).GenerateEle_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).SellEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).SellEle_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).BuyEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).BuyEle_HalfHour
@@ -402,10 +400,10 @@ Module basDataMove
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseGas_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseGas_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseWater_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseWater_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).Reserve = basConvert.m_bfMiddleFile1.DayData_35Day(i).Reserve
-                    btytemp = btytemp + 1
+                    nSlotCount = nSlotCount + 1
                 ' This is the oldest, partly covered day, again starting at slot 47.
-                Case z >= Data - basConvert.m_bytNewNumber - 1 And z <= Data
-                    YearsMonth = 47 - btytemp
+                Case i >= Data - basConvert.m_bytNewNumber - 1 And i <= Data
+                    YearsMonth = 47 - nSlotCount
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).GenerateEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).GenerateEle_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).SellEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).SellEle_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).BuyEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).BuyEle_HalfHour
@@ -415,7 +413,7 @@ Module basDataMove
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseGas_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseGas_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseWater_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseWater_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).Reserve = basConvert.m_bfMiddleFile1.DayData_35Day(i).Reserve
-                    btytemp = btytemp + 1
+                    nSlotCount = nSlotCount + 1
                     End Select
 
                 Else
@@ -425,13 +423,13 @@ Module basDataMove
                     ' m_bytNewNumber boundary.
                     If i Mod 48 = 0 And i <> 0 Then
                         DateAfter = DateTime.FromOADate(DateAfter.ToOADate() - 1)
-                        btytemp = 0
+                        nSlotCount = 0
                         If DayDifference <> 0 Then
                             DayDifference = DayDifference - 1
                         Else
-                            btytemp2 = Year(DateAfter)
-                            basCommon.m_bYearDays = basCommon.GetYearDays(btytemp2)
-                            If basCommon.m_bYearDays = True Then
+                            iYear = Year(DateAfter)
+                            basCommon.m_bLeapYear = basCommon.IsLeapYear(iYear)
+                            If basCommon.m_bLeapYear = True Then
                                 DayDifference = 365
                             Else
                                 DayDifference = 364
@@ -440,7 +438,7 @@ Module basDataMove
                     End If
                     intYear = Year(DateAfter) - 2000
                     cnt = DayDifference
-                    YearsMonth = 47 - btytemp
+                    YearsMonth = 47 - nSlotCount
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).GenerateEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).GenerateEle_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).SellEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).SellEle_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).BuyEle_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).BuyEle_HalfHour
@@ -450,7 +448,7 @@ Module basDataMove
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseGas_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseGas_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).UseWater_HalfHour = basConvert.m_bfMiddleFile1.DayData_35Day(i).UseWater_HalfHour
                     basConvert.m_bfMiddleFile2.Data30min(intYear).YearData30min(cnt).DayData30min(YearsMonth).Reserve = basConvert.m_bfMiddleFile1.DayData_35Day(i).Reserve
-                    btytemp = btytemp + 1
+                    nSlotCount = nSlotCount + 1
                 End If
             Next
         End If
@@ -884,7 +882,7 @@ ErrorHandler:
 
         blnResult = False
 
-        Dim InStream As FileStream                      'ファイル書き込み宣言
+        Dim OutStream As FileStream                      'ファイル書き込み宣言
         Dim iFileLen As Integer
         Dim i As Integer
         Dim j As Integer
@@ -892,7 +890,7 @@ ErrorHandler:
         Dim p As Integer
         Dim poi As Integer                              '位置
         Dim pos As Integer                              '30min単位位置
-        Dim HalfHour As Integer                         'ヘッダー長
+        Dim HeaderLen As Integer                         'ヘッダー長
         Dim m As Integer                                '日単位位置
         Dim n As Integer                                '1日のデータ数
         Dim ct As Integer
@@ -1325,13 +1323,13 @@ ErrorHandler:
             ct = 0
             cnt = 0
             n = 0
-            HalfHour = 0
+            HeaderLen = 0
             i = 0
             ' Each half-hour record takes 12 bytes.
             poi = 12
 
             '*** Yearデータヘッダー ***
-            HalfHour = 10
+            HeaderLen = 10
             ' cnt is the number of records per year, taken from year 0, day 0. Every year must
             ' have as many days, and every day as many records, as the first, or the blocks
             ' overlap. With 366 days of 48 records, cnt is 17568 and a year block is 10 + 12 ×
@@ -1343,7 +1341,7 @@ ErrorHandler:
             ' starts at 656 + 2 × 210826 = 422308.
             For i = 0 To m_bfMiddleFile2.Data30min.Length - 1
                 '*** 年数
-                p = poi * cnt * i + HalfHour * i
+                p = poi * cnt * i + HeaderLen * i
                 '*** Yearデータヘッダー ***
                 tmp(656 + p) = 1
                 tmp(657 + p) = 0
@@ -1359,7 +1357,7 @@ ErrorHandler:
                 tmp(665 + p) = 0
 
                 ' A year's records start right after its 10-byte header.
-                p = p + HalfHour
+                p = p + HeaderLen
 
                 For y = 0 To m_bfMiddleFile2.Data30min(i).YearData30min.Length - 1
                     '*** 日付
@@ -1896,12 +1894,12 @@ ErrorHandler:
             '***
 
             'ファイルにバイト配列を書き込み
-            InStream = New FileStream(strFilePath, FileMode.Create, FileAccess.Write)
+            OutStream = New FileStream(strFilePath, FileMode.Create, FileAccess.Write)
             ' The whole image goes out in one Write of tmp.Length bytes, so the file length is
             ' always the array length.
-            InStream.Write(tmp, 0, tmp.Length)
-            InStream.Close()
-            InStream.Dispose()
+            OutStream.Write(tmp, 0, tmp.Length)
+            OutStream.Close()
+            OutStream.Dispose()
 
             blnResult = True
 
@@ -1909,7 +1907,7 @@ ErrorHandler:
 
             ' Index errors from a size mismatch between the arrays and the fixed offsets also end
             ' here, with the result still False.
-            If InStream IsNot Nothing Then InStream.Close()
+            If OutStream IsNot Nothing Then OutStream.Close()
             MsgBox("Write Error")
         End Try
 

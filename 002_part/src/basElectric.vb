@@ -652,8 +652,8 @@ ErrorHandler:
 		Dim lngPictureHeight As Integer
 		Dim lngPictureWidth As Integer
 		Dim lngPictureObject As Object
-		Dim lngStrYear3 As String
-		Dim lngStrYear As String
+		Dim strGeneLabel As String
+		Dim strConsLabel As String
 		Dim lngHeight As Short
 		Dim lngHeight2 As Integer
 		Dim lngTextWidth As Integer
@@ -714,16 +714,16 @@ ErrorHandler:
 			If frmElectric.chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Checked Then
                 ' 1999 + combo index gives the calendar year, which matches the offset from 2000
                 ' used in GetGraphData, because combo index 1 stands for 2000.
-                lngStrYear3 = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MGENERATE)
-                lngStrYear = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MCONSUME)
+                strGeneLabel = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MGENERATE)
+                strConsLabel = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_WARNING_MSG_YEAR) & frmElectric.cmbMonth(i).SelectedIndex & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_MCONSUME)
 			Else
-                lngStrYear3 = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YGENERATE)
-                lngStrYear = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YCONSUME)
+                strGeneLabel = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YGENERATE)
+                strConsLabel = (1999 + frmElectric.cmbYear(i).SelectedIndex) & My.Resources.ResourceManager.GetString("str" & ID_GRAPH_YCONSUME)
 			End If
 			
-            size = ExplanatoryGrGrp.MeasureString(lngStrYear3, frmElectric.Font)
+            size = ExplanatoryGrGrp.MeasureString(strGeneLabel, frmElectric.Font)
 			lngTextHeight = size.Height
-            size = ExplanatoryGrGrp.MeasureString(lngStrYear3, frmElectric.Font)
+            size = ExplanatoryGrGrp.MeasureString(strGeneLabel, frmElectric.Font)
 			lngTextWidth = size.Width
 			
 			' The box holds 2N text rows (N generation labels, then N consumption labels)
@@ -740,15 +740,15 @@ ErrorHandler:
             With ExplanatoryGrGrp
                 .FillRectangle(m_SolidColor(i), Left, lngHeight + top, CSng(VB6.TwipsToPixelsX(80)), lngTextHeight)
                 lngTotalBounds = (CInt(Left * 2 + VB6.TwipsToPixelsX(80)))
-                .DrawString(lngStrYear3, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, lngHeight + top)
+                .DrawString(strGeneLabel, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, lngHeight + top)
                 
-                size = ExplanatoryGrGrp.MeasureString(lngStrYear, frmElectric.Font)
+                size = ExplanatoryGrGrp.MeasureString(strConsLabel, frmElectric.Font)
                 lngHeight2 = size.Height
                 ' Consumption rows start below all N generation rows and keep the same gap
                 ' pattern.
                 top = lngHeight + ((lngHeight2 + lngHeight) * i) + ((lngHeight + lngTextHeight) * TheNumberOfData)
                 .FillRectangle(m_SolidColor(i + 3), Left, top, CSng(VB6.TwipsToPixelsX(80)), lngTextHeight)
-                .DrawString(lngStrYear, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, top)
+                .DrawString(strConsLabel, frmElectric.Font, System.Drawing.Brushes.Black, lngTotalBounds, top)
                     
             End With
 		Next i

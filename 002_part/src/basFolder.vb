@@ -97,7 +97,7 @@ Module basFolder
                            Optional ByRef strParam As String = vbNullString) As String
         '// SHBrowseForFolder()関数のパラメータ'
         Dim BROWSEINFO As BROWSEINFO
-        Dim lngPID As Integer
+        Dim lngPidl As Integer
 
         '// キャプチャした結果'
         Dim strResult As String
@@ -156,7 +156,7 @@ Module basFolder
         End If
 
         '// フォルダダイアログ実行'
-        lngPID = SHBrowseForFolder(BROWSEINFO)
+        lngPidl = SHBrowseForFolder(BROWSEINFO)
 
         ' A computer selection has no file-system path, so with this bit set the name is read from
         ' the display-name buffer and SHGetPathFromIDList is not called.
@@ -169,7 +169,7 @@ Module basFolder
             '// 「ファイル名」を取り出す'
             strResult = Left(strResult, InStr(strResult, vbNullChar) - 1)
 
-        ElseIf lngPID = 0 Then
+        ElseIf lngPidl = 0 Then
 
             '// キャンセル場合'
             strResult = vbNullString
@@ -177,7 +177,7 @@ Module basFolder
         Else
 
             '// 取得したパス文字列を取得'
-            lngRet = SHGetPathFromIDList(lngPID, strResult)
+            lngRet = SHGetPathFromIDList(lngPidl, strResult)
 
             ' Zero means the selected item has no file-system path, so the result becomes empty.
             If lngRet Then
@@ -194,7 +194,7 @@ Module basFolder
         End If
 
         '// メモリーの開放'
-        SHFree(lngPID)
+        SHFree(lngPidl)
         Marshal.FreeCoTaskMem(BROWSEINFO.pszDisplayName)
         ' lParam stays IntPtr.Zero unless a starting folder was allocated, so this frees only what
         ' was allocated.

@@ -99,7 +99,7 @@ Module basRegistry
 
         Dim Rtn As Short = -1
         With FrmElectric
-            Dim Short1 As Short
+            Dim PortIndex As Short
             Dim ShortIndex As Short
             Dim i As Short
             Dim StrMsg As String
@@ -124,8 +124,8 @@ Module basRegistry
                     ' entries from index 19 up to i in all three lists. For example, i = 24
                     ' adds COM20 to COM25.
                     If i > 18 Then
-                        For Short1 = (19) To i
-                            StrMsg = "COM" & Short1 + 1
+                        For PortIndex = (19) To i
+                            StrMsg = "COM" & PortIndex + 1
                             .cmbPort(0).Items.Add((StrMsg))
                             .cmbPort(1).Items.Add((StrMsg))
                             .cmbPort(2).Items.Add((StrMsg))
@@ -179,21 +179,21 @@ Get_Port_Exit:
         '（rev20)2010.02.14
         On Error Resume Next
         With FrmElectric
-            Dim Short1 As Short
+            Dim PortIndex As Short
 
             ' Only indices 0 to 18 are kept; anything outside becomes 0. Under On Error Resume
             ' Next, an index the list cannot take is skipped and the other lists are still
             ' set.
-            Short1 = CShort(Val(Mid(.m_strPortName, 4)) - 1)
-            If (Short1 > 18) Then
-                Short1 = 0
-            ElseIf (Short1 < 0) Then
-                Short1 = 0
+            PortIndex = CShort(Val(Mid(.m_strPortName, 4)) - 1)
+            If (PortIndex > 18) Then
+                PortIndex = 0
+            ElseIf (PortIndex < 0) Then
+                PortIndex = 0
             End If
 
-            .cmbPort(0).SelectedIndex = Short1
-            .cmbPort(1).SelectedIndex = Short1
-            .cmbPort(2).SelectedIndex = Short1
+            .cmbPort(0).SelectedIndex = PortIndex
+            .cmbPort(1).SelectedIndex = PortIndex
+            .cmbPort(2).SelectedIndex = PortIndex
         End With
 
     End Sub

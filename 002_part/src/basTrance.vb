@@ -288,14 +288,14 @@ Err_SetSendCmd:
             lngTmpSum = lngTmpSum + bytTmpOut(lngTempOut)
         Next
 
-        Dim lngUBound As Integer  '最後が
-        lngUBound = 65535
+        Dim lngSumMask As Integer  '最後が
+        lngSumMask = 65535
 
         ' Two's complement of the 16-bit sum, of which only the low byte is kept. Example: bytes
         ' &H65 and &H00 sum to &H65, and (&H65 Xor &HFFFF) + 1 = &HFF9B gives "9B", so data plus
         ' checksum ends in &H00. The frames here keep the sum far below &HFF01, so the result
         ' always has two digits.
-        lngTmpSum = (lngTmpSum Xor lngUBound) + 1
+        lngTmpSum = (lngTmpSum Xor lngSumMask) + 1
         strHex = Microsoft.VisualBasic.Right(Hex(lngTmpSum), 2)
 
         SetSumNew = strHex
@@ -583,7 +583,7 @@ Err_CheckCommand:
         Dim strHex As String
         Dim strTmp As String
         Dim bytHexLen As Byte
-        Dim lngTmpHex As String
+        Dim strBlockHex As String
         Dim lngSum As Integer
 
         With frmElectric
@@ -646,12 +646,12 @@ Err_CheckCommand:
                 lngSum = lngSum + bytTempIn(lngTmpCount)
             Next
 
-            Dim lngUBound As Integer  '最後が
-            lngUBound = 255
+            Dim lngSumMask As Integer  '最後が
+            lngSumMask = 255
 
             ' (sum Xor 255) + 1 has the same low byte as the 16-bit form in SetSumNew: a sum of
             ' &H165 gives &H19B, so "9B". Right("0" & ...) pads a single digit.
-            lngSum = (lngSum Xor lngUBound) + 1
+            lngSum = (lngSum Xor lngSumMask) + 1
 
             strHex = Microsoft.VisualBasic.Right("0" & Hex(lngSum), 2)
 
@@ -673,9 +673,9 @@ Err_CheckCommand:
             If bytHexLen <> 2 Then
                 strTmp = "0" & strTmp
             End If
-            lngTmpHex = Hex(bytTempIn(3)) & strTmp
+            strBlockHex = Hex(bytTempIn(3)) & strTmp
 
-            m_BlockSize = CShort("&H" + lngTmpHex)
+            m_BlockSize = CShort("&H" + strBlockHex)
 
             m_RecvSize = m_BlockSize * 128
 
@@ -700,22 +700,22 @@ Err_SendReadRequireCmd:
 
         Dim bytTempIn() As Byte
         Dim bytHeatIn() As Byte
-        Dim bytHeat As Byte
+        Dim bytCalcSum As Byte
         Dim ret As Integer
         Dim i As Integer
         Dim lngTmpCount As Integer
-        Dim blnNakResend As Integer
+        Dim lngNakResend As Integer
 
         Dim strHex As String
         Dim strTmp As String
         Dim bytHexLen As Byte
-        Dim lngTmpHex As String
+        Dim strBlockHex As String
         Dim lngSum As Integer
 
     m001:
         With frmElectric
 
-            blnNakResend = NO_ERROR
+            lngNakResend = NO_ERROR
 
             Do
                 '=============受信電文取得=============================================
@@ -729,7 +729,7 @@ Err_SendReadRequireCmd:
                     ReadDataEco2 = ERR_CRITICAL
                     Exit Function
                 ElseIf ret < 0 Then
-                    blnNakResend = ERR_GENERAL
+                    lngNakResend = ERR_GENERAL
                 End If
 
                 '---------------------電文コマンドチェック----------------------------------------
@@ -746,17 +746,17 @@ Err_SendReadRequireCmd:
                     lngSum = lngSum + bytTempIn(lngTmpCount)
                 Next
 
-                Dim lngUBound As Integer  '最後が
-                lngUBound = 65535
+                Dim lngSumMask As Integer  '最後が
+                lngSumMask = 65535
 
-                lngSum = (lngSum Xor lngUBound) + 1
+                lngSum = (lngSum Xor lngSumMask) + 1
 
                 ' Uses the same two's complement as SetSumNew and compares it with the last byte,
                 ' at index 132.
-                bytHeat = "&H" & Microsoft.VisualBasic.Right(Hex(lngSum), 2)
+                bytCalcSum = "&H" & Microsoft.VisualBasic.Right(Hex(lngSum), 2)
 
-                If bytHeat <> bytTempIn(132) Then
-                    blnNakResend = ERR_GENERAL
+                If bytCalcSum <> bytTempIn(132) Then
+                    lngNakResend = ERR_GENERAL
                 End If
 
                 If UBound(bytTempIn) <> &H84 Then
@@ -768,13 +768,13 @@ Err_SendReadRequireCmd:
 
                 End If
 
-                If blnNakResend = ERR_CRITICAL Then
+                If lngNakResend = ERR_CRITICAL Then
                     ret = RecvDataReplySend(NAK)
                     Call TranceError(ret, frmElectric)
                     ReadDataEco2 = ERR_CRITICAL
                     Exit Function
 
-                ElseIf blnNakResend = ERR_GENERAL Then
+                ElseIf lngNakResend = ERR_GENERAL Then
                     ret = RecvDataReplySend(NAK)
                     ReadDataEco2 = ERR_CRITICAL
                     If ret <= 0 Then
@@ -834,10 +834,10 @@ Err_ReadDataEco2:
             lngSum = lngSum + bytTmpOut(tt)
         Next
 
-        Dim lngUBound As Integer  '最後が
-        lngUBound = 255
+        Dim lngSumMask As Integer  '最後が
+        lngSumMask = 255
 
-        lngSum = (lngSum Xor lngUBound) + 1
+        lngSum = (lngSum Xor lngSumMask) + 1
 
         Dim strHex As String
         strHex = Microsoft.VisualBasic.Right(Hex(lngSum), 2)
@@ -897,8 +897,8 @@ Err_RecvDataReplySend:
         Dim strHex As String
         Dim strTmp As String
         Dim bytHexLen As Byte
-        Dim lngTmpHex As String
-        Dim bytSum As Integer
+        Dim strBlockHex As String
+        Dim lngByteSum As Integer
         Dim StartTime As Date
         Dim ReadTime As Date
         Dim lngSum As Integer
@@ -970,13 +970,13 @@ LABEL_readSum:
 
             '---------------------受信電文チェック----------------------------------------
             For lngTmpCount = 0 To 9
-                bytSum = bytSum + bytTempIn(lngTmpCount)
+                lngByteSum = lngByteSum + bytTempIn(lngTmpCount)
             Next
 
-            Dim lngUBound As Integer  '最後が
-            lngUBound = 65535
+            Dim lngSumMask As Integer  '最後が
+            lngSumMask = 65535
 
-            lngSum = (bytSum Xor lngUBound) + 1
+            lngSum = (lngByteSum Xor lngSumMask) + 1
 
             strHex = Microsoft.VisualBasic.Right(Hex(lngSum), 2)
 

@@ -141,10 +141,10 @@ L0:
         Dim GraphValue As Graphics
         Dim i As Byte
         Dim j As Byte
-        Dim TargetArray(,) As Integer
-        Dim ValueArray(,) As Integer
-        Dim ZeroY As Short
-        Dim ZeroX As Short
+        Dim GeneArray(,) As Integer
+        Dim ConsArray(,) As Integer
+        Dim BarHeight As Short
+        Dim BarWidth As Short
         Dim MaxValue As Integer
         Dim MaxMeasure As String
         Dim ObjCtrl As Object
@@ -217,30 +217,30 @@ L0:
 
         ' The zero line sits at half the height. 124 is 31 × 4 and 48 is 12 × 4, matching the 31
         ' daily or 12 monthly columns, so a width of 620 gives 5 in the daily view.
-        ZeroY = CShort(picTarget.Height / 2)
+        BarHeight = CShort(picTarget.Height / 2)
         If chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Checked Then
-            ZeroX = CShort(picTarget.Width / 124)
+            BarWidth = CShort(picTarget.Width / 124)
         Else
-            ZeroX = CShort(picTarget.Width / 48)
+            BarWidth = CShort(picTarget.Width / 48)
         End If
 
         If chkMonthAppoint.CheckState = System.Windows.Forms.CheckState.Checked Then
             ' The first index is one of the three periods. The second is 31 days or 12 months.
-            ReDim TargetArray(2, 30)
-            ReDim ValueArray(2, 30)
+            ReDim GeneArray(2, 30)
+            ReDim ConsArray(2, 30)
         Else
-            ReDim TargetArray(2, 11)
-            ReDim ValueArray(2, 11)
+            ReDim GeneArray(2, 11)
+            ReDim ConsArray(2, 11)
         End If
 
-        Call GetGraphData(TargetArray, ValueArray, Me)
+        Call GetGraphData(GeneArray, ConsArray, Me)
 
         ' MaxValue starts at 0, so negative values never raise it, and data that is all zero or
         ' negative leaves it at 0.
         For i = 0 To 2
-            For j = 0 To UBound(TargetArray, 2)
-                If MaxValue < TargetArray(i, j) Then MaxValue = TargetArray(i, j)
-                If MaxValue < ValueArray(i, j) Then MaxValue = ValueArray(i, j)
+            For j = 0 To UBound(GeneArray, 2)
+                If MaxValue < GeneArray(i, j) Then MaxValue = GeneArray(i, j)
+                If MaxValue < ConsArray(i, j) Then MaxValue = ConsArray(i, j)
             Next
         Next
 
@@ -290,7 +290,7 @@ L0:
             End If
         Next
 
-        Call DrawGraph(objPicture1, TargetArray, ValueArray, MaxValue, ZeroY, ZeroX, Me)
+        Call DrawGraph(objPicture1, GeneArray, ConsArray, MaxValue, BarHeight, BarWidth, Me)
 
         Call ExplanatoryDraw(objPicture1, Me)
         GraphValue.Dispose()

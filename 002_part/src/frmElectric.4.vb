@@ -229,24 +229,24 @@ RecvCommand_Err:
 	End Sub
 	
 	Private Sub SignalSwitch_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles SignalSwitch.Tick
-		Dim ACount As Byte
+		Dim SignalIndex As Byte
 		
-		' ACount stays 0 when the tab text matches none of the three strings, so the first
+		' SignalIndex stays 0 when the tab text matches none of the three strings, so the first
 		' indicator blinks.
 		Select Case SSTab.Text
 			Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_READ)
-				ACount = 0
+				SignalIndex = 0
 			Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_WRITE)
-				ACount = 1
+				SignalIndex = 1
 			Case My.Resources.ResourceManager.GetString("str" & ID_TAB_SOFT_WRITE)
-				ACount = 2
+				SignalIndex = 2
 		End Select
 		
 		'色を変える
-		If ColorTranslator.ToOle(lblTranceSignal(ACount).BackColor) = &HFF00 Then
-			lblTranceSignal(ACount).BackColor = System.Drawing.SystemColors.Control
+		If ColorTranslator.ToOle(lblTranceSignal(SignalIndex).BackColor) = &HFF00 Then
+			lblTranceSignal(SignalIndex).BackColor = System.Drawing.SystemColors.Control
 		Else
-			lblTranceSignal(ACount).BackColor = ColorTranslator.FromOle(&HFF00)
+			lblTranceSignal(SignalIndex).BackColor = ColorTranslator.FromOle(&HFF00)
 		End If
 	End Sub
 	
@@ -254,17 +254,17 @@ RecvCommand_Err:
 		' Errors are ignored so that a failing port check never interrupts the timer.
 		On Error Resume Next
 		
-		Dim ACount As Byte
+		Dim SignalIndex As Byte
 		Dim intRet As Integer
 		
 		If chkEconavi.CheckState = System.Windows.Forms.CheckState.Checked Then
 			Select Case SSTab.Text
 				Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_READ)
-					ACount = 0
+					SignalIndex = 0
 				Case My.Resources.ResourceManager.GetString("str" & ID_TAB_DATA_WRITE)
-					ACount = 1
+					SignalIndex = 1
 				Case My.Resources.ResourceManager.GetString("str" & ID_TAB_SOFT_WRITE)
-					ACount = 2
+					SignalIndex = 2
 			End Select
 			
 			' Reopening the port with a 500 ms read timeout is the connection test; the indicator
@@ -272,9 +272,9 @@ RecvCommand_Err:
 			PortClose()
 			g_serialPort.ReadTimeout = 500
 			If PortOpen() = False Then
-				lblTranceSignal(ACount).BackColor = System.Drawing.SystemColors.Control
+				lblTranceSignal(SignalIndex).BackColor = System.Drawing.SystemColors.Control
 			Else
-				lblTranceSignal(ACount).BackColor = ColorTranslator.FromOle(&HFF00)
+				lblTranceSignal(SignalIndex).BackColor = ColorTranslator.FromOle(&HFF00)
 			End If
 			
 		Else
@@ -431,19 +431,19 @@ RecvCommand_Err:
 		
 		Dim g As Graphics = Graphics.FromImage(picValue.Image)
 		Dim i As Byte
-		Dim DrawString As String
+		Dim LabelText As String
 		Dim DrawX As Integer
 		Dim DrawY As Integer
 		
 		For i = 0 To 14
-			DrawString = 0
-			' DrawString is always "0", so only i = 7 passes. A single right-aligned "0" is drawn
+			LabelText = 0
+			' LabelText is always "0", so only i = 7 passes. A single right-aligned "0" is drawn
 			' at the vertical middle of the scale, 16 pixels lower.
-			If ((i <> 7) And ((DrawString <> "0"))) Or (i = 7 And DrawString = "0") Then
-				Dim size As SizeF = g.MeasureString(DrawString, Me.Font)
+			If ((i <> 7) And ((LabelText <> "0"))) Or (i = 7 And LabelText = "0") Then
+				Dim size As SizeF = g.MeasureString(LabelText, Me.Font)
 				DrawX = picValue.ClientRectangle.Width - CInt(size.Width)
 				DrawY = (picTarget.ClientRectangle.Height / 14 * i - CInt(size.Height) / 2) + 16
-				g.DrawString(DrawString, Me.Font, Brushes.Black, DrawX, DrawY)
+				g.DrawString(LabelText, Me.Font, Brushes.Black, DrawX, DrawY)
 			End If
 		Next 
 		g.Dispose()

@@ -476,16 +476,16 @@ Err_MainExit:
         Dim FileName As String    'ファイル名 + サブディレクトリへのパス
         Dim strResult As New System.Collections.Specialized.StringCollection
         Dim arrayResult() As String
-        Dim Dirlist() As String
+        Dim FileList() As String
         Dim SubDirLst() As String
         Dim Count As Integer    'For文の変数
         Dim InFolder As String    '見つかった、サブディレクトリ
 
 
         Try
-            Dirlist = System.IO.Directory.GetFiles(path, SearchStr)
-            For Count = 0 To Dirlist.Length - 1
-                FileName = Dirlist(Count)
+            FileList = System.IO.Directory.GetFiles(path, SearchStr)
+            For Count = 0 To FileList.Length - 1
+                FileName = FileList(Count)
                 strResult.Add(FileName)
                 'フォームにサブディレクリと一緒にファイル名を表示
                 lstSearch.Items.Add(FileName)
