@@ -168,7 +168,7 @@ Module Device
         End Using
     End Sub
 
-    ' Builds the memory that RecvDataMove (basConvert.3.vb) unpacks: 252 blocks of 128 bytes.
+    ' Builds the memory that RecvDataMove (basConvert.RecvDataMove.vb) unpacks: 252 blocks of 128 bytes.
     ' Offsets used: 12-17 last operation date, 580-595 running counters (generated, sold, bought,
     ' outside; 32 bits each, little-endian), 20800-20815 the counters at the start of the day,
     ' 20824 + 24 × slot the 400 daily records, 30424-30439 the counters at the start of the
