@@ -55,9 +55,8 @@ ErrorHandler:
         Dim count As Byte
         ' The loop starts at 0, where Mid starts past the end and returns an empty string, so 2 ^
         ' -1 is never added.
-        Dim i As Integer = 0
         '文字列長の取得
-        For count = i To Len(strBinary)
+        For count = 0 To Len(strBinary)
             'Mid()関数は左端一文字目から 0は含まれないため
             If Mid(strBinary, Len(strBinary) - count + 1, 1) = "1" Then
                 ConvDemical = ConvDemical + 2 ^ (count - 1)
@@ -86,9 +85,8 @@ ErrorHandler:
         On Error GoTo ErrorHandler
 
         Dim count As Byte
-        Dim i As Integer = 0
         '文字列長の取得
-        For count = i To Len(strBinary)
+        For count = 0 To Len(strBinary)
             'Mid()関数は左端一文字目から 0は含まれないため
             If Mid(strBinary, Len(strBinary) - count + 1, 1) = "1" Then
                 ConvDemicalInt = ConvDemicalInt + 2 ^ (count - 1)
